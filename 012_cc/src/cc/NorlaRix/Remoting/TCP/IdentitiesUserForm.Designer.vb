@@ -1,0 +1,73 @@
+Namespace cc.NorlaRix.Remoting.TCP
+
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class IdentitiesUserForm
+  Inherits System.Windows.Forms.Form
+
+  'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+  <System.Diagnostics.DebuggerNonUserCode()> _
+  Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+    Try
+      If disposing AndAlso components IsNot Nothing Then
+        components.Dispose()
+      End If
+    Finally
+      MyBase.Dispose(disposing)
+    End Try
+  End Sub
+
+  'Wird vom Windows Form-Designer benötigt.
+  Private components As System.ComponentModel.IContainer
+
+  'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+  'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+  'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+  <System.Diagnostics.DebuggerStepThrough()> _
+  Private Sub InitializeComponent()
+    Me.IdentitiesUserEditor1 = New cc.NorlaRix.Remoting.TCP.IdentitiesUserEditor
+    Me.Cancel_Button = New System.Windows.Forms.Button
+    Me.SuspendLayout()
+    '
+    'IdentitiesUserEditor1
+    '
+    Me.IdentitiesUserEditor1.Dock = System.Windows.Forms.DockStyle.Top
+    Me.IdentitiesUserEditor1.Location = New System.Drawing.Point(0, 0)
+    Me.IdentitiesUserEditor1.Name = "IdentitiesUserEditor1"
+    Me.IdentitiesUserEditor1.Size = New System.Drawing.Size(703, 402)
+    Me.IdentitiesUserEditor1.TabIndex = 1
+    '
+    'Cancel_Button
+    '
+    Me.Cancel_Button.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+    Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    Me.Cancel_Button.Location = New System.Drawing.Point(611, 408)
+    Me.Cancel_Button.Name = "Cancel_Button"
+    Me.Cancel_Button.Size = New System.Drawing.Size(91, 24)
+    Me.Cancel_Button.TabIndex = 2
+    Me.Cancel_Button.Text = "Cancel"
+    '
+    'IdentitiesUserForm
+    '
+    Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+    Me.CancelButton = Me.Cancel_Button
+    Me.ClientSize = New System.Drawing.Size(703, 434)
+    Me.Controls.Add(Me.Cancel_Button)
+    Me.Controls.Add(Me.IdentitiesUserEditor1)
+    Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+    Me.MaximizeBox = False
+    Me.MinimizeBox = False
+    Me.Name = "IdentitiesUserForm"
+    Me.ShowInTaskbar = False
+    Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+    Me.Text = "IdentitiesUserForm"
+    Me.ResumeLayout(False)
+
+  End Sub
+
+  Friend WithEvents IdentitiesUserEditor1 As cc.NorlaRix.Remoting.TCP.IdentitiesUserEditor
+  Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+
+End Class
+
+End Namespace

@@ -1,0 +1,40 @@
+Imports System.Drawing
+Namespace cc.NorlaRix.Remoting.TCP
+Public Class TcpStatusBarPanel
+    Inherits ToolStripStatusLabel
+    Public Sub New()
+        Image = My.Resources.AmpelRed16
+        ImageAlign = ContentAlignment.MiddleLeft
+        Name = "TcpPanel"
+        Size = New Size(18, 18)
+        ' Keeps the 18-pixel size instead of stretching over the free strip width.
+        Me.Spring = False
+        Text = ""
+        ' Shows only the light. The empty Text takes no room.
+        DisplayStyle = ToolStripItemDisplayStyle.Image
+    End Sub
+    ''' <summary>
+    ''' Starts at the enum's zero value, so a first DoState with that value keeps the red image from
+    ''' New.
+    ''' </summary>
+    Dim LastState As ConnectionStates
+    Public Sub DoState(ByVal Value As TcpClientStates)
+        Dim State As ConnectionStates
+        State = TcpMaster.GetConnectionStateOf(Value)
+        DoState(State)
+    End Sub
+    Public Sub DoState(ByVal Value As ConnectionStates)
+        If Value = LastState Then Return
+        Select Case Value
+            Case ConnectionStates.Connected
+                Image = My.Resources.ampelgreen16
+            Case ConnectionStates.Connecting
+                Image = My.Resources.ampelyel16
+            Case Else
+                Image = My.Resources.ampelred16
+        End Select
+        LastState = Value
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,14 @@
+Imports System.Windows.Forms
+
+Namespace NorlaRix.Execution
+
+   ''' <summary>
+   ''' Exposes the Control together with an Integer Maximum and Value.
+   ''' </summary>
+   Public Interface IStateControl
+      ReadOnly Property Control() As Control
+      Property Maximum As Integer
+      Property Value As Integer
+   End Interface
+
+End Namespace
