@@ -1,4 +1,4 @@
-Imports cc.NorlaRix.Update.cc
+﻿Imports cc.NorlaRix.Update.cc
 Imports cc.NorlaRix.Update.cc.NorlaRix.Data
 Imports cc.NorlaRix.Update.cc.NorlaRix.License
 
@@ -22,7 +22,8 @@ Public Class StartForm
         If cc.NorlaRix.Application.Args.ContainsTerm("$CreateIndex") Then
 
             CreateIndexFile()
-            Close()
+            ' Closed once the form is loaded: a form closed inside its constructor can't be run.
+            AddHandler Load, Sub() Close()
 
         ElseIf cc.NorlaRix.Application.IsDeveloperEnvironment Then
 

@@ -70,7 +70,7 @@ Namespace cc.NorlaRix.Data
 
         Public ReadOnly Property DirectoryInfo As io.DirectoryInfo
             Get
-                Return New io.DirectoryInfo(FileDir)
+                Return New io.DirectoryInfo(IO.Path.GetFullPath(FileDir))
             End Get
         End Property
 

@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports System.Security
@@ -352,7 +352,7 @@ Namespace cc.NorlaRix.Data
                             Return FileInfo.LastWriteTime
                         Else
                             'Don't use UTC time (linux)
-                            Return FileDateTime(LongName)
+                            Return FileDateTime(FileInfo.FullName)
                         End If
                     End If
                 Catch ex As Exception : End Try
@@ -363,9 +363,7 @@ Namespace cc.NorlaRix.Data
             Set(value As DateTime)
                 Dim FileInfo = Me.FileInfo
                 If Not FileInfo.Exists Then Exit Property
-                ' The time is only written on Windows NT platforms and only for an existing file;
-                ' otherwise nothing happens.
-                If System.Environment.OSVersion.Platform <> PlatformID.Win32NT Then Exit Property
+                ' The time is only written for an existing file; otherwise nothing happens.
                 Try
                     FileInfo.LastWriteTime = value
                 Catch ex As Exception
@@ -699,7 +697,7 @@ Namespace cc.NorlaRix.Data
                     ' A new FileInfo is built on every call, so Exists and Length always reflect
                     ' the disk at that moment. An invalid path gives Nothing, and callers then
                     ' fail inside their own Try.
-                    Return New FileInfo(LongName)
+                    Return New FileInfo(IO.Path.GetFullPath(LongName))
                 Catch ex As Exception
                     LastErr = ex.Message
                 End Try

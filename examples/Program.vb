@@ -1,0 +1,21 @@
+''' <summary>
+''' Examples of the library parts: the first argument names the example, the rest is its input.
+''' Each library part adds its module and its names here.
+''' </summary>
+Module Program
+
+    Function Main(Args As String()) As Integer
+        If Args.Length = 0 Then
+            Console.WriteLine("usage: Examples <name> [input...]; names: threading")
+            Return 1
+        End If
+        Dim Rest = Args.Skip(1).ToArray
+        Select Case Args(0).ToLowerInvariant
+            Case "threading" : Return ThreadingExample.Run(Rest)
+            Case Else
+                Console.WriteLine("unknown example: " & Args(0))
+                Return 1
+        End Select
+    End Function
+
+End Module

@@ -1,0 +1,36 @@
+''' <summary>
+''' Test helpers for windows under Xvfb: a modal box that the code under test opens is closed by a
+''' timer that ticks inside the box's own message loop.
+''' </summary>
+Module Ui
+
+    ''' <summary>Runs Action and answers every modal window it opens with Answer; returns their captions.</summary>
+    Function AnswerDialogs(Action As Action, Optional Answer As DialogResult = DialogResult.OK) As List(Of String)
+        Dim Seen As New List(Of String)
+        Dim Timer As New Timer With {.Interval = 150}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+                                       If F.Modal Then
+                                           Seen.Add(F.Text)
+                                           F.DialogResult = Answer
+                                       End If
+                                   Next
+                               End Sub
+        Timer.Start()
+        Try
+            Action()
+        Finally
+            Timer.Stop()
+            Timer.Dispose()
+        End Try
+        Return Seen
+    End Function
+
+    ''' <summary>A new empty folder under the temp folder.</summary>
+    Function NewTempDir(Name As String) As String
+        Dim D = Path.Combine(Path.GetTempPath, "nrx-tests", Name & "-" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(D)
+        Return D
+    End Function
+
+End Module
