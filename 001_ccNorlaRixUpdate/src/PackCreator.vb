@@ -1,4 +1,4 @@
-Imports cc.NorlaRix.Update.cc.NorlaRix.Data
+Imports cc.NorlaRix.Data
 
 Friend Class PackCreator
 
@@ -81,7 +81,7 @@ Friend Class PackCreator
             End If
         Next
         If ai IsNot Nothing Then
-            If ai.CreateShortCut(AIDir.File("AI Master.lnk"), "AI Master") Then
+            If ai.CreateShortCut(AIDir.File("AI Master.lnk").LongName, "AI Master") Then
             End If
         End If
         Dim s As String = "Die Software ist eingerichtet und kann benutzt werden. " &

@@ -1,6 +1,6 @@
-﻿Imports cc.NorlaRix.Update.cc
-Imports cc.NorlaRix.Update.cc.NorlaRix.Data
-Imports cc.NorlaRix.Update.cc.NorlaRix.License
+﻿Imports cc
+Imports cc.NorlaRix.Data
+Imports cc.NorlaRix.License
 
 Public Class StartForm
     Public Sub New()

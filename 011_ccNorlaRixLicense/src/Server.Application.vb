@@ -150,9 +150,9 @@ Partial Public NotInheritable Class Server
         End Sub
 
         Public Overloads Sub Add(ByVal Deu As String, ByVal Ita As String, ByVal Eng As String)
-            MyBase.Add(LanguageIds.Deu, Deu)
-            MyBase.Add(LanguageIds.Ita, Ita)
-            MyBase.Add(LanguageIds.Eng, Eng)
+            MyBase.Add(LanguageIds.German, Deu)
+            MyBase.Add(LanguageIds.Italian, Ita)
+            MyBase.Add(LanguageIds.English, Eng)
         End Sub
 
         Public ReadOnly Property Text() As String

@@ -10,7 +10,7 @@ Public Module Has
         ' Relies on enum values 0 to 4 matching this order. Outside that range Choose returns
         ' Nothing.
         Dim FBName As String = Choose(CInt(nComponent) + 1, "Access.Application", "Excel.Application", "Outlook.Application", "PowerPoint.Application", "Word.Application")
-        Dim Key As Microsoft.Win32.RegistryKey = Registry.ClassesRoot
+        Dim Key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
         ' Only tests that the program's key exists under HKEY_CLASSES_ROOT; nothing is
         ' started.
         Return (Key.OpenSubKey(FBName) IsNot Nothing)

@@ -206,9 +206,9 @@ Public Class AutoCopy
       ByVal Style As MsgBoxStyle) As MsgBoxResult
     Dim Mes As String = ""
     Select Case cc.NorlaRix.Application.LanguageId
-      Case cc.Country.Language.LanguageIds.Deu
+      Case cc.Country.Language.LanguageIds.German
         Mes = Deu
-      Case cc.Country.Language.LanguageIds.Ita
+      Case cc.Country.Language.LanguageIds.Italian
         Mes = Ita
       ' Any language other than German or Italian gets English.
       Case Else

@@ -20,7 +20,7 @@ Public Class Form1
     ''' </summary>
     Private Sub FillTexts()
         Select Case cc.NorlaRix.Application.LanguageId
-            Case LanguageIds.Italy
+            Case LanguageIds.Italian
                 Me.bCopy.Text = "copia"
                 Me.CancelButton.Text = "annulla"
                 Me.Label1.Text = "Da:"
@@ -30,7 +30,7 @@ Public Class Form1
                 Me.ListView1.Columns(0).Text = "Nome del file"
                 Me.ListView1.Columns(1).Text = "Data variazione"
                 Me.ListView1.Columns(2).Text = "Dimensione"
-            Case LanguageIds.Germany
+            Case LanguageIds.German
                 Me.bCopy.Text = "Kopieren"
                 Me.CancelButton.Text = "Abbrechen"
                 Me.Label1.Text = "Von:"
@@ -90,9 +90,9 @@ Public Class Form1
             Return True
         Else
             Select Case cc.NorlaRix.Application.LanguageId
-                Case LanguageIds.Germany
+                Case LanguageIds.German
                     MsgBox("WinCo ist geöffnet - bitte vorher schließen", MsgBoxStyle.Exclamation, Me.Text)
-                Case LanguageIds.Italy
+                Case LanguageIds.Italian
                     MsgBox("Per favore chiudere prima il WinCo", MsgBoxStyle.Exclamation, Me.Text)
             End Select
             Return False

@@ -1,5 +1,5 @@
 Imports cc.NorlaRix.AI
-Imports cc.NorlaRix.Tools
+Imports cc.NorlaRix
 
 Namespace Control
 Public Class AITranslateEditor

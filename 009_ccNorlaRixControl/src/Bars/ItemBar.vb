@@ -40,7 +40,7 @@ Public Class ItemBar
         Set(value As World.LanguageIds)
             mLanguage = value
             Select Case value
-                Case World.LanguageIds.Deutsch
+                Case World.LanguageIds.German
                     bOk.Text = ("Ok")
 
 

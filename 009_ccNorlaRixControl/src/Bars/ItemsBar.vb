@@ -35,13 +35,13 @@ Public Class ItemsBar
         Set(value As LanguageIds)
             mLanguage = value
             Select Case value
-                Case LanguageIds.Deutsch
+                Case LanguageIds.German
                     bNew.Text = "Neu"
                     bEdit.Text = "Bearbeiten"
                     bDel.Text = "Löschen"
                     bCopy.Text = "Kopieren"
                     bPaste.Text = "Einfügen"
-                Case LanguageIds.Italiano
+                Case LanguageIds.Italian
                     bNew.Text = "Nuovo"
                     bEdit.Text = "Elabora"
                     bDel.Text = "Rimuovi"

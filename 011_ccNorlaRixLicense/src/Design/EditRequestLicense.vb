@@ -67,7 +67,7 @@ Friend Class EditRequestLicense
                                         "Your application is not yet licensed and will work for ?1? days. You may try to download the license from the Internet. Please do not hesitate to contact us").Replace("?1?", DaysActive.ToString) + ":"
 
         ' Only Italian replaces the contact text; other languages keep the designer text.
-        If cc.NorlaRix.Application.LanguageId = cc.Country.Language.LanguageIds.Italiano Then lbContact.Text = "d. Example Person" + ChrW(13) + ChrW(10) + "Via Esempio 1, 00000 Sampletown (Italia)"
+        If cc.NorlaRix.Application.LanguageId = cc.Country.Language.LanguageIds.Italian Then lbContact.Text = "d. Example Person" + ChrW(13) + ChrW(10) + "Via Esempio 1, 00000 Sampletown (Italia)"
         'Testo mostrato come Demo-Simbol
         lbDaysLeft.Text = "Demo: " + [To].Language("?1? Tage von ?2? abgelaufen", "?1? giorni di ?2? passati", "Days left ?1? of ?2?").Replace("?1?", DaysLeft.ToString).Replace("?2?", LicApplication.DaysWithoutLicense.ToString)
 

@@ -92,7 +92,7 @@ Public Class RegistrationWizard
         lb2Title.Text = [To].Language("Bitte wählen sie ihr Land aus", "Per favore selezionate il Vs. Paese", "Please select your Country")
         ' Moves Italy to the top slot for an Italian interface. This runs only once because
         ' Page2Done guards it; running it twice would swap the two boxes back.
-        If Application.LanguageId = Country.Language.LanguageIds.IT Then
+        If Application.LanguageId = Country.Language.LanguageIds.Italian Then
             Dim tmpLocation As Point = chDE.Location
             chDE.Location = chIT.Location
             chIT.Location = tmpLocation
@@ -742,7 +742,7 @@ Public Class RegistrationWizard
         Dir = Data.Dir.SpecialDirs.DesktopDirectory
 
         ' Restores the normal cursor before the save dialog is shown.
-        [Do].CursorDefault()
+        [Do].CursorReset()
         ' Closes only when the save reports Done. The sent flag is set even if the user cancels
         ' the dialog.
         If File.SaveAs(Dir.File(File.Name), "").Done Then

@@ -626,13 +626,13 @@ Public Class Application
         ''' <summary>
         ''' Settingdateien, die hier benötigt werden
         ''' </summary>
-        Default Public ReadOnly Property SettingFiles(ByVal Index As Integer) As cc.NorlaRix.Data.File
+        Public ReadOnly Property SettingFiles(ByVal Index As Integer) As cc.NorlaRix.Data.File
             Get
                 Return mSettingFiles(Index)
             End Get
         End Property
 
-        Default Public ReadOnly Property SettingFiles(ByVal AliasName As String) As cc.NorlaRix.Data.File
+        Public ReadOnly Property SettingFiles(ByVal AliasName As String) As cc.NorlaRix.Data.File
             Get
                 SettingFiles = Nothing
                 Dim I As Int16

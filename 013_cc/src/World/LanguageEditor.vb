@@ -1,5 +1,4 @@
 Imports cc.NorlaRix
-Imports cc.NorlaRix.Bex
 
 Namespace World
 Public Class LanguageEditor

@@ -18,7 +18,7 @@ Public Class LanguageMaster
   End Property
 
   Public Shared Function SelectLanguage() As LanguageIds
-    Dim D As New LanguageDialog
+    Dim D As New Country.Language.LanguageDialog
     D.Fill()
     ' Modal; returns only after the dialog closes.
     D.ShowDialog()

@@ -1,6 +1,5 @@
 Option Compare Text
 
-Imports cc.Types
 Imports cc.NorlaRix.Data
 Imports cc.NorlaRix.Text
 

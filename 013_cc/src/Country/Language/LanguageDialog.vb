@@ -26,7 +26,7 @@ Public Class LanguageDialog
                       & System.Globalization.CultureInfo.CurrentCulture.TwoLetterISOLanguageName & "/" _
                       & System.Globalization.CultureInfo.CurrentCulture.ThreeLetterWindowsLanguageName
     Cancel_Button.Text = [To].Language("Abbrechen", "Annulla", "Cancel")
-    SetData(cc.NorlaRix.Application.LanguageId)
+    SetData(CType(cc.NorlaRix.Application.LanguageId, LanguageIds))
   End Sub
 
   '-------------------------------------------------------------------------------------------------------------------

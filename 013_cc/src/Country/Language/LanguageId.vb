@@ -195,7 +195,7 @@ Public Class Language
                        ByVal IT As String,
                        ByVal EN As String
                        ) As String
-    Return [cc].To.CustomLanguage(Me.LanguageId, DE, IT, EN)
+    Return [cc].To.CLanguage(CType(Me.LanguageId, World.LanguageIds), DE, IT, EN)
   End Function
 End Class
 

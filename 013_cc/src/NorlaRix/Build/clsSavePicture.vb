@@ -38,7 +38,7 @@ Public Class ImageDir
     If Me.Create Then
       Dim Ret As ImageItem = mImageItem
       mImageItem = ImageItem
-      Me.DeleteContent()
+      Me.DeleteAllFiles()
 
       Try
         Dim FNBase As String = FileDir & Name

@@ -26,7 +26,7 @@ Namespace NorlaRix.Cln
 			Return Arr
 		End Function
 
-		Private Shared Function Add(ByRef Arr As System.Array, ByVal Element As Object) As System.Array
+		Private Shared Function Add(ByRef Arr() As Object, ByVal Element As Object) As System.Array
 			Dim Idx As Integer
 			If Not Arr Is Nothing Then Idx = Arr.Length
 			ReDim Preserve Arr(Idx)

@@ -139,7 +139,7 @@ Namespace NorlaRix.Cln
 			GC.SuppressFinalize(Me)
 		End Sub
 
-		Public Event ItemAdded As IGenericList(Of T).ItemAddedEventHandler
+		Public Event ItemAdded As IGenericList(Of T).ItemAddedEventHandler Implements IGenericList(Of T).ItemAdded
 
 		''' <summary>
 		''' Lets other code raise Changed. Handler exceptions are caught and passed to cc.Do.Msg
@@ -153,15 +153,15 @@ Namespace NorlaRix.Cln
 			End Try
 		End Sub
 
-		Public Event Cleared As IGenericList(Of T).ClearedEventHandler
+		Public Event Cleared As IGenericList(Of T).ClearedEventHandler Implements IGenericList(Of T).Cleared
 
-		Public Event ItemAssigned As IGenericList(Of T).ItemAssignedEventHandler
+		Public Event ItemAssigned As IGenericList(Of T).ItemAssignedEventHandler Implements IGenericList(Of T).ItemAssigned
 
-		Public Event ItemRemoved As IGenericList(Of T).ItemRemovedEventHandler
+		Public Event ItemRemoved As IGenericList(Of T).ItemRemovedEventHandler Implements IGenericList(Of T).ItemRemoved
 
-		Public Event Sorted As IGenericList(Of T).SortedEventHandler
+		Public Event Sorted As IGenericList(Of T).SortedEventHandler Implements IGenericList(Of T).Sorted
 
-		Public Event Changed As IGenericList(Of T).ChangedEventHandler
+		Public Event Changed As IGenericList(Of T).ChangedEventHandler Implements IGenericList(Of T).Changed
 
 	End Class
 

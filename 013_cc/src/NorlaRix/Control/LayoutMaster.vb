@@ -502,6 +502,20 @@ Public Class LayoutMaster
         End Set
     End Property
 
+    ''' <summary>
+    ''' The stored folder while it exists, else the desktop; never Nothing.
+    ''' </summary>
+    Public Property DefaultDirValue(ByVal Name As String) As Data.Dir
+        Get
+            Dim D As Data.Dir = DirValue(Name)
+            If D Is Nothing OrElse Not D.Exists Then D = Data.Dir.SpecialDirs.DesktopDirectory
+            Return D
+        End Get
+        Set(ByVal value As Data.Dir)
+            DirValue(Name) = value
+        End Set
+    End Property
+
     ' File (IO) 
     Public Property FileValue(ByVal Name As String) As Data.File
         Get
@@ -521,6 +535,47 @@ Public Class LayoutMaster
             End If
         End Set
     End Property
+
+    ''' <summary>
+    ''' Asks for a file to open, starting in the folder last chosen under LayoutKey; the folder of the
+    ''' chosen file and the filter index ("ix") are kept again. Nothing on cancel.
+    ''' </summary>
+    Public Function GetOpenFile(ByVal LayoutKey As String, ByVal DefaultName As String, ByVal Filter As FileFilter, ByVal Title As String) As Data.File
+        Return GetFile(False, LayoutKey, DefaultName, Filter, Title)
+    End Function
+
+    ''' <summary>
+    ''' Asks for a file to save, like GetOpenFile; only the save dialog shows Title.
+    ''' </summary>
+    Public Function GetFile(ByVal LayoutKey As String, ByVal DefaultName As String, ByVal Filter As FileFilter, ByVal Title As String) As Data.File
+        Return GetFile(True, LayoutKey, DefaultName, Filter, Title)
+    End Function
+
+    Private Function GetFile(ByVal IsForSave As Boolean, ByVal LayoutKey As String, ByVal DefaultName As String, ByVal Filter As FileFilter, ByVal Title As String) As Data.File
+        If Filter Is Nothing Then
+            Filter = New FileFilter
+            Filter.AddAllFilesItem()
+        End If
+        Filter.FilterIndex = IntegerValue(LayoutKey & "ix")
+        Dim File As Data.File
+        If IsForSave Then
+            File = Data.File.SaveAs(DefaultDirValue(LayoutKey), DefaultName, String.Empty, Filter, Title)
+        Else
+            File = Data.File.OpenFile(DefaultDirValue(LayoutKey), DefaultName, String.Empty, Filter)
+        End If
+        If File IsNot Nothing Then
+            DirValue(LayoutKey) = File.Dir
+            IntegerValue(LayoutKey & "ix") = Filter.FilterIndex
+        End If
+        Return File
+    End Function
+
+    ''' <summary>
+    ''' The layout bag of a control, kept under its layout name.
+    ''' </summary>
+    Public Function Layout(ByVal LayoutName As String) As Bag
+        Return RegistrySettingBag(LayoutName)
+    End Function
 
     ' Enums
     ' EnumType kann auch unmittelbar durch Type erfolgen

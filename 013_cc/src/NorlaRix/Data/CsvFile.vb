@@ -99,7 +99,7 @@ Public Class CsvFile
   End Function
 
   Public Sub DoCanNotSave()
-    [Do].Msg([To].Language("Die Datei kann nicht gespeichert werden", _
+    cc.[Do].Msg([To].Language("Die Datei kann nicht gespeichert werden", _
                        "Impossibile salvare il file", _
                        "Unable to save the file"), _
                        LongName)
@@ -157,7 +157,7 @@ Public Class CsvFile
         End Using
       Catch ex As Exception
         ' ------------------------------------------------------------------------------------------
-        [Do].Msg("CsvFile.ReadStream", ex)
+        cc.[Do].Msg("CsvFile.ReadStream", ex)
         LastEx = ex
       End Try
     End If
@@ -201,7 +201,7 @@ Public Class CsvFile
         ' --------------------------------------------------------------------------------
       Catch ex As Exception
         ' ------------------------------------------------------------------------------------------
-        [Do].Msg("CsvFile.GetRows", ex)
+        cc.[Do].Msg("CsvFile.GetRows", ex)
         LastEx = ex
       End Try
     End If
@@ -268,7 +268,7 @@ Public Class CsvFile
       Writer.Close()
     Catch ex As Exception
       ' ------------------------------------------------------------------------------------------
-      [Do].Msg("CsvFile.Save", ex)
+      cc.[Do].Msg("CsvFile.Save", ex)
       LastEx = ex
       Return False
     End Try

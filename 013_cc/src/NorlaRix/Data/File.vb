@@ -27,6 +27,10 @@ Namespace NorlaRix.Data
 
         Public Shared DefaultText As String = [To].Language("Datei", "File", "File")
         Public Shared ErrorSaveText As String = [To].Language("Fehler beim Speichern der Datei", "Errore salvando il file", "File save error")
+        ''' <summary>
+        ''' Name of the root box of a settings file.
+        ''' </summary>
+        Public Const c_Settings As String = "Settings"
 
 #Region "Declare for Kernel32"
         <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)>
@@ -166,7 +170,7 @@ Namespace NorlaRix.Data
                             If System.Environment.OSVersion.Platform = PlatformID.Win32NT Then
                                 Return .LastWriteTime
                             Else
-                                Return FileDateTime(LongName)
+                                Return FileDateTime(.FullName)
                             End If
                         End If
                     End With
@@ -177,15 +181,13 @@ Namespace NorlaRix.Data
             Set(ByVal Value As DateTime)
                 With FileInfo
                     If .Exists Then
-                        ' Setting the time takes effect only on Windows NT and only for an
-                        ' existing file, and errors go to LastErr.
-                        If System.Environment.OSVersion.Platform = PlatformID.Win32NT Then
-                            Try
-                                .LastWriteTime = Value
-                            Catch ex As Exception
-                                LastErr = ex.Message
-                            End Try
-                        End If
+                        ' Setting the time takes effect only for an existing file, and errors go
+                        ' to LastErr.
+                        Try
+                            .LastWriteTime = Value
+                        Catch ex As Exception
+                            LastErr = ex.Message
+                        End Try
                     End If
                 End With
             End Set
@@ -312,7 +314,7 @@ Namespace NorlaRix.Data
             Get
                 Try
                     Dim Permission As New RegistryPermission(RegistryPermissionAccess.Read, "\\HKEY_CLASSES_ROOT")
-                    Dim Rootkey As RegistryKey = Registry.ClassesRoot
+                    Dim Rootkey As RegistryKey = Microsoft.Win32.Registry.ClassesRoot
                     Dim ext As String = FileInfo.Extension.ToLower
                     If ext > String.Empty Then
                         ' The extension key's default value names the file type key. That key's
@@ -339,7 +341,7 @@ Namespace NorlaRix.Data
         Public ReadOnly Property FileInfo() As System.IO.FileInfo
             Get
                 Try
-                    Return New System.IO.FileInfo(LongName)
+                    Return New System.IO.FileInfo(IO.Path.GetFullPath(LongName))
                 Catch ex As Exception
                     LastErr = ex.Message
                 End Try
@@ -1798,7 +1800,7 @@ Namespace NorlaRix.Data
                     End Select
 
                     Dim Permission As New RegistryPermission(RegistryPermissionAccess.Read, "\\HKEY_CLASSES_ROOT")
-                    Dim Rootkey As RegistryKey = Registry.ClassesRoot
+                    Dim Rootkey As RegistryKey = Microsoft.Win32.Registry.ClassesRoot
 
                     ' Types not in the list count as images when their HKEY_CLASSES_ROOT extension
                     ' key has PerceivedType "image".
@@ -1923,7 +1925,7 @@ Namespace NorlaRix.Data
             Return Run(Nothing, Nothing)
         End Function
 
-        Public Function Run(ByVal UserName As String, ByVal Password As Security.SecureString, ByVal Domain As String) As Diagnostics.Process
+        Public Function Run(ByVal UserName As String, ByVal Password As System.Security.SecureString, ByVal Domain As String) As Diagnostics.Process
             Return Run(Nothing, Nothing, UserName, Password, Domain, False)
         End Function
 
@@ -1945,7 +1947,7 @@ Namespace NorlaRix.Data
             Return Run(Args, WorkingDir, Nothing, Nothing, Nothing, False)
         End Function
 
-        Public Function Run(ByVal Args() As String, ByVal WorkingDir As Dir, ByVal UserName As String, ByVal Password As Security.SecureString, ByVal Domain As String, ByVal RunAsAdmin As Boolean) As Diagnostics.Process
+        Public Function Run(ByVal Args() As String, ByVal WorkingDir As Dir, ByVal UserName As String, ByVal Password As System.Security.SecureString, ByVal Domain As String, ByVal RunAsAdmin As Boolean) As Diagnostics.Process
             Try
                 ' Returns Nothing when the file does not exist or the start fails.
                 If Exists Then

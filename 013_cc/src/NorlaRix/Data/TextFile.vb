@@ -36,7 +36,7 @@ Public Class TextFile
       ' below an explicitly set value. Fields 10,5,3 give 18; a set value of 30 stays 30.
       If FieldLenghts.Count <> 0 Then
         Dim MaxLen = 0
-        For Each length In FieldLenghts
+        For Each length As Integer In FieldLenghts
           MaxLen += length
         Next
         If MaxLen > mRecordLen Then

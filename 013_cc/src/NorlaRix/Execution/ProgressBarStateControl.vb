@@ -10,7 +10,7 @@ Friend Class ProgressBarStateControl
     Public Sub New(ProgressBar As ProgressBar)
         Me.ProgressBar = ProgressBar
     End Sub
-    Public ReadOnly Property Control As Control Implements IStateControl.Control
+    Public ReadOnly Property Control As System.Windows.Forms.Control Implements IStateControl.Control
         Get
             Return ProgressBar
         End Get

@@ -84,7 +84,7 @@ Namespace NorlaRix.Execution
             If BreakButton IsNot Nothing Then BreakButton.Enabled = True
         End Sub
 
-        Public TextControl As Control
+        Public TextControl As System.Windows.Forms.Control
         Public StateControl As IStateControl
 
         Private onQuit As Boolean
@@ -151,21 +151,21 @@ Namespace NorlaRix.Execution
 
 #Region " BreakButton "
 
-        Public WithEvents BreakButton As Control
+        Public WithEvents BreakButton As System.Windows.Forms.Control
         Public Sub Bind(ByVal StateControl As ProgressBar)
             Me.StateControl = New ProgressBarStateControl(StateControl)
         End Sub
 
-        Public Sub Bind(ByVal StateControl As ProgressBar, ByVal BreakButton As Control)
+        Public Sub Bind(ByVal StateControl As ProgressBar, ByVal BreakButton As System.Windows.Forms.Control)
             Me.StateControl = New ProgressBarStateControl(StateControl)
             Me.BreakButton = BreakButton
         End Sub
-        Public Sub Bind(ByVal TextControl As Control, ByVal StateControl As ProgressBar, ByVal BreakButton As Control)
+        Public Sub Bind(ByVal TextControl As System.Windows.Forms.Control, ByVal StateControl As ProgressBar, ByVal BreakButton As System.Windows.Forms.Control)
             Me.TextControl = TextControl
             Me.StateControl = New ProgressBarStateControl(StateControl)
             Me.BreakButton = BreakButton
         End Sub
-        Public Sub Bind(ByVal StateControl As IStateControl, ByVal BreakButton As Control, ByVal TextControl As Control)
+        Public Sub Bind(ByVal StateControl As IStateControl, ByVal BreakButton As System.Windows.Forms.Control, ByVal TextControl As System.Windows.Forms.Control)
             Me.StateControl = StateControl
             Me.BreakButton = BreakButton
             Me.TextControl = TextControl

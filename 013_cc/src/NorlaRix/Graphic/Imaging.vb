@@ -599,7 +599,7 @@ Public Class Imaging
         End If
     End Function
 
-    Public Shared Function GetScreenShotOf(ByVal Ctrl As Control) As Bitmap
+    Public Shared Function GetScreenShotOf(ByVal Ctrl As System.Windows.Forms.Control) As Bitmap
         Dim bmpScreenshot As New Bitmap(Ctrl.Width, Ctrl.Height)
         'Create a Graphics object
         Dim g As Graphics = Graphics.FromImage(bmpScreenshot)

@@ -227,7 +227,7 @@ Public NotInheritable Class Crypt
         Return S
     End Function
     Public Function DecryptFileContent(ByVal Content As String) As String
-        Dim Buffer As Byte() = Encoding.Default.GetBytes(Content)
+        Dim Buffer As Byte() = Text.Encoding.TextToBytes(Content)
         Dim MemoryStream As System.IO.MemoryStream = New System.IO.MemoryStream(Buffer)
         Dim Transform As ICryptoTransform = New DESCryptoServiceProvider().CreateDecryptor(Me.CryptoKey, Me.InitVector)
         Dim DecryptStream As CryptoStream = New CryptoStream(MemoryStream, Transform, CryptoStreamMode.Read)

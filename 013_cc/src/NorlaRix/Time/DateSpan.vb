@@ -202,7 +202,10 @@ Namespace NorlaRix.Time
                 Return True
             End If
         End Function
-        Public Function Contains(ByVal Time As Time) As Boolean
+        ''' <summary>
+        ''' A point in time; there is no Time class, which would hide the namespace Time.
+        ''' </summary>
+        Public Function Contains(ByVal Time As Date?) As Boolean
             If FirstDate.Equals(Date.MinValue) OrElse Time.Value >= FirstDate Then
             Else
                 Exit Function
@@ -307,7 +310,8 @@ Namespace NorlaRix.Time
 
                 Do Until Date1 > Date2
                     ReDim Preserve Months(Cnt)
-                    Months(Cnt) = New Month(Date1)
+                    ' With parentheses the name would call the property again, not index its result.
+                    Months.SetValue(New Month(Date1), Cnt)
 
                     Date1 = Date1.AddMonths(1)
                     Cnt += 1
@@ -327,7 +331,7 @@ Namespace NorlaRix.Time
 
                 Do Until Date1 > Date2
                     ReDim Preserve Bimesters(Cnt)
-                    Bimesters(Cnt) = New Bimester(Date1)
+                    Bimesters.SetValue(New Bimester(Date1), Cnt)
 
                     Date1 = Date1.AddMonths(2)
                     Cnt += 1
@@ -343,7 +347,7 @@ Namespace NorlaRix.Time
 
                 Do Until Date1 > Date2
                     ReDim Preserve Quarters(Cnt)
-                    Quarters(Cnt) = New Quarter(Date1)
+                    Quarters.SetValue(New Quarter(Date1), Cnt)
 
                     Date1 = Date1.AddMonths(3)
                     Cnt += 1
@@ -359,7 +363,7 @@ Namespace NorlaRix.Time
 
                 Do Until Date1 > Date2
                     ReDim Preserve Semesters(Cnt)
-                    Semesters(Cnt) = New Semester(Date1)
+                    Semesters.SetValue(New Semester(Date1), Cnt)
 
                     Date1 = Date1.AddMonths(6)
                     Cnt += 1

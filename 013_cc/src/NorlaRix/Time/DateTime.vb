@@ -152,7 +152,7 @@ Public Class Dates : Inherits Generic.List(Of DateTime)
             Case 0
                 'Nothing to do
             Case 1, 2
-                SDate = Datum.PadLeft(2, "0"c) & "/" & Month(Now).ToString.PadLeft(2, "0"c) & "/" & Now.Year.ToString.PadLeft(4, "0"c)
+                SDate = Datum.PadLeft(2, "0"c) & "/" & Now.Month.ToString.PadLeft(2, "0"c) & "/" & Now.Year.ToString.PadLeft(4, "0"c)
             Case 3
                 SDate = Datum.Substring(0, 2) & "/" & Datum.Substring(2).PadLeft(2, "0"c) & "/" & Now.Year.ToString.PadLeft(4, "0"c)
             Case 4 'TT/MM
@@ -412,13 +412,12 @@ Public Class Dates : Inherits Generic.List(Of DateTime)
     Public Shared Function FirstFourDayWeekMonday(Year As Integer) As DateTime
         Dim Date1 As New DateTime(Year, 1, 1)
         Select Case Date1.DayOfWeek
-            Case DayOfWeek.Thursday, DayOfWeek.Friday, DayOfWeek.Saturday
-                ' DayOfWeek counts Sunday as 0, so Thursday (4) steps back three days, Friday four
-                ' and Saturday five, each to the Monday before. Sunday needs its own case because
-                ' this formula would step forward one day.
+            Case DayOfWeek.Tuesday, DayOfWeek.Wednesday, DayOfWeek.Thursday
+                ' The week holding 1 January has four or more days in the year, so it is week 1:
+                ' DayOfWeek counts Sunday as 0, so Tuesday (2) steps back one day, Wednesday two and
+                ' Thursday three, each to the Monday before. From Friday to Sunday week 1 starts on
+                ' the next Monday.
                 Return Date1.AddDays(-Date1.DayOfWeek + 1)
-            Case DayOfWeek.Sunday
-                Return Date1.AddDays(-6)
             Case Else
                 While Date1.DayOfWeek <> DayOfWeek.Monday
                     Date1 = Date1.AddDays(1)
@@ -557,7 +556,7 @@ Public Class WaitFor
             ' Pumping messages every 10 ms keeps the window responsive. Any event handler,
             ' including one that starts another wait, can run before this returns.
             System.Threading.Thread.Sleep(10)
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Loop Until Elapsed()
     End Sub
 

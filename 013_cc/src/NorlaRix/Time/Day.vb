@@ -352,9 +352,9 @@ Namespace NorlaRix.Time
         Return False
       End Get
     End Property
-    Public ReadOnly Property DateSpan() As ExtendedDates
+    Public ReadOnly Property DateSpan() As DateSpan
       Get
-        Return New ExtendedDates(FirstDate, LastDate)
+        Return New DateSpan(FirstDate, LastDate)
       End Get
     End Property
 

@@ -2,6 +2,7 @@ Namespace NorlaRix.Update
     Public Enum InstallMode
         PrivateUpdateDir
         SharedUpdateDir
+        Install
     End Enum
 
     ''' <summary>

@@ -53,7 +53,7 @@ Partial Class MailDefaultTextEditor
         Me.MailTextsEditor.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.MailTextsEditor.DefaultLanguage = cc.World.LanguageIds.EN
+        Me.MailTextsEditor.DefaultLanguage = cc.World.LanguageIds.English
         Me.MailTextsEditor.IsDefaultTabColors = True
         Me.MailTextsEditor.IsLabelBorder = False
         Me.MailTextsEditor.IsLabelVisible = False

@@ -7,7 +7,7 @@ Imports cc.NorlaRix.Time
 Imports cc.NorlaRix.Text
 Imports cc.NorlaRix.Backup
 Imports cc.NorlaRix.Remoting
-Imports cc.NorlaRix.Text.Dates
+Imports cc.NorlaRix.Time.Dates
 Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports System.Diagnostics

@@ -250,10 +250,10 @@ Work:
 				Return String.Empty
 		End Select
 		Select Case Application.LanguageId
-			Case cc.Country.Language.LanguageIds.deutsch
+			Case cc.Country.Language.LanguageIds.German
 				Result = Result.Replace("Week", "Woche")
 				Result = Result.Replace("Quarter", "Quartal")
-			Case cc.Country.Language.LanguageIds.italiano
+			Case cc.Country.Language.LanguageIds.Italian
 				Result = Result.Replace("Week", "Settimana")
 				Result = Result.Replace("Bimester", "Bimestre")
 				Result = Result.Replace("Quarter", "Trimestre")

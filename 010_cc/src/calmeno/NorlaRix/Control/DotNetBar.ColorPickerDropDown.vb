@@ -19,7 +19,7 @@ Public Class ColorPickerDropDown
     Private Sub LocalizeStrings(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.LocalizeEventArgs)
         Debug.Print(e.Handled & ", " & e.Key & ", " & e.LocalizedValue)
         ' For any other language id, e is left untouched and DotNetBar keeps its built-in text.
-        If Application.LanguageId <> World.LanguageIds.GermanAustria AndAlso Application.LanguageId <> World.LanguageIds.GermanGermany Then Return
+        If Application.LanguageId <> World.LanguageIds.German Then Return
         Dim LocalizationString As String = ""
         Select Case e.Key
             Case "colorpicker_themecolorslabel"

@@ -13,10 +13,10 @@ Public Class DynamicClassLoader
         Return GetClassTypesByInterface(Nothing, FilePattern, InterfaceType)
     End Function
     Public Function GetClassTypesByName(FilePattern As String, ClassName As String) As Type()
-        Return GetClassTypesByName(Directories.BinDir("DynamicClasses"), FilePattern, ClassName)
+        Return GetClassTypesByName(Application.BinDir("DynamicClasses"), FilePattern, ClassName)
     End Function
     Public Function GetClassTypesByInterface(FilePattern As String, ClassName As String) As Type()
-        Dim Dir As Data.Dir = Directories.ExecutingDirectory
+        Dim Dir As Data.Dir = Application.Directories.ExecutingDirectory
         Return GetClassTypesByName(Dir, FilePattern, ClassName)
     End Function
     Friend Shared ReadOnly Property IsCopyLocally As Boolean
@@ -28,7 +28,7 @@ Public Class DynamicClassLoader
     End Property
     Public Function GetClassTypesByInterface(Dir As Data.Dir, FilePattern As String, InterfaceType As Type) As Type()
         If Dir Is Nothing Then
-            Dir = Directories.ExecutingDirectory("DynamicClasses")
+            Dir = Application.Directories.ExecutingDirectory("DynamicClasses")
 
         End If
         Return GetClassTypesByInterface(Dir.Files(FilePattern), InterfaceType)

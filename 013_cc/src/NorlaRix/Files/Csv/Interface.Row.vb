@@ -10,6 +10,7 @@ Namespace NorlaRix.Files.Csv
       ReadOnly Property Fields() As IFields
 
       Property Data() As String()
+      Default Property ValueOf(Index As Integer) As String
 
       Function ToXml() As String
       Sub FromXml(XmlString As String)

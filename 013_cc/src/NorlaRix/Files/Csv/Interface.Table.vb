@@ -8,6 +8,7 @@ Namespace NorlaRix.Files.Csv
    Public Interface ITable
       Property Name() As String
       ReadOnly Property Columns() As IColumns
+      ReadOnly Property Rows(ByVal Selector As ISelector) As IRows
       ReadOnly Property File() As File
       Function Save() As Boolean
       Property Encoding() As System.Text.Encoding

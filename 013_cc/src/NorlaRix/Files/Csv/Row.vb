@@ -60,7 +60,7 @@ Namespace NorlaRix.Files.Csv
 		End Property
 
 
-		Default Public Property ValueOf(Index As Integer) As String
+		Default Public Property ValueOf(Index As Integer) As String Implements IRow.ValueOf
 			Get
 				' Missing data or a short line reads as empty text, so unwritten cells never
 				' throw.

@@ -524,7 +524,7 @@ Namespace NorlaRix.Files.Random
                 mData = value
             End Set
         End Property
-        Public Property ValueOf(ByVal FieldName As String) As String
+        Public Property ValueOf(ByVal FieldName As String) As String Implements IRow.Value
             Get
                 Dim Field As IField = Fields(FieldName.ToLower)
                 ' An empty record is replaced by spaces of full record width, so reading a field

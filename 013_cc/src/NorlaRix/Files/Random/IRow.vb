@@ -14,6 +14,7 @@ Namespace NorlaRix.Files.Random
         Property RecordType() As String
         ReadOnly Property Fields() As IFields
         Property Data() As String
+        Property Value(ByVal FieldName As String) As String
 
         Function ToXml() As String
         Sub FromXml(ByVal XmlString As String)

@@ -18,6 +18,7 @@ Namespace NorlaRix.Files.Random
         ''' Rows is indexed by a selector, which judges one row at a time.
         ''' </summary>
         ReadOnly Property Rows(ByVal Selector As ISelector) As IRows
+        ReadOnly Property Columns(ByVal RecordType As String) As IColumns
         ''' <summary>
         ''' Fully qualified so File cannot bind to another File in an enclosing namespace.
         ''' </summary>

@@ -44,7 +44,7 @@ Namespace NorlaRix.Files.Random
         ''' <summary>
         ''' Gets the columns of a record type and creates them if needed.
         ''' </summary>
-        Public ReadOnly Property Columns(ByVal RecordType As String) As IColumns
+        Public ReadOnly Property Columns(ByVal RecordType As String) As IColumns Implements ITable.Columns
             Get
                 ' The first call fixes FirstRecordType. Later record types only add their own
                 ' column sets.

@@ -127,7 +127,7 @@ Namespace NorlaRix.Numeric.Generic
             Get
                 Dim Result As String = ""
                 For N As Short = 0 To Me.MaxFlags - 1
-                    If Me.Flag(N) Then Result = Result & "1" Else Result = Result & "0"
+                    If Me.Flag(Convert.ChangeType(N, GetType(Integer))) Then Result = Result & "1" Else Result = Result & "0"
                 Next
                 Return Result
             End Get
@@ -138,9 +138,9 @@ Namespace NorlaRix.Numeric.Generic
                     value = value.TrimEnd
                     For N As Short = 0 To value.Length - 1
                         If N = 42 Then N = N
-                        Me.Flag(N) = (value.Substring(N, 1) = "1")
+                        Me.Flag(Convert.ChangeType(N, GetType(Integer))) = (value.Substring(N, 1) = "1")
                         If N > 10 Then
-                            If Me.Flag(10) = False Then N = N
+                            If Me.Flag(Convert.ChangeType(10, GetType(Integer))) = False Then N = N
 
                         End If
                     Next
@@ -226,7 +226,7 @@ Namespace NorlaRix.Numeric.Generic
             If GetType(T).IsEnum Then
                 Dim Result As String = ""
                 For N As Short = 0 To Me.MaxFlags - 1
-                    Dim E As T = N
+                    Dim E As T = Convert.ChangeType(N, GetType(Integer))
                     If Me.Flag(E) Then
                         If Result > "" Then
                             Result = Result & ", " & E.ToString

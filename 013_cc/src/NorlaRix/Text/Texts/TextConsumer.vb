@@ -66,7 +66,7 @@ Public Class TextConsumer
                     mAssemblyName = System.Reflection.Assembly.GetCallingAssembly.GetName.Name
                 End If
                 ' The language is always the application's current ISO language.
-                Return Provider.Language(mAssemblyName, ComponentId, cc.NorlaRix.Tools.Application.LanguageISO)
+                Return Provider.Language(mAssemblyName, ComponentId, cc.NorlaRix.Application.LanguageISO)
             Else
                 ' Callers must handle Nothing when texts are disabled.
                 Return Nothing

@@ -87,7 +87,7 @@ Public Class TextProvider
         Get
             If mDir Is Nothing Then
                 ' Defaults to the application's binary directory.
-                mDir = cc.NorlaRix.Tools.Application.BinDir
+                mDir = cc.NorlaRix.Application.BinDir
             End If
             Return mDir
         End Get

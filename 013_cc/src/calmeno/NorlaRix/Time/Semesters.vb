@@ -1,5 +1,5 @@
 Imports cc
-Namespace Global.calmeno.NorlaRix.Time
+Namespace NorlaRix.Time
 <Serializable()>
 Public Class Semester : Implements ITimeUnit
     Public YearNum As Integer
@@ -114,9 +114,9 @@ Public Class Semester : Implements ITimeUnit
         End Get
     End Property
 
-    ReadOnly Property DateSpan As Cronos.Span
+    ReadOnly Property DateSpan As DateSpan
         Get
-            Return New Cronos.Span(FirstDate, LastDate)
+            Return New DateSpan(FirstDate, LastDate)
         End Get
     End Property
 
@@ -527,9 +527,9 @@ Public Class Quarter : Implements ITimeUnit
         End Get
     End Property
 
-    ReadOnly Property DateSpan As Cronos.Span
+    ReadOnly Property DateSpan As DateSpan
         Get
-            Return New Cronos.Span(FirstDate, LastDate)
+            Return New DateSpan(FirstDate, LastDate)
         End Get
     End Property
 
@@ -891,9 +891,9 @@ Public Class Bimester : Implements ITimeUnit
         End Get
     End Property
 
-    ReadOnly Property DateSpan As Cronos.Span
+    ReadOnly Property DateSpan As DateSpan
         Get
-            Return New Cronos.Span(FirstDate, LastDate)
+            Return New DateSpan(FirstDate, LastDate)
         End Get
     End Property
 

@@ -1,7 +1,7 @@
 Imports io = System.IO
 Imports System.Security
 
-Namespace cc.NorlaRix.Data
+Namespace NorlaRix.Data
     ''' <summary>
     ''' A folder addressed by its full path. Each call builds a new DirectoryInfo from FileDir, so
     ''' nothing about the disk is cached. Most failures are stored in LastErr instead of being
@@ -54,7 +54,7 @@ Namespace cc.NorlaRix.Data
 
             ' Only a subfolder named "temp" is searched, and then its own "temp" and so on; other
             ' subfolders are left alone.
-            TempDir = b("temp")
+            TempDir = Item("temp")
             If TempDir.Exists Then TempDir.DeleteTempFiles()
         End Sub
 
@@ -92,7 +92,7 @@ Namespace cc.NorlaRix.Data
 
 #Region "Sub Directories"
 
-        Default Public ReadOnly Property b(SubDirName As String) As Dir
+        Default Public Shadows ReadOnly Property Item(SubDirName As String) As Dir
             Get
                 ' A name containing backslashes goes down one level per segment; empty segments
                 ' from doubled, leading or trailing backslashes are skipped, so "a\\b\" reaches a,
@@ -102,23 +102,38 @@ Namespace cc.NorlaRix.Data
                 Else
                     Dim Dir As Dir = Me
                     For Each DirName As String In SubDirName.Split("\"c)
-                        If DirName > "" Then Dir = Dir.b(DirName)
+                        If DirName > "" Then Dir = Dir.Item(DirName)
                     Next
                     Return Dir
                 End If
             End Get
         End Property
 
-        ReadOnly Property Dirs As Dir()
+        ''' <summary>
+        ''' Same as the default Item: the sub folder of that name.
+        ''' </summary>
+        Public Overloads ReadOnly Property Dir(SubDirName As String) As Dir
+            Get
+                Return Item(SubDirName)
+            End Get
+        End Property
+
+        ReadOnly Property HasDirs As Boolean
+            Get
+                Return Dirs.Count > 0
+            End Get
+        End Property
+
+        ReadOnly Property Dirs As Dirs
             Get
                 Return Dirs(Nothing)
             End Get
         End Property
 
-        ReadOnly Property Dirs(SearchPattern As String) As Dir()
+        ReadOnly Property Dirs(SearchPattern As String) As Dirs
             Get
 
-                Dim mDirs(-1) As Dir, i As Int32
+                Dim mDirs As New Dirs
 
                 ' IsEmpty is also True for a missing or unreadable folder, so nothing is listed
                 ' then.
@@ -128,11 +143,8 @@ Namespace cc.NorlaRix.Data
                     ' An empty or Nothing pattern lists every entry.
                     If SearchPattern = "" Then SearchPattern = "*.*"
                     For Each oDirectoryInfo As io.DirectoryInfo In DirectoryInfo.GetDirectories(SearchPattern)
-                        ' The array grows by one per entry; with no matches a zero-length array is
-                        ' returned, never Nothing.
-                        ReDim Preserve mDirs(i)
-                        mDirs(i) = New Dir(oDirectoryInfo.FullName)
-                        i += 1
+                        ' With no matches an empty list is returned, never Nothing.
+                        mDirs.Add(New Dir(oDirectoryInfo.FullName))
                     Next
 
                 End If
@@ -146,6 +158,13 @@ Namespace cc.NorlaRix.Data
 
 #Region "Files"
 
+        ''' <summary>
+        ''' Deletes every file of the folder; sub folders stay.
+        ''' </summary>
+        Sub DeleteFiles()
+            DeleteFiles(Nothing)
+        End Sub
+
         Sub DeleteFiles(Pattern As String)
 
             For Each File As File In Files(Pattern)
@@ -154,25 +173,23 @@ Namespace cc.NorlaRix.Data
 
         End Sub
 
-        ReadOnly Property Files As File()
+        ReadOnly Property Files As Files
             Get
                 Return Files(Nothing)
             End Get
         End Property
 
-        ReadOnly Property Files(SearchPattern As String) As File()
+        ReadOnly Property Files(SearchPattern As String) As Files
             Get
 
-                Dim mFiles(-1) As File, i As Int32
+                Dim mFiles As New Files
 
                 If Not IsEmpty And Exists Then
 
                     Dim mDirName As String = LongName
                     If SearchPattern = "" Then SearchPattern = "*.*"
                     For Each oFileInfo As io.FileInfo In DirectoryInfo.GetFiles(SearchPattern)
-                        ReDim Preserve mFiles(i)
-                        mFiles(i) = New File(oFileInfo.FullName)
-                        i += 1
+                        mFiles.Add(New File(oFileInfo.FullName))
                     Next
 
                 End If
@@ -216,7 +233,7 @@ Namespace cc.NorlaRix.Data
         Overrides Function ToString() As String
             Dim s As String = MyBase.ToString
             s &= "Exists:  " & Exists.ToString & vbCrLf
-            s &= "Files:  " & Files.Length & vbCrLf
+            s &= "Files:  " & Files.Count & vbCrLf
             Return s
         End Function
 
@@ -254,6 +271,46 @@ Namespace cc.NorlaRix.Data
                 Return New Dir(System.Environment.CurrentDirectory)
             End Get
         End Property
+
+        ''' <summary>
+        ''' Folders of the system and of the user.
+        ''' </summary>
+        Public Class SpecialDirs
+            Public Shared ReadOnly Property TempDir As Dir
+                Get
+                    Return New Dir(io.Path.GetTempPath)
+                End Get
+            End Property
+
+            Public Shared ReadOnly Property LocalApplicationData As Dir
+                Get
+                    Return New Dir(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData))
+                End Get
+            End Property
+
+            Public Shared ReadOnly Property DesktopDirectory As Dir
+                Get
+                    Return New Dir(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+                End Get
+            End Property
+        End Class
+
+        Public Function Clone() As Dir
+            Return New Dir(Me)
+        End Function
+
+        ''' <summary>
+        ''' Names are compared case-insensitively. Two Nothing references are equal, and Nothing
+        ''' never equals a folder.
+        ''' </summary>
+        Public Shared Operator =(Dir1 As Dir, Dir2 As Dir) As Boolean
+            If Dir1 Is Nothing OrElse Dir2 Is Nothing Then Return Dir1 Is Dir2
+            Return Dir1.LongName.ToLower = Dir2.LongName.ToLower
+        End Operator
+
+        Public Shared Operator <>(Dir1 As Dir, Dir2 As Dir) As Boolean
+            Return Not Dir1 = Dir2
+        End Operator
 
 #End Region
 
@@ -314,7 +371,7 @@ Namespace cc.NorlaRix.Data
             Return New File(FileDir & Name)
         End Function
 
-        Function ChooseDir(Description As String, Optional CanCreateFolder As Boolean = True) As String
+        Function ChooseDirName(Description As String, Optional CanCreateFolder As Boolean = True) As String
 
             Dim FBD As New FolderBrowserDialog
 
@@ -323,7 +380,7 @@ Namespace cc.NorlaRix.Data
             FBD.SelectedPath = LongName
             FBD.ShowNewFolderButton = CanCreateFolder
             If FBD.ShowDialog() = DialogResult.OK Then
-                ChooseDir = FBD.SelectedPath
+                ChooseDirName = FBD.SelectedPath
             Else
                 Return Nothing
             End If
@@ -365,6 +422,12 @@ Namespace cc.NorlaRix.Data
             If IsDoMsg Then DoNotCreatableMessage()
         End Function
 
+        Sub DoNotExistsMessage()
+            [Do].Msg([To].Language("Das Verzeichnis existiert nicht",
+                            "La cartella non esiste",
+                            "The folder does not exist"), LongName)
+        End Sub
+
         Sub DoNotCreatableMessage()
             Dim Cmt As String = LongName
             If LastErr > "" Then Cmt &= vbCrLf & vbCrLf & LastErr
@@ -393,8 +456,8 @@ Namespace cc.NorlaRix.Data
                 ' is copied.
                 TargetDir.LongName = TargetDir.FileDir & NewName
                 If TargetDir.Create Then
-                    Dim Files As File()
-                    Dim SubDirs() As Dir
+                    Dim Files As Files
+                    Dim SubDirs As Dirs
                     Files = Me.Files
                     For Each file As File In Me.Files
                         ' The first failed file copy returns False; files already copied stay in
@@ -447,7 +510,7 @@ Namespace cc.NorlaRix.Data
                     ' Read-only is cleared above so that the wildcard Kill can remove every file.
                     ' Kill raises an error when nothing matches, which is why the count is checked
                     ' first.
-                    If Files.Length > 0 Then Kill(FileDir & "*.*")
+                    If Files.Count > 0 Then Kill(FileDir & "*.*")
                     For Each d As Dir In Dirs
                         d.Delete()
                     Next
@@ -544,166 +607,75 @@ Namespace cc.NorlaRix.Data
 
 #End Region
 
-    End Class
+#Region "TreeItem, Icon"
 
-    ''' <summary>
-    ''' Opens the shell "Properties" sheet for a file or folder by calling ShellExecuteEx with the
-    ''' "Properties" verb.
-    ''' </summary>
-    Class DirFilePropertiesDialog
+        Private mTreeItem As DirTreeItem
 
-#Region "Private Members"
-
-        ' Const from MSDN article: 185113 
-        Private Const SEE_MASK_INVOKEIDLIST As Integer = &HC
-        Private Const SW_SHOW As Integer = 5
-        Private Const SEE_MASK_FLAG_NO_UI As Integer = &H400
-
-        ' Private Variables 
-        Private mPath As String
-
-        ' Structure required by API Call 
-        ' from MSDN article: 134298 
-        Private Structure SHELLEXECUTEINFO
-
-            ' Fill the size 
-            Friend cbSize As Integer
-
-            ' A combination of flags that indicate the content or validity of 
-            ' the other structure members. 
-            Friend fMask As Integer
-
-            ' Window handle to any message boxes that the system might produce 
-            Friend hWnd As IntPtr
-
-            ' Pointer to a string (verb) to house the command that is 
-            ' to be carried out. 
-            Friend lpVerb As String
-
-            ' Address of a null-terminated string that specifies the name of an 
-            ' executable file, a document file, or a folder... 
-            Friend lpFile As String
-
-            ' Address of a null-terminated string that contains the application parameters 
-            Friend lpParameters As String
-
-            ' Address of a null-terminated string that specifies the name of the working 
-            ' directory 
-            Friend lpDirectory As String
-
-            ' ShowWindow() Commands 
-            Friend nShow As Integer
-
-            ' Instance app hmodule 
-            ' Stop type mismatches. This property is 
-            ' obsolete and/or not fully supported in all flavours of Windows. 
-            Friend hInstApp As Integer
-
-            ' Optional members 
-            ' Idlist 
-            Friend lpIDList As Integer
-
-            ' Enahnced string 
-            Friend lpClass As String
-
-            ' Hkey 
-            Friend hkeyClass As Integer
-
-            ' hot key value 
-            Friend dwHotKey As Integer
-
-            ' hicon 
-            ' icon for the class 
-            ' hProcess 
-            ' Handle to the process 
-            ' This property is obsolete and/or not fully supported in all flavors of Windows. 
-            Friend hIcon As Integer
-            Friend hProcess As Integer
-        End Structure
+        Public ReadOnly Property TreeItem As Build.ITreeItem
+            Get
+                ' Created on first access and kept for the lifetime of this instance.
+                If mTreeItem Is Nothing Then
+                    mTreeItem = New DirTreeItem(Me)
+                End If
+                Return mTreeItem
+            End Get
+        End Property
 
         ''' <summary>
-        ''' Ansi marshals the string fields as ANSI text.
+        ''' A 16x16 folder picture; the shell's own folder icon is not at hand here.
         ''' </summary>
-        Private Declare Ansi Function ShellExecuteEx Lib "shell32.dll" (ByRef s As SHELLEXECUTEINFO) As Integer
-
-#End Region
-
-#Region "Public Functions"
-
-        ' Default Constructor 
-        Public Sub New()
-        End Sub
-
-        ' Initialize the file path. 
-        Public Sub New(Path As String)
-            mPath = Path
-        End Sub
-
-#End Region
-
-        Public Property Path As String
+        Public ReadOnly Property IconImage As Drawing.Image
             Get
-                Path = mPath
+                Dim Bmp As New Drawing.Bitmap(16, 16)
+                Using G As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp)
+                    G.FillRectangle(Drawing.Brushes.Goldenrod, 1, 2, 6, 3)
+                    G.FillRectangle(Drawing.Brushes.Gold, 1, 4, 14, 10)
+                    G.DrawRectangle(Drawing.Pens.DarkGoldenrod, 1, 4, 14, 10)
+                End Using
+                Return Bmp
             End Get
-            Set(value As String)
-                mPath = value
+        End Property
+
+#End Region
+
+#Region "Watcher"
+
+        ''' <summary>
+        ''' Raised for every file or folder created, changed, deleted or renamed directly in this
+        ''' folder while WatcherEnabled is True. It comes on a thread of the watcher.
+        ''' </summary>
+        Public Event DirectoryChanged(sender As Object, e As DirectoryChangeEventArgs)
+
+        Private WithEvents Watcher As io.FileSystemWatcher
+
+        Public Property WatcherEnabled As Boolean
+            Get
+                Return Watcher IsNot Nothing AndAlso Watcher.EnableRaisingEvents
+            End Get
+            Set(value As Boolean)
+                If value AndAlso Watcher Is Nothing Then Watcher = New io.FileSystemWatcher(LongName)
+                If Watcher IsNot Nothing Then Watcher.EnableRaisingEvents = value
             End Set
         End Property
 
-#Region "Procedures and Functions"
-
-        ' Just for fun, translate the return code into either an error message, or what it's supposed 
-        ' to represent in the Help file. 
-        Public Function GetErrMsg(ErrNumber As Integer) As String
-            ' Turns a Win32 error code, such as the one returned by ShowDirFilePropertiesDialog,
-            ' into readable text.
-            Return New System.ComponentModel.Win32Exception(ErrNumber).Message
-        End Function
-
-        Public Function ShowDirFilePropertiesDialog(Optional SuppressErrMsg As Boolean = False) As Integer
-            'Call the ShellExecuteEx API routine, ShowProperties 
-            'Note that mPath contains the name of the file, or directory 
-            'mPath can be either a Private Member, or a Readonly Property in it's GET routine. 
-            Dim ExecInfo As _
-            SHELLEXECUTEINFO
-
-            'Clear the ExecInfo structure 
-            'This is recommended by MSDN 
-            ExecInfo = New SHELLEXECUTEINFO
-
-            'Initialize all the needed fields of the structure 
-            ExecInfo.cbSize = 60
-            ExecInfo.lpFile = mPath
-            ExecInfo.nShow = SW_SHOW
-            ExecInfo.fMask = SEE_MASK_INVOKEIDLIST
-            'Set mask to SEE_MASK_INVOKEIDLIST 
-            'As showin in the MSDN article 
-
-            'This flag here means we don't want an error dialog 
-            If SuppressErrMsg Then
-
-                'used if you don't want to display an error if the API fails. 
-                ExecInfo.fMask = ExecInfo.fMask Or SEE_MASK_FLAG_NO_UI
+        Private Sub Watcher_Changed(sender As Object, e As io.FileSystemEventArgs) Handles Watcher.Changed, Watcher.Created, Watcher.Deleted, Watcher.Renamed
+            Dim IsDirectory As Boolean = io.Directory.Exists(e.FullPath)
+            Dim OldDir As Dir = Nothing, OldFile As File = Nothing
+            If TypeOf e Is io.RenamedEventArgs Then
+                Dim OldFullPath As String = CType(e, io.RenamedEventArgs).OldFullPath
+                If IsDirectory Then OldDir = New Dir(OldFullPath) Else OldFile = New File(OldFullPath)
             End If
-
-            'Choose the verb to use, in this case it's the Properties display 
-            ExecInfo.lpVerb = "Properties"
-
-            Dim RetCode As Integer
-
-            RetCode = ShellExecuteEx(ExecInfo)
-
-            ' Nonzero means success and returns 0; on failure the Win32 error code is returned.
-            If RetCode <> 0 Then
-                Return 0
-            Else
-
-                'Grab the error code 
-                Return Err.LastDllError
-            End If
-        End Function
+            RaiseEvent DirectoryChanged(Me, New DirectoryChangeEventArgs(LongName, e.Name, IsDirectory, e.ChangeType, OldDir, OldFile))
+        End Sub
 
 #End Region
 
+    End Class
+
+    ''' <summary>
+    ''' A list of folders.
+    ''' </summary>
+    Public Class Dirs
+        Inherits List(Of Dir)
     End Class
 End Namespace
