@@ -7,7 +7,7 @@ Module Main
     Public Sub Log(ByVal Text As String)
         If LogFile Is Nothing Then
             cc.NorlaRix.License.Licenser(Of cc.NorlaRix.Data.Licenser).LicenseKey = "LICENSE-KEY"
-            LogFile = New cc.NorlaRix.Data.LogFile("AutoCopy.Log", cc.NorlaRix.Data.LogFile.LogFileTypes.Notepad)
+            LogFile = New cc.NorlaRix.Data.LogFile("AutoCopy.Log", cc.NorlaRix.Data.LogFile.LogFileTypes.LogText)
             LogFile.Delete()
         End If
         LogFile.Log(Text)
