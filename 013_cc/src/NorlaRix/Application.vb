@@ -223,8 +223,22 @@ Public Class Application
             mIdleMeasure = New Measure
             AddHandler Windows.Forms.Application.Idle,
                   New EventHandler(AddressOf Appl_Idle)
+            Windows.Forms.Application.AddMessageFilter(New MessageWatch)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Mono raises Idle at every turn of its message loop, also when no message came; so the measure
+    ''' starts again only when a message came since the last Idle.
+    ''' </summary>
+    Private Shared HadMessage As Boolean = True
+    Private Class MessageWatch
+        Implements Windows.Forms.IMessageFilter
+        Public Function PreFilterMessage(ByRef m As Windows.Forms.Message) As Boolean Implements Windows.Forms.IMessageFilter.PreFilterMessage
+            HadMessage = True
+            Return False
+        End Function
+    End Class
 
     Public Shared ReadOnly Property IdleTime As TimeSpan
         Get
@@ -239,9 +253,10 @@ Public Class Application
     Private Shared Sub Appl_Idle(ByVal sender As Object, ByVal e As System.EventArgs)
         If StopIdleMeassure Then
             StopIdleMeassure = False
-        Else
+        ElseIf HadMessage Then
             IdleMeasure.Start()
         End If
+        HadMessage = False
     End Sub
 #End Region
 

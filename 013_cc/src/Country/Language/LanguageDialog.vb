@@ -69,7 +69,7 @@ Public Class LanguageDialog
     End If
 
     ' With IsSetApplicationLanguage off, the choice is only returned through GetData.
-    If IsSetApplicationLanguage Then Current.LanguageId = newLanguage
+    If IsSetApplicationLanguage Then cc.NorlaRix.Application.LanguageId = CType(newLanguage, World.LanguageIds)
     Dim IsDiff As Boolean
     ' Compared before Language is overwritten; the restart message depends on it.
     IsDiff = Language <> newLanguage

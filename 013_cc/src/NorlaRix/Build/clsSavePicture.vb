@@ -86,7 +86,7 @@ Public Class ImageDir
   Function FileNameOf(ByVal ImageSize As ImageSizes) As String
     Dim Ext As String = ""
     Dim Ret As String
-    Dim Base As String = (FileDir & Name).ToLower
+    Dim Base As String = FileDir & Name.ToLower
     If Not Me.ImageItem.ImageFiles Is Nothing Then
       For Each IF1 As ImageFile In Me.ImageItem.ImageFiles
         Ext = IF1.Ext
@@ -116,7 +116,7 @@ Public Class ImageDir
 			Case Else
                 Ret = Base & "." & Ext
         End Select
-        Return Ret
+        Return System.IO.Path.GetFullPath(Ret)
     End Function
 Public ReadOnly Property ImageFiles As ImageFiles
   Get
@@ -204,7 +204,7 @@ Public Class ImageFile
       Try
         ' Using disposes the loaded Bitmap, which releases its lock on the file. A missing file or
         ' any load error gives Nothing.
-        Using Bitmap As New Bitmap(Me.LongName)
+        Using Bitmap As New Bitmap(FileInfo.FullName)
           GetImage = Graphic.Imaging.GetThumb(Bitmap, ImageItem.SizeOf(ImageSize).Width)
           Return GetImage
         End Using

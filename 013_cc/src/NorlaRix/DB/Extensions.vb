@@ -416,7 +416,7 @@ Public Class RequiredDbFields
         ' space and is followed by a comma or the end. With "Orders.Id, Orders.Amount", adding
         ' "Orders.Amount" returns False. Matching ignores case. A field followed by " AS ..." is
         ' not detected.
-        If Not Expression.StartsWith(FieldName & ",", StringComparison.CurrentCultureIgnoreCase) AndAlso _
+        If Not (Expression & ",").StartsWith(FieldName & ",", StringComparison.CurrentCultureIgnoreCase) AndAlso _
         (Expression & ",").IndexOf("," & FieldName & ",", StringComparison.CurrentCultureIgnoreCase) < 0 AndAlso _
         (Expression & ",").IndexOf(" " & FieldName & ",", StringComparison.CurrentCultureIgnoreCase) < 0 Then
             cc.Add.CommaValue(Expression, FieldName)
@@ -737,7 +737,10 @@ Public Class [Do]
                 Dim cmp As Integer = Comparer.Compare(rows.Item(i - 1), rows.Item(i))
                 If cmp = 1 Then
                     Dim newrow As DataRow = rows.Item(i)
+                    ' Removing a row drops its values, so they are put back before it is inserted.
+                    Dim Values As Object() = newrow.ItemArray
                     rows.RemoveAt(i)
+                    newrow.ItemArray = Values
                     rows.InsertAt(newrow, i - 1)
                     swapped = True
                 End If

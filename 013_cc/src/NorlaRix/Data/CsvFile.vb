@@ -174,7 +174,7 @@ Public Class CsvFile
         ' GetEncoding is used when no encoding has been set.
         If mEncoding Is Nothing Then mEncoding = GetEncoding()
         Dim i As String = My.Computer.FileSystem.ReadAllText(LongName, mEncoding)
-        Dim rs As String() = i.Split(vbCr)
+        Dim rs As String() = i.Replace(vbCrLf, vbCr).Replace(vbLf, vbCr).Split(vbCr)
         ' --------------------------------------------------------------------------------
         Dim Prog As New ProgressStateBeforeEventArgs(rs.Length)
         ' ********************************************************************************
@@ -276,13 +276,13 @@ Public Class CsvFile
 
   Public Function AnsiOf(OemField As String) As String
     Dim e As String = OemField
-    OemToAnsi(OemField, e)
+    e = cc.NorlaRix.Text.Encoding.AnsiOf(OemField)
     AnsiOf = e
   End Function
 
   Public Function OemOf(AnsiField As String) As String
     Dim e As String = AnsiField
-    AnsiToOem(AnsiField, e)
+    e = cc.NorlaRix.Text.Encoding.OemOf(AnsiField)
     OemOf = e
   End Function
 
@@ -292,13 +292,13 @@ Public Class CsvFile
   ''' </summary>
   Public Shared Function GetAnsiOf(OemField As String) As String
     Dim e As String = OemField
-    OemToAnsi(OemField, e)
+    e = cc.NorlaRix.Text.Encoding.AnsiOf(OemField)
     GetAnsiOf = e
   End Function
 
   Public Shared Function GetOemOf(AnsiField As String) As String
     Dim e As String = AnsiField
-    AnsiToOem(AnsiField, e)
+    e = cc.NorlaRix.Text.Encoding.OemOf(AnsiField)
     GetOemOf = e
   End Function
 

@@ -579,7 +579,7 @@ Public Class DataBox
             If Name > "" Then
                 Name = DataBox.Encode(Name)
                 If Not IsNothing(RootNode.Attributes.GetNamedItem(Name)) Then
-                    Val = RootNode.Attributes.Item(Name).Value
+                    Val = RootNode.Attributes.ItemOf(Name).Value
                 End If
             Else
                 Val = RootNode.InnerText

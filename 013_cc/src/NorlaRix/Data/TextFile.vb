@@ -264,14 +264,13 @@ Public Class TextFile
 
 #Region " Oem <-> Ansi "
   Public Function AnsiOf(ByVal OemField As String) As String
-    ' The output buffer starts as a copy of the input so it has the same length as the converted
-    ' text.
+    ' The managed form of user32 OemToChar: the text read as code page 850.
     AnsiOf = OemField
-    OemToAnsi(OemField, AnsiOf)
+    AnsiOf = cc.NorlaRix.Text.Encoding.AnsiOf(OemField)
   End Function
   Public Function OemOf(ByVal AnsiField As String) As String
     OemOf = AnsiField
-    AnsiToOem(AnsiField, OemOf)
+    OemOf = cc.NorlaRix.Text.Encoding.OemOf(AnsiField)
   End Function
 #End Region
 
@@ -657,9 +656,9 @@ Public Class TextFile
     Private Declare Ansi Sub CopyMemoryCVDt Lib "Kernel32" Alias "RtlMoveMemory" (ByRef hDest As Double, ByVal hSource As String, ByVal iBytes As Int32)
 
     Public Shared Function MKD(ByRef Value As Double) As String
-      ' The buffer length equals the byte count copied into it.
+      ' The bytes of the value as ANSI characters, as kernel32 RtlMoveMemory copied them.
       MKD = Space(8)
-      CopyMemoryMKD(MKD, Value, 8)
+      MKD = cc.NorlaRix.Text.Encoding.BytesToText(BitConverter.GetBytes(Value))
     End Function
     Public Shared Function CVD(ByRef Argument As String) As Double
       Dim x As Double = 0
@@ -667,28 +666,28 @@ Public Class TextFile
       If Len(Argument) <> 8 Then
         CVD = Double.NaN
       Else
-        CopyMemoryCVD(x, Argument, 8)
+        x = BitConverter.ToDouble(cc.NorlaRix.Text.Encoding.TextToBytes(Argument), 0)
         CVD = x
       End If
     End Function
 
     Public Shared Function MKS(ByRef Value As Single) As String
       MKS = Space(4)
-      CopyMemoryMKS(MKS, Value, 4)
+      MKS = cc.NorlaRix.Text.Encoding.BytesToText(BitConverter.GetBytes(Value))
     End Function
     Public Shared Function CVS(ByRef Argument As String) As Single
       Dim x As Single = 0
       If Len(Argument) <> 4 Then
         CVS = Single.NaN
       Else
-        CopyMemoryCVS(x, Argument, 4)
+        x = BitConverter.ToSingle(cc.NorlaRix.Text.Encoding.TextToBytes(Argument), 0)
         CVS = x
       End If
     End Function
 
     Public Shared Function MKL(ByRef Value As Int32) As String
       MKL = Space(4)
-      CopyMemoryMKL(MKL, Value, 4)
+      MKL = cc.NorlaRix.Text.Encoding.BytesToText(BitConverter.GetBytes(Value))
     End Function
     ''' <summary>
     ''' Long.MinValue lies outside Int32 range, so it can only mean the input was not 4 chars.
@@ -698,14 +697,14 @@ Public Class TextFile
       If Len(Argument) <> 4 Then
         CVL = Long.MinValue
       Else
-        CopyMemoryCVL(x, Argument, 4)
+        x = BitConverter.ToInt32(cc.NorlaRix.Text.Encoding.TextToBytes(Argument), 0)
         CVL = x
       End If
     End Function
 
     Public Shared Function MKI(ByRef Value As Int16) As String
       MKI = Space(2)
-      CopyMemoryMKI(MKI, Value, 2)
+      MKI = cc.NorlaRix.Text.Encoding.BytesToText(BitConverter.GetBytes(Value))
     End Function
     ''' <summary>
     ''' Integer.MinValue lies outside Int16 range, so it can only mean the input was not 2 chars.
@@ -715,18 +714,18 @@ Public Class TextFile
       If Len(Argument) <> 2 Then
         CVI = Integer.MinValue
       Else
-        CopyMemoryCVI(x, Argument, 2)
+        x = BitConverter.ToInt16(cc.NorlaRix.Text.Encoding.TextToBytes(Argument), 0)
         CVI = x
       End If
     End Function
 
     Public Shared Function MKDate(ByRef Value As Double) As String
       MKDate = Space(8)
-      CopyMemoryMKDt(MKDate, Value, 8)
+      MKDate = cc.NorlaRix.Text.Encoding.BytesToText(BitConverter.GetBytes(Value))
     End Function
     Public Shared Function CVDate(ByRef Argument As String) As Date
       Dim x As Double = 0
-      CopyMemoryCVDt(x, Argument, 8)
+      x = BitConverter.ToDouble(cc.NorlaRix.Text.Encoding.TextToBytes(Argument), 0)
       CVDate = Date.FromOADate(x)
     End Function
 

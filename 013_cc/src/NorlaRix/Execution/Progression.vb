@@ -210,6 +210,8 @@ Namespace NorlaRix.Execution
                         If StateControl IsNot Nothing Then StateControl.Control.Visible = True
                         If BreakButton IsNot Nothing Then BreakButton.Visible = True
                         If IsDoEvents Then [Do].Events()
+                        ' A click on the cancel button during these events is kept.
+                        If IsBreak Then e.IsBreak = True
                     End If
                 End If
                 ' Also runs when IsEnabled is False, so a break set on the args still takes

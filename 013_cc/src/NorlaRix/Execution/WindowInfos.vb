@@ -73,8 +73,26 @@ Public Class WindowInfos
     ''' </summary>
     Private Const WS_OVERLAPPEDWINDOW As Integer = (WS_OVERLAPPED Or WS_CAPTION Or WS_SYSMENU Or WS_THICKFRAME Or WS_MINIMIZEBOX Or WS_MAXIMIZEBOX)
 
-    Private Declare Function GetTopWindow Lib "user32" (ByVal hwnd As Integer) As Integer
-    Private Declare Function GetNextWindow Lib "user32" Alias "GetWindow" (ByVal hwnd As Integer, ByVal wFlag As Integer) As Integer
+    ''' <summary>
+    ''' user32 is not here: the top-level windows are this program's own forms, the active one first,
+    ''' then the others from the last opened on.
+    ''' </summary>
+    Private Shared Function TopDownForms() As List(Of Form)
+        Dim Forms As List(Of Form) = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Reverse.ToList
+        If Form.ActiveForm IsNot Nothing AndAlso Forms.Remove(Form.ActiveForm) Then Forms.Insert(0, Form.ActiveForm)
+        Return Forms
+    End Function
+    Private Function GetTopWindow(ByVal hwnd As Integer) As Integer
+        Dim Forms As List(Of Form) = TopDownForms()
+        If Forms.Count = 0 Then Return 0
+        Return Forms(0).Handle.ToInt32
+    End Function
+    Private Function GetNextWindow(ByVal hwnd As Integer, ByVal wFlag As Integer) As Integer
+        Dim Forms As List(Of Form) = TopDownForms()
+        Dim Index As Integer = Forms.FindIndex(Function(F) F.Handle.ToInt32 = hwnd)
+        If Index < 0 OrElse Index + 1 >= Forms.Count Then Return 0
+        Return Forms(Index + 1).Handle.ToInt32
+    End Function
     Private Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
     Private Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
     Private Declare Function IsWindowVisible Lib "user32" (ByVal hwnd As Integer) As Integer
@@ -163,23 +181,19 @@ ByRef app_style As Integer, _
 ByRef app_text As String, _
 ByRef app_class As String)
 
-        ' One 1024-character buffer is reused for title and class, and Left keeps only the
-        ' returned length, so leftover characters are dropped. Longer titles are cut at the buffer
-        ' size.
-        Dim txt As String = New String(" "c, 1024)
-        Dim txt_len As Integer
+        ' Longer titles are cut at 1024 characters, the buffer size of the Windows call.
+        ' user32 is not here: the same facts come from the form of that handle; no form, no window.
+        Dim Window As Form = TryCast(System.Windows.Forms.Control.FromHandle(New IntPtr(app_hwnd)), Form)
+        If Window Is Nothing Then Exit Sub
+        app_parent = If(Window.Parent Is Nothing, 0, Window.Parent.Handle.ToInt32)
+        ' 0 means unowned.
+        app_owner = If(Window.Owner Is Nothing, 0, Window.Owner.Handle.ToInt32)
+        app_visible = Window.Visible
+        app_style = If(Window.FormBorderStyle = FormBorderStyle.None, WS_OVERLAPPED, WS_OVERLAPPEDWINDOW)
 
-        app_parent = GetParent(app_hwnd)
-        ' For a top-level window GWL_HWNDPARENT gives the owner, so 0 means unowned.
-        app_owner = GetWindowLong(app_hwnd, GWL_HWNDPARENT)
-        app_visible = IsWindowVisible(app_hwnd) <> 0
-        app_style = GetWindowLong(app_hwnd, GWL_STYLE)
+        app_text = Left(Window.Text, 1024)
 
-        txt_len = GetWindowText(app_hwnd, txt, 1024)
-        app_text = Left(txt, txt_len)
-
-        txt_len = GetClassName(app_hwnd, txt, 1024)
-        app_class = Left(txt, txt_len)
+        app_class = Window.GetType.Name
     End Sub
 
 End Class

@@ -406,7 +406,8 @@ Namespace NorlaRix.Time
 
         Public ReadOnly Property Days() As Integer
             Get
-                Days = FirstDate.DayOfYear
+                ' The days from FirstDate to LastDate: 1 Mar..3 Mar gives 2.
+                Days = 1
                 For Y = FirstDate.Year To LastDate.Year
                     If Date.IsLeapYear(Y) Then
                         Days += 366

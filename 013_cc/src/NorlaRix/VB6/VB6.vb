@@ -161,6 +161,7 @@ Namespace NorlaRix.VB6
         ''' Every member of VB6 goes through this accessor.
         ''' </summary>
         Friend Function Printing() As Object
+            If mPrinting Is Nothing Then mPrinting = New PrintEngine
             Return mPrinting
         End Function
     End Module

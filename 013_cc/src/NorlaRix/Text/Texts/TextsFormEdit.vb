@@ -11,6 +11,14 @@ Public Class TextsFormEdit
         Return MyBase.ShowDialog()
     End Function
 
+    ''' <summary>
+    ''' Edits the text TextId of a component of the consumer's assembly.
+    ''' </summary>
+    Public Function Fill(ByVal Consumer As TextConsumer, ByVal ComponentId As String, ByVal TextId As String) As System.Windows.Forms.DialogResult
+        TextsEditorEdit1.Fill(Consumer.Provider, Consumer.AssemblyName, ComponentId, TextId)
+        Return Fill()
+    End Function
+
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
