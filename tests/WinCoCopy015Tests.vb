@@ -171,7 +171,7 @@ Public Class WinCoCopy015Tests
         Dim Before = File.ReadAllText(Ini)
 
         Dim Boxes = AnswerDialogs(Sub() Form.bSettings.PerformClick(), DialogResult.Cancel)
-        Assert.Equal({"Settings"}, Boxes)
+        Assert.Equal({cc.To.Language("Einstellungen", "Impostazioni", "Settings")}, Boxes)
         Assert.Equal(Before, File.ReadAllText(Ini))
 
         Dim Shown As String = Nothing
