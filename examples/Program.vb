@@ -6,12 +6,18 @@ Module Program
 
     Function Main(Args As String()) As Integer
         If Args.Length = 0 Then
-            Console.WriteLine("usage: Examples <name> [input...]; names: threading")
+            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, tcpserver, tcpservice, tcpclient, zip")
             Return 1
         End If
         Dim Rest = Args.Skip(1).ToArray
         Select Case Args(0).ToLowerInvariant
             Case "threading" : Return ThreadingExample.Run(Rest)
+            Case "core" : Return CoreExample.Run(Rest)
+            Case "controls" : Return ControlsExample.Run(Rest)
+            Case "zip" : Return CompressionExample.Run(Rest)
+            Case "tcpserver" : Return RemotingTcpExample.Server(Rest, False)
+            Case "tcpservice" : Return RemotingTcpExample.Server(Rest, True)
+            Case "tcpclient" : Return RemotingTcpExample.Client(Rest)
             Case Else
                 Console.WriteLine("unknown example: " & Args(0))
                 Return 1

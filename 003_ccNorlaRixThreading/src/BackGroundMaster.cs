@@ -40,7 +40,11 @@ namespace cc.NorlaRix.Threading
 			job.Starting += this.Job_Starting;
 			job.StateChanged += this.Job_StateChanged;
 			job.Ended += this.Job_Ended;
-			this.Jobs.Add(job);
+			// Jobs end on pool threads while others are added: the list is used under its lock.
+			lock (this.Jobs)
+			{
+				this.Jobs.Add(job);
+			}
 			job.Start();
 			return job;
 		}
@@ -54,6 +58,8 @@ namespace cc.NorlaRix.Threading
 		/// </summary>
 		public void Clear()
 		{
+			lock (this.Jobs)
+			{
 			try
 			{
 				List<BackGroundJob>.Enumerator enumerator = this.Jobs.GetEnumerator();
@@ -87,6 +93,7 @@ namespace cc.NorlaRix.Threading
 				ProjectData.ClearProjectError();
 			}
 			this.Jobs.Clear();
+			}
 		}
 		/// <summary>
 		/// Created on first use, so it is never null.
@@ -121,9 +128,12 @@ namespace cc.NorlaRix.Threading
 		/// </summary>
 		private void Job_Ended(object sender, BackGroundJobEventArgs e)
 		{
-			if (this.Jobs.Contains(e.Job))
+			lock (this.Jobs)
 			{
-				this.Jobs.Remove(e.Job);
+				if (this.Jobs.Contains(e.Job))
+				{
+					this.Jobs.Remove(e.Job);
+				}
 			}
 			EndedEventHandler handler = this.Ended;
 			if (handler != null)

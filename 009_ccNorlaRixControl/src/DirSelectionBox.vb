@@ -171,7 +171,7 @@ Partial Public Class DirSelectionBox
                 If (Me.Value Is Nothing) Then
                     If Me.DesignMode Then cc.NorlaRix.License.Licenser(Of cc.NorlaRix.Data.Licenser).LicenseKey = "JALMETO.Data.Developer"
                     If LayoutName > String.Empty Then
-                        mDefaultDir = My.LayoutMaster.DefaultDirValue(LayoutName)
+                        mDefaultDir = cc.My.LayoutMaster.DefaultDirValue(LayoutName)
                     Else
                         mDefaultDir = Dir.SpecialDirs.DesktopDirectory
                     End If
@@ -243,7 +243,7 @@ Partial Public Class DirSelectionBox
             ' An empty result means the dialog was dismissed, and nothing changes.
             If mDirData > "" Then
                 ' Remembers the choice under the layout name for later screens.
-                If Me.LayoutName > String.Empty Then My.LayoutMaster.TextValue(Me.LayoutName) = mDirData
+                If Me.LayoutName > String.Empty Then cc.My.LayoutMaster.TextValue(Me.LayoutName) = mDirData
                 ' Because of OnSet, TextChanged does not mark the change. The next line marks it
                 ' explicitly. Listeners can get AfterValueChange both from TextChanged and from
                 ' the line after.
@@ -274,7 +274,7 @@ Partial Public Class DirSelectionBox
 
     End Sub
 
-    Public Sub SetSaved()
+    Public Sub SetSaved() Implements IChangeableControl.SetSaved
         ' Children are reset before the box's own flag, so AfterChange(False) comes last.
         My.ControlMaster.SetSavedToChildren(Me)
         Me.DoChange(False)
@@ -300,7 +300,7 @@ Partial Public Class DirSelectionBox
             Return Me.mIsChanged
         End Get
     End Property
-    Public Sub DoAfterChange()
+    Public Sub DoAfterChange() Implements IChangeableControl.DoAfterChange
         RaiseEvent AfterChange(Me, New ChangeEventArgs(Me.IsChanged))
     End Sub
     Public Event AfterChange(ByVal sender As Object, ByVal e As ChangeEventArgs) Implements IChangeableControl.AfterChange

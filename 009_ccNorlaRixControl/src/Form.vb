@@ -38,12 +38,12 @@ Public Class Form
         End If
     End Sub
     Public Sub SaveLayout() Implements ILayoutControl.SaveLayout
-        My.LayoutMaster.RegistrySettingBag(Me.LayoutName) = Me.GetLayout
+        cc.My.LayoutMaster.RegistrySettingBag(Me.LayoutName) = Me.GetLayout
     End Sub
     Public Function GetLayout() As Data.Bag Implements ILayoutControl.GetLayout
         ' The stored bag is the starting point, so entries not written below keep their last
         ' values.
-        Dim b As Data.Bag = My.LayoutMaster.RegistrySettingBag(Me.LayoutName)
+        Dim b As Data.Bag = cc.My.LayoutMaster.RegistrySettingBag(Me.LayoutName)
         Dim lbea As New LayoutBeforeEventArgs(b, True)
         RaiseEvent BeforeLayout(Me, lbea)
         If Not lbea.Cancel Then
@@ -80,7 +80,7 @@ Public Class Form
                 ' A layout control with layout disabled is skipped together with all its children.
                 ' Controls that are not layout controls are searched through.
                 If ILC.IsEnableLayout Then
-                    My.LayoutMaster.RegistrySettingBag(ILC.LayoutName) = ILC.GetLayout
+                    cc.My.LayoutMaster.RegistrySettingBag(ILC.LayoutName) = ILC.GetLayout
                     Me.GetChildLayoutOf(C)
                 End If
             Else
@@ -88,12 +88,12 @@ Public Class Form
             End If
         Next
     End Sub
-    Public Sub SetLayout(ByVal LayoutName As String)
+    Public Sub SetLayout(ByVal LayoutName As String) Implements ILayoutControl.SetLayout
         Me.IsEnableLayout = True
         Me.LayoutName = LayoutName
-        Me.SetLayout(My.LayoutMaster.RegistrySettingBag(LayoutName))
+        Me.SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
     End Sub
-    Public Sub SetLayout(ByVal Value As Data.Bag)
+    Public Sub SetLayout(ByVal Value As Data.Bag) Implements ILayoutControl.SetLayout
         ' The layout is applied only once per layout name. The LayoutName setter already calls
         ' SetLayout, so the second call from SetLayout(String) does nothing.
         If Me.LayoutNameDone <= String.Empty OrElse Me.LayoutNameDone <> LayoutName Then
@@ -168,7 +168,7 @@ Public Class Form
         Set(ByVal value As String)
             Me.mLayoutName = value
             IsEnableLayout = True
-            SetLayout(My.LayoutMaster.RegistrySettingBag(LayoutName))
+            SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
         End Set
     End Property
 
@@ -177,7 +177,7 @@ Public Class Form
     ''' </summary>
     Default Public ReadOnly Property HasLayout(ByVal LayoutName As String) As Boolean
         Get
-            Return Not My.LayoutMaster.RegistrySettingBag(LayoutName).IsEmpty
+            Return Not cc.My.LayoutMaster.RegistrySettingBag(LayoutName).IsEmpty
         End Get
     End Property
     Private Sub Form_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class PropertyGridForm
-    Inherits cc.NorlaRix.Control.WinForms.Form
+    Inherits cc.NorlaRix.Control.Form
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -1,12 +1,16 @@
 Public Class PropertyGridForm
     Private mChanged As Boolean
+    ''' <summary>
+    ''' The layout store of the form; the application's one unless set before Fill.
+    ''' </summary>
+    Private LayoutMaster As ILayoutMaster
 
     Public Sub Fill(ByVal SelectedObject As Object)
         Fill(PropertyGrid1.DefaultText, SelectedObject)
     End Sub
 
     Public Sub Fill(ByVal Text As String, ByVal SelectedObject As Object)
-        If LayoutMaster Is Nothing Then LayoutMaster = CType(Application.LayoutMaster, Extensibility.ILayoutMaster)
+        If LayoutMaster Is Nothing Then LayoutMaster = CType(cc.My.LayoutMaster, ILayoutMaster)
 
         MyBase.Text = Text
 

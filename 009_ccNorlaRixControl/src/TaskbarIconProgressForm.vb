@@ -180,6 +180,13 @@ Public Class TaskbarIconProgressForm
         Sub SetProgressState(ByVal hwnd As IntPtr, ByVal tbpFlags As IconProgressStates)
 
     End Interface
+
+    ''' <summary>
+    ''' The shell's TaskbarList coclass, which hands out ITaskbarList3.
+    ''' </summary>
+    <ComImport(), Guid("56FDF344-FD6D-11d0-958A-006097C9A090"), ClassInterface(ClassInterfaceType.None)> _
+    Friend Class CTaskbarList
+    End Class
 #End Region
 
 End Class

@@ -184,7 +184,7 @@ Public Class Validation
     Public Function TypeText() As String
         Select Case Type
             Case ValidationTypes.Error
-                Return My.Texts.Error
+                Return cc.My.Texts.Error
             Case ValidationTypes.Warning
                 Return [To].Language("Warnung", "Avvertimento", "Warning")
             Case ValidationTypes.Information

@@ -801,3 +801,39 @@ Namespace DevComponents.DotNetBar.Controls
     End Class
 
 End Namespace
+
+Namespace DevComponents.DotNetBar.Validator
+
+    ''' <summary>Marks controls with a coloured frame drawn on their parent; None removes it.</summary>
+    Public Class Highlighter
+        Inherits Component
+
+        Private ReadOnly Colors As New Dictionary(Of Control, eHighlightColor)
+
+        Public Sub SetHighlightColor(ByVal Control As Control, ByVal Color As eHighlightColor)
+            If Color = eHighlightColor.None Then Colors.Remove(Control) Else Colors(Control) = Color
+            If Control.Parent IsNot Nothing Then
+                RemoveHandler Control.Parent.Paint, AddressOf Parent_Paint
+                AddHandler Control.Parent.Paint, AddressOf Parent_Paint
+                Control.Parent.Invalidate(Rectangle.Inflate(Control.Bounds, 3, 3))
+            End If
+        End Sub
+
+        Private Sub Parent_Paint(ByVal sender As Object, ByVal e As PaintEventArgs)
+            For Each k In Colors
+                If k.Key.Parent Is sender AndAlso k.Key.Visible Then
+                    Dim c As Color = Color.SteelBlue
+                    Select Case k.Value
+                        Case eHighlightColor.Red : c = Color.Red
+                        Case eHighlightColor.Green : c = Color.Green
+                        Case eHighlightColor.Orange : c = Color.Orange
+                    End Select
+                    Using p As New Pen(c, 2)
+                        e.Graphics.DrawRectangle(p, Rectangle.Inflate(k.Key.Bounds, 1, 1))
+                    End Using
+                End If
+            Next
+        End Sub
+    End Class
+
+End Namespace

@@ -431,10 +431,14 @@ Namespace DevComponents.Editors.DateTimeAdv
             End Get
         End Property
 
-        Public ReadOnly Property IsPopupCalendarOpen As Boolean
+        Public Property IsPopupCalendarOpen As Boolean
             Get
                 Return mPopup IsNot Nothing AndAlso mPopup.Visible
             End Get
+            Set(ByVal value As Boolean)
+                If value AndAlso Not IsPopupCalendarOpen Then OnDropDown()
+                If Not value AndAlso IsPopupCalendarOpen Then mPopup.Close()
+            End Set
         End Property
 
         Protected Overridable Sub OnValueChanged(ByVal e As EventArgs)

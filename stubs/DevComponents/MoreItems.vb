@@ -168,18 +168,6 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        ''' <summary>Makes the menu ready: closed, drawn anew.</summary>
-        Public Sub Fill()
-            RootItem.ClosePopup()
-            Invalidate()
-        End Sub
-
-        ''' <summary>Closes the menu and releases the control.</summary>
-        Public Sub Quit()
-            RootItem.ClosePopup()
-            Dispose()
-        End Sub
-
         ''' <summary>The menu closed (or is to close): makes sure it is closed.</summary>
         Protected Overridable Sub OnMenuClosed(ByVal e As EventArgs)
             If RootItem.Expanded Then RootItem.ClosePopup()

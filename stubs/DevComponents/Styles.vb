@@ -36,6 +36,9 @@ Namespace DevComponents.DotNetBar
         Public Property TextAlignment As eStyleTextAlignment
         Public Property TextColor As Color
         Public Property TextColorSchemePart As eColorSchemePart
+        Public Property BackColorSchemePart As eColorSchemePart
+        Public Property BackColor2SchemePart As eColorSchemePart
+        Public Property BorderTopColorSchemePart As eColorSchemePart
         Public Property TextLineAlignment As eStyleTextAlignment
     End Class
 

@@ -39,18 +39,18 @@ Namespace Data
         Public Sub CreateManifestEntry(ByVal File As File)
             ' The new entry is named after the current child count, so with 3 entries already
             ' present it becomes File3.
-            Dim Box As DataBox = Manifest("Files")
-            Box = Box("File" & Box.Boxes.Count.ToString)
+            Dim Box As DataBox = Manifest.Box("Files")
+            Box = Box.Box("File" & Box.Boxes.Count.ToString)
             CreateManifestEntry(File, Box)
         End Sub
 
         ''' <summary>Fügt einen Eintrag hinzu. Dieser muss danach mit Add(File) hinzugefügt werden um wirksam zu werden.</summary>
         Public Function CreateManifestEntry(ByVal File As File, ByVal Box As DataBox) As DataBox
-            Box("Name") = File.Name
-            Box("Time") = Time.ToField(File.LastTime())
+            Box.Value("Name") = File.Name
+            Box.Value("Time") = Text.Time.ToField(File.LastTime())
             ' A file missing on disk is recorded with size 0 instead of failing.
-            If File.Exists() Then Box("Size") = File.FileInfo.Length.ToString() Else Box("Size") = "0"
-            Box("Text") = File.Description
+            If File.Exists() Then Box.Value("Size") = File.FileInfo.Length.ToString() Else Box.Value("Size") = "0"
+            Box.Value("Text") = File.Description
             ' The manifest is saved and put into the archive again on every entry. MyBase.Add is
             ' used so no entry is made for the manifest itself.
             Box.SaveToFile()
@@ -81,9 +81,9 @@ Namespace Data
                     End If
                     '--- Manifest erstellen
                     mManifest = New DataBox("Manifest", FileName)
-                    mManifest("Version") = "1.0"
-                    mManifest("Creation") = Now.ToShortDateString & "  " & Now.ToLongTimeString
-                    mManifest("Time") = Time.ToField(Now)
+                    mManifest.Value("Version") = "1.0"
+                    mManifest.Value("Creation") = Now.ToShortDateString & "  " & Now.ToLongTimeString
+                    mManifest.Value("Time") = Text.Time.ToField(Now)
                     ' Goes through Add(File), whose check keeps this file out of the entry list.
                     Me.Add(mManifest.File)
                 End If

@@ -54,8 +54,9 @@ Namespace Data
             Dim ZipFile As New ZipFile(File)
             ' Only the first entry is read; for an empty archive the result stays Nothing.
             If Not ZipFile.IsEmpty Then
-                File = ZipFile.File(0)
-                Decompress = File.Binary()
+                Dim Entry As File = ZipFile.File(0)
+                Decompress = Entry.Binary()
+                Entry.Delete()
             End If
             File.Delete()
         End Function

@@ -216,13 +216,14 @@ Namespace Data
                             ' The ".Cry" entry is removed first. The decrypted file is then stored
                             ' in the same folder under the name without ".Cry".
                             Me.Delete(Id.LongName)
+                            ' Read before the extension is cleared, which drops the "\" of a root
+                            ' entry.
+                            Dim DestFolder As String = Id.Path
                             Id.Ext = ""
                             Dim SourceName As String = Id.LongName
                             Dim DiskFile As New Xceed.FileSystem.DiskFile(EFH.LongName)
-                            Dim DestFolder As String = Id.Path
                             ' Entry paths start with "\". The leading separator is dropped for
-                            ' GetFolder, except when the path is only "\", which is kept to mean
-                            ' the root.
+                            ' GetFolder; a root entry's path is empty and means the root.
                             If DestFolder.Length > 1 Then DestFolder = Id.Path.Substring(1)
                             Dim Folder As ZippedFolder = ZipArchiv(False).GetFolder(DestFolder)
                             DiskFile.CopyTo(ZipEvents, "Compressing", Folder, True)

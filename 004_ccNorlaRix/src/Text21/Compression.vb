@@ -6,22 +6,22 @@ Namespace Text21
         Public Shared Function Compress(ByVal Text As String) As String
             ' The key is set on every call, so either method works without prior setup.
             Xceed.Zip.Licenser.LicenseKey = "YOUR-XCEED-ZIP-LICENSE-KEY"
-            ' Text becomes bytes in the system default code page; Decompress uses the same
-            ' encoding to get them back.
-            Dim Original() As Byte = System.Text.Encoding.Default.GetBytes(Text)
+            ' Text becomes bytes in the code page 1252, which keeps every byte value as one
+            ' character; Decompress uses the same encoding to get them back.
+            Dim Original() As Byte = NorlaRix.Text.Encoding.TextToBytes(Text)
 
             Dim Compressed() As Byte = QuickCompression.Compress(Original)
 
-            Return System.Text.Encoding.Default.GetString(Compressed)
+            Return NorlaRix.Text.Encoding.BytesToText(Compressed)
         End Function
 
         Public Shared Function Decompress(ByVal Text As String) As String
             Xceed.Zip.Licenser.LicenseKey = "YOUR-XCEED-ZIP-LICENSE-KEY"
-            Dim Original() As Byte = System.Text.Encoding.Default.GetBytes(Text)
+            Dim Original() As Byte = NorlaRix.Text.Encoding.TextToBytes(Text)
 
             Dim Decompressed() As Byte = QuickCompression.Decompress(Original)
 
-            Return System.Text.Encoding.Default.GetString(Decompressed)
+            Return NorlaRix.Text.Encoding.BytesToText(Decompressed)
         End Function
 
     End Class

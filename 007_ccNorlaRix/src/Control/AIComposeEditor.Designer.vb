@@ -23,7 +23,7 @@ Partial Class AIComposeEditor
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
-        Me.txPrompt = New NorlaRix.TXTextControl.MultiLineControl()
+        Me.txPrompt = New MultiLineControl()
         Me.bExecute = New cc.NorlaRix.Control.DCButtonX()
         Me.lbInfo = New DevComponents.DotNetBar.LabelX()
         Me.bClear = New DevComponents.DotNetBar.ButtonX()
@@ -165,7 +165,7 @@ Partial Class AIComposeEditor
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents txPrompt As TXTextControl.MultiLineControl
+    Friend WithEvents txPrompt As MultiLineControl
     Friend WithEvents AiTemplatesControl As AITemplatesControl
     Friend WithEvents bExecute As Control.DCButtonX
     Friend WithEvents lbInfo As DevComponents.DotNetBar.LabelX

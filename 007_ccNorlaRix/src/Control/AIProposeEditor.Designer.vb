@@ -24,7 +24,7 @@ Partial Class AIProposeEditor
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.txPrompt = New cc.NorlaRix.Control.MultiLineControl()
-        Me.bExecute = New NorlaRix.Controls.DCButtonX()
+        Me.bExecute = New DCButtonX()
         Me.lbInfo = New DevComponents.DotNetBar.LabelX()
         Me.bClear = New DevComponents.DotNetBar.ButtonX()
         Me.bPastePaste = New DevComponents.DotNetBar.ButtonX()
@@ -71,7 +71,7 @@ Partial Class AIProposeEditor
         Me.bExecute.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
         Me.bExecute.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.bExecute.Image = Global.cc.NorlaRix.My.Resources.Resources.Propose32is
-        Me.bExecute.ImagePredefined = NorlaRix.Controls.DCButtonX.PredefinedImages.Play
+        Me.bExecute.ImagePredefined = DCButtonX.PredefinedImages.Play
         Me.bExecute.ImageTextSpacing = 2
         Me.bExecute.IsBold = True
         Me.bExecute.IsBorder = False
@@ -79,7 +79,7 @@ Partial Class AIProposeEditor
         Me.bExecute.Name = "bExecute"
         Me.bExecute.Size = New System.Drawing.Size(109, 38)
         Me.bExecute.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
-        Me.bExecute.StyleType = NorlaRix.Controls.DCButtonX.StyleTypes.EmbossedWait
+        Me.bExecute.StyleType = DCButtonX.StyleTypes.EmbossedWait
         Me.bExecute.TabIndex = 303
         Me.bExecute.Text = "Propose"
         Me.bExecute.TextAlignment = DevComponents.DotNetBar.eButtonTextAlignment.Center
@@ -215,7 +215,7 @@ Partial Class AIProposeEditor
 
     Friend WithEvents txPrompt As MultiLineControl
     Friend WithEvents AiTemplatesControl As AITemplatesControl
-    Friend WithEvents bExecute As NorlaRix.Controls.DCButtonX
+    Friend WithEvents bExecute As DCButtonX
     Friend WithEvents lbInfo As DevComponents.DotNetBar.LabelX
     Public WithEvents bClear As DevComponents.DotNetBar.ButtonX
     Public WithEvents bPastePaste As DevComponents.DotNetBar.ButtonX

@@ -23,8 +23,8 @@ Partial Class AITranslateEditor
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
-        Me.txLangauge = New NorlaRix.TXTextControl.TextControl()
-        Me.bExecute = New NorlaRix.Controls.DCButtonX()
+        Me.txLangauge = New TextControl()
+        Me.bExecute = New DCButtonX()
         Me.lbInfo = New DevComponents.DotNetBar.LabelX()
         Me.AiTemplateElementsEditor = New cc.NorlaRix.Control.AITemplateElementsEditor()
         Me.SuspendLayout()
@@ -59,7 +59,7 @@ Partial Class AITranslateEditor
         Me.bExecute.ColorTable = DevComponents.DotNetBar.eButtonColor.Office2007WithBackground
         Me.bExecute.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.bExecute.Image = Global.cc.NorlaRix.My.Resources.Resources.Translate32is
-        Me.bExecute.ImagePredefined = NorlaRix.Controls.DCButtonX.PredefinedImages.None
+        Me.bExecute.ImagePredefined = DCButtonX.PredefinedImages.None
         Me.bExecute.ImageTextSpacing = 2
         Me.bExecute.IsBold = True
         Me.bExecute.IsBorder = False
@@ -67,7 +67,7 @@ Partial Class AITranslateEditor
         Me.bExecute.Name = "bExecute"
         Me.bExecute.Size = New System.Drawing.Size(109, 38)
         Me.bExecute.Style = DevComponents.DotNetBar.eDotNetBarStyle.Metro
-        Me.bExecute.StyleType = NorlaRix.Controls.DCButtonX.StyleTypes.Command
+        Me.bExecute.StyleType = DCButtonX.StyleTypes.Command
         Me.bExecute.TabIndex = 302
         Me.bExecute.Text = "Translate"
         Me.bExecute.TextAlignment = DevComponents.DotNetBar.eButtonTextAlignment.Left
@@ -148,8 +148,8 @@ Partial Class AITranslateEditor
     End Sub
 
     Friend WithEvents AiTemplateElementsEditor As AITemplateElementsEditor
-    Friend WithEvents txLangauge As TXTextControl.TextControl
-    Friend WithEvents bExecute As NorlaRix.Controls.DCButtonX
+    Friend WithEvents txLangauge As TextControl
+    Friend WithEvents bExecute As DCButtonX
     Friend WithEvents lbInfo As DevComponents.DotNetBar.LabelX
 
 End Class

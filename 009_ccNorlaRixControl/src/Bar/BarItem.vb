@@ -263,23 +263,23 @@ Public Class BarItem
   ''' <summary>
   ''' Re-raised with this item as the owner, so listeners need not hook the list itself.
   ''' </summary>
-  Private Sub mBarItems_ItemAdded(ByVal sender As Object, ByVal e As GenericListEventArgs(Of Bar.IBarItem)) Handles mBarItems.ItemAdded
+  Private Sub mBarItems_ItemAdded(ByVal sender As Object, ByVal e As GenericListEventArgs(Of IBarItem)) Handles mBarItems.ItemAdded
     RaiseEvent BarAdded(Me, New BarSubItemEventArgs(Me, e.Item))
   End Sub
 
-  Private Sub mBarItems_ItemAssigned(ByVal sender As Object, ByVal e As GenericListEventArgs(Of Bar.IBarItem)) Handles mBarItems.ItemAssigned
+  Private Sub mBarItems_ItemAssigned(ByVal sender As Object, ByVal e As GenericListEventArgs(Of IBarItem)) Handles mBarItems.ItemAssigned
     RaiseEvent BarAssigned(Me, New BarSubItemEventArgs(Me, e.Item))
 
   End Sub
 
-  Private Sub mBarItems_ItemRemoved(ByVal sender As Object, ByVal e As GenericListEventArgs(Of Bar.IBarItem)) Handles mBarItems.ItemRemoved
+  Private Sub mBarItems_ItemRemoved(ByVal sender As Object, ByVal e As GenericListEventArgs(Of IBarItem)) Handles mBarItems.ItemRemoved
     RaiseEvent BarRemoved(Me, New BarSubItemEventArgs(Me, e.Item))
 
   End Sub
 #End Region
 
   Private mBoundItem As Object
-  Public Property BoundItem As Object
+  Public Property BoundItem As Object Implements IBarItem.BoundItem
     Get
       Return mBoundItem
     End Get

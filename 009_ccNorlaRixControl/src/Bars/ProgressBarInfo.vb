@@ -78,13 +78,13 @@ Public Class ProgressBarInfo
 
         lLabelValue.Text = Value.ToString("#,#")
         lLabelValue1.Text = Percent & "%"
-        lLabelValue2.Text = [To].Time(Elapsed)
+        lLabelValue2.Text = [To].Text(Elapsed)
         lLabelDiff.Text = Diff.ToString("#,#")
         lLabelDiff1.Text = (100 - Percent) & "%"
-        lLabelDiff2.Text = [To].Time(DiffTime)
+        lLabelDiff2.Text = [To].Text(DiffTime)
         lLabelMax.Text = max.ToString("#,#")
         lLabelMax1.Text = MaxTime.ToString("HH:mm")
-        lLabelMax2.Text = [To].Time(MaxSeconds)
+        lLabelMax2.Text = [To].Text(MaxSeconds)
         Refresh()
     End Sub
 

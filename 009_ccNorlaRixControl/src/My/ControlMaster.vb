@@ -18,10 +18,29 @@ Public Module ControlMaster
     Public Sub Log(ByVal Text As String, ByVal Value As String)
         ' The log file is created on first use.
         If LogFile Is Nothing Then
-            LogFile = New LogFile(FileDir & "Log\Controls.Log")
+            LogFile = New LogFile(cc.NorlaRix.Application.BinDir.FileDir & "Log\Controls.Log")
         End If
         LogFile.Log(Text, Value)
     End Sub
+
+#End Region
+
+#Region "Texts"
+
+    Private mTexts As cc.NorlaRix.Text.Texts.TextConsumer
+
+    ''' <summary>
+    ''' The text source of the controls' captions (Texts), made on first use.
+    ''' </summary>
+    Public Property Texts() As cc.NorlaRix.Text.Texts.TextConsumer
+        Get
+            If mTexts Is Nothing Then mTexts = New cc.NorlaRix.Text.Texts.TextConsumer("NorlaRix.Controls")
+            Return mTexts
+        End Get
+        Set(ByVal Value As cc.NorlaRix.Text.Texts.TextConsumer)
+            mTexts = Value
+        End Set
+    End Property
 
 #End Region
 
@@ -88,7 +107,7 @@ Public Module ControlMaster
         Return Font
     End Function
 
-    Public Function SetFontBold(ByVal Control As Control, ByVal IsBold As Boolean) As System.Drawing.Font
+    Public Function SetFontBold(ByVal Control As System.Windows.Forms.Control, ByVal IsBold As Boolean) As System.Drawing.Font
         ' A new Font is made only when the bold state actually changes.
         If IsBold Then
             If Not Control.Font.Bold Then
@@ -108,7 +127,7 @@ Public Module ControlMaster
     ''' <summary>
     ''' A width of zero or less leaves MaximumSize unchanged.
     ''' </summary>
-    Public Sub SetMaximumWidth(ByVal Control As Control, ByVal Width As Integer)
+    Public Sub SetMaximumWidth(ByVal Control As System.Windows.Forms.Control, ByVal Width As Integer)
         If Width > 0 Then
             Dim Height As Integer = Control.MaximumSize.Height
             ' A zero height means no limit; it is replaced by the height spanned by all screens.
@@ -124,7 +143,7 @@ Public Module ControlMaster
     ''' inside a panel at (20,30) placed directly on ParentControl gives (25,40). If ParentControl
     ''' is not an ancestor, the top-level control's own position is included.
     ''' </summary>
-    Public Function GetLocationOf(ByVal HostedControl As Control, ByVal ParentControl As Control) As Drawing.Point
+    Public Function GetLocationOf(ByVal HostedControl As System.Windows.Forms.Control, ByVal ParentControl As System.Windows.Forms.Control) As Drawing.Point
         Dim Location As Drawing.Point
         While HostedControl IsNot Nothing AndAlso HostedControl IsNot ParentControl
             Location.X += HostedControl.Left
@@ -134,9 +153,9 @@ Public Module ControlMaster
         Return Location
     End Function
 
-    Public Function GetFirstTopControlBounds(ByVal ParentControl As Control, ByVal IsOnlyVisibles As Boolean) As Drawing.Rectangle
+    Public Function GetFirstTopControlBounds(ByVal ParentControl As System.Windows.Forms.Control, ByVal IsOnlyVisibles As Boolean) As Drawing.Rectangle
         Dim Bounds As Drawing.Rectangle
-        For Each Control As Control In ParentControl.Controls
+        For Each Control As System.Windows.Forms.Control In ParentControl.Controls
             If Not IsOnlyVisibles OrElse Control.Visible Then
                 ' A named control always counts; an unnamed one is skipped when its type text
                 ' contains ScrollBar.
@@ -152,11 +171,11 @@ Public Module ControlMaster
         Return Bounds
     End Function
 
-    Public Function GetLastBottomControlBounds(ByVal ParentControl As Control, ByVal IsOnlyVisibles As Boolean) As Drawing.Rectangle
+    Public Function GetLastBottomControlBounds(ByVal ParentControl As System.Windows.Forms.Control, ByVal IsOnlyVisibles As Boolean) As Drawing.Rectangle
         ' Starts as an empty rectangle, returned unchanged when no control qualifies; among equal
         ' Tops the larger Right wins.
         Dim Bounds As Drawing.Rectangle
-        For Each Control As Control In ParentControl.Controls
+        For Each Control As System.Windows.Forms.Control In ParentControl.Controls
             If Not IsOnlyVisibles OrElse Control.Visible Then
                 If Control.Name > String.Empty OrElse Control.ToString.IndexOf("ScrollBar", StringComparison.CurrentCultureIgnoreCase) < 0 Then
                     If Bounds.Top < Control.Top Then
@@ -174,8 +193,8 @@ Public Module ControlMaster
 
 #Region "Parent"
 
-    Public Function GetControlByName(ByVal Controls As Control.ControlCollection, ByVal Name As String) As Control
-        For Each Control As Control In Controls
+    Public Function GetControlByName(ByVal Controls As System.Windows.Forms.Control.ControlCollection, ByVal Name As String) As System.Windows.Forms.Control
+        For Each Control As System.Windows.Forms.Control In Controls
             If Control.Name = Name Then Return Control
         Next
         Return Nothing
@@ -185,7 +204,7 @@ Public Module ControlMaster
     ''' Starts at the parent, so a Form passed in yields the form containing it, and a top-level
     ''' control yields Nothing.
     ''' </summary>
-    Public Function ParentFormOf(ByVal Control As Control) As Form
+    Public Function ParentFormOf(ByVal Control As System.Windows.Forms.Control) As Form
         Control = Control.Parent
         While Control IsNot Nothing
             If TypeOf Control Is Form Then
@@ -203,7 +222,7 @@ Public Module ControlMaster
     ''' <summary>
     ''' Suspension on the control or any ancestor counts.
     ''' </summary>
-    Public Function IsLayoutSuspendedOn(ByVal Control As Control) As Boolean
+    Public Function IsLayoutSuspendedOn(ByVal Control As System.Windows.Forms.Control) As Boolean
         If TypeOf Control Is ISuspendLayoutControl AndAlso DirectCast(Control, ISuspendLayoutControl).IsLayoutSuspended Then
             Return True
         End If
@@ -224,9 +243,9 @@ Public Module ControlMaster
     ''' <summary>
     ''' Recurses so every nested container gets its own numbering from 0.
     ''' </summary>
-    Public Sub SetTabIndex(ByVal Parent As Control)
+    Public Sub SetTabIndex(ByVal Parent As System.Windows.Forms.Control)
         Dim TabCtrls As New TabCtrls
-        For Each Control As Control In Parent.Controls
+        For Each Control As System.Windows.Forms.Control In Parent.Controls
             TabCtrls.Add(New TabCtrl(Control))
             SetTabIndex(Control)
         Next
@@ -235,8 +254,8 @@ Public Module ControlMaster
     End Sub
 
     Private Class TabCtrl
-        Public ReadOnly Ctrl As Control
-        Public Sub New(ByVal Ctrl As Control)
+        Public ReadOnly Ctrl As System.Windows.Forms.Control
+        Public Sub New(ByVal Ctrl As System.Windows.Forms.Control)
             Me.Ctrl = Ctrl
         End Sub
     End Class
@@ -335,7 +354,7 @@ Public Module ControlMaster
         ''' <summary>
         ''' Uses the full bounds of the screen holding the control, not its working area.
         ''' </summary>
-        Public Shared Sub CheckLocationOf(ByVal Control As Control)
+        Public Shared Sub CheckLocationOf(ByVal Control As System.Windows.Forms.Control)
             Dim Screen As Rectangle = System.Windows.Forms.Screen.FromControl(Control).Bounds
             If Control.Left < Screen.X Then
                 Control.Left = Screen.X
@@ -380,7 +399,7 @@ Public Module ControlMaster
         ''' The limit is the working area spanned by all screens, so a control can still be larger
         ''' than any single screen.
         ''' </summary>
-        Public Shared Sub CheckSizeOf(ByVal Control As Control)
+        Public Shared Sub CheckSizeOf(ByVal Control As System.Windows.Forms.Control)
             Dim Bounds As Drawing.Rectangle = ControlMaster.Screens.WorkingBounds
             If Control.Width > Bounds.Width Then
                 Control.Width = Bounds.Width
@@ -407,7 +426,7 @@ Public Module ControlMaster
         End Get
     End Property
 
-    Sub SetToolTip(ByVal Control As Control, ByVal Text As String)
+    Sub SetToolTip(ByVal Control As System.Windows.Forms.Control, ByVal Text As String)
         TooltipControl.SetToolTip(Control, Text)
     End Sub
 
@@ -431,8 +450,8 @@ Public Module ControlMaster
 
 #Region "save / layout"
 
-    Public Sub SetSavedToChildren(ByVal Parent As Control)
-        For Each Control As Control In Parent.Controls
+    Public Sub SetSavedToChildren(ByVal Parent As System.Windows.Forms.Control)
+        For Each Control As System.Windows.Forms.Control In Parent.Controls
             ' An IChangeableControl is treated as owning its subtree: its children are not
             ' visited.
             If TypeOf Control Is IChangeableControl Then
@@ -443,35 +462,35 @@ Public Module ControlMaster
         Next
     End Sub
 
-    Public Sub SetLayoutToChildren(ByVal Bag As Bag, ByVal Control As Control)
+    Public Sub SetLayoutToChildren(ByVal Bag As Bag, ByVal Control As System.Windows.Forms.Control)
         If Control IsNot Nothing Then
             If TypeOf Control Is ILayoutControl Then
                 Dim LayoutControl As ILayoutControl = Control
                 ' Entries are keyed by LayoutName; controls sharing a name all receive the same
                 ' entry.
-                LayoutControl.SetLayout(Bag(LayoutControl.LayoutName))
+                LayoutControl.SetLayout(Bag.BagValue(LayoutControl.LayoutName))
             End If
-            For Each Control2 As Control In Control.Controls
+            For Each Control2 As System.Windows.Forms.Control In Control.Controls
                 SetLayoutToChildren(Bag, Control2)
             Next
         End If
     End Sub
 
-    Public Sub GetLayoutFromChildren(ByVal Bag As Bag, ByVal Control As Control)
+    Public Sub GetLayoutFromChildren(ByVal Bag As Bag, ByVal Control As System.Windows.Forms.Control)
         If Control IsNot Nothing Then
             If TypeOf Control Is ILayoutControl Then
                 Dim LayoutControl As ILayoutControl = Control
                 ' Controls sharing a LayoutName overwrite one another; the last one in depth-first
                 ' order wins.
-                Bag(LayoutControl.LayoutName) = LayoutControl.GetLayout
+                Bag.BagValue(LayoutControl.LayoutName) = LayoutControl.GetLayout
             End If
-            For Each Control2 As Control In Control.Controls
+            For Each Control2 As System.Windows.Forms.Control In Control.Controls
                 GetLayoutFromChildren(Bag, Control2)
             Next
         End If
     End Sub
 
-    Public Function GetActiveControlOn(ByVal Control As Control) As Control
+    Public Function GetActiveControlOn(ByVal Control As System.Windows.Forms.Control) As System.Windows.Forms.Control
         ' Only a ContainerControl tracks an active control; others yield Nothing.
         Dim ContainerControl As ContainerControl = TryCast(Control, ContainerControl)
         If ContainerControl IsNot Nothing Then
@@ -485,7 +504,7 @@ Public Module ControlMaster
 
 #Region "height"
 
-    Public Function GetLastControlsBottom(ByVal Parent As Control) As Integer
+    Public Function GetLastControlsBottom(ByVal Parent As System.Windows.Forms.Control) As Integer
         Return GetLastControlsBottom(Parent, 0)
     End Function
 
@@ -494,9 +513,9 @@ Public Module ControlMaster
     ''' lifts its result into the caller's coordinates. Example: a panel at Top 100 whose deepest
     ''' child ends at 50 yields 150.
     ''' </summary>
-    Private Function GetLastControlsBottom(ByVal Parent As Control, ByVal Top As Integer) As Integer
+    Private Function GetLastControlsBottom(ByVal Parent As System.Windows.Forms.Control, ByVal Top As Integer) As Integer
         Dim Height As Integer
-        For Each Control As Control In Parent.Controls
+        For Each Control As System.Windows.Forms.Control In Parent.Controls
             Dim IsParentControl As Boolean = False
             ' Only controls reaching below the current maximum are examined, so a container whose
             ' own bottom is above that maximum is not searched.
@@ -536,9 +555,9 @@ Public Module ControlMaster
         Return Height + Top
     End Function
 
-    Public Function GetHeightOfContent(ByVal OfControl As Control) As Integer
+    Public Function GetHeightOfContent(ByVal OfControl As System.Windows.Forms.Control) As Integer
         Dim Height As Integer
-        For Each Control As Control In OfControl.Controls
+        For Each Control As System.Windows.Forms.Control In OfControl.Controls
             If Control.Name > String.Empty OrElse Control.ToString.IndexOf("ScrollBar", StringComparison.CurrentCultureIgnoreCase) < 0 AndAlso Control.Visible Then
                 If Height < Control.Bottom Then
                     Height = Control.Bottom
@@ -552,9 +571,9 @@ Public Module ControlMaster
 
 #Region "Quit"
 
-    Public Sub TryQuit(ByVal Controls As Control.ControlCollection)
+    Public Sub TryQuit(ByVal Controls As System.Windows.Forms.Control.ControlCollection)
         Try
-            For Each Control As Control In Controls
+            For Each Control As System.Windows.Forms.Control In Controls
                 Try
                     ' Quit is late-bound; a control without it throws and the catch moves on.
                     CObj(Control).Quit()
@@ -585,7 +604,7 @@ Public Module ControlMaster
     ''' parent's children, with the control when one is given.
     ''' </summary>
     Public Function GetValidation(ByVal Parent As Validation,
-                                  ByVal Control As Control, ByVal Text As String) As Validation
+                                  ByVal Control As System.Windows.Forms.Control, ByVal Text As String) As Validation
         If Parent Is Nothing Then
             Return New Validation(Text)
         Else
@@ -607,7 +626,7 @@ Public Module ControlMaster
     ''' InFocusControls records controls skipped on the way; meeting one again means the chain
     ''' loops, so the list is cleared and no control gets focus.
     ''' </summary>
-    Public Function SetNextFocusField(ByVal NextFocusField As Control) As Control
+    Public Function SetNextFocusField(ByVal NextFocusField As System.Windows.Forms.Control) As System.Windows.Forms.Control
         If NextFocusField IsNot Nothing Then
             If InFocusControls Is Nothing Then
                 InFocusControls = New Controls
@@ -649,10 +668,10 @@ Public Module ControlMaster
         End If
         Return Nothing
     End Function
-    Public Function SetNextFocusFields(ByVal Controls As Control.ControlCollection,
-                                       ByVal NextFocusFieldType As NextFocusFieldTypes) As Control
+    Public Function SetNextFocusFields(ByVal Controls As System.Windows.Forms.Control.ControlCollection,
+                                       ByVal NextFocusFieldType As NextFocusFieldTypes) As System.Windows.Forms.Control
         Dim FocusControls As New FocusControls(Controls)
-        Dim NextFocusField As Control = FocusControls.SetNextFocusFields(NextFocusFieldType)
+        Dim NextFocusField As System.Windows.Forms.Control = FocusControls.SetNextFocusFields(NextFocusFieldType)
         FocusControls.Clear()
         Return NextFocusField
     End Function
@@ -664,8 +683,8 @@ Public Module ControlMaster
     End Enum
 
     Private Class FocusControl
-        Public ReadOnly Control As Control
-        Public Sub New(ByVal Control As Control)
+        Public ReadOnly Control As System.Windows.Forms.Control
+        Public Sub New(ByVal Control As System.Windows.Forms.Control)
             Me.Control = Control
         End Sub
 
@@ -675,8 +694,8 @@ Public Module ControlMaster
         ''' Only parented controls that are IPanelControl or have children are collected, so plain
         ''' leaf controls never take part in the chain.
         ''' </summary>
-        Public Sub New(ByVal Controls As Control.ControlCollection)
-            For Each Control As Control In Controls
+        Public Sub New(ByVal Controls As System.Windows.Forms.Control.ControlCollection)
+            For Each Control As System.Windows.Forms.Control In Controls
                 If Control.Parent IsNot Nothing Then
                     If TypeOf Control Is IPanelControl OrElse Control.Controls.Count > 0 Then
                         Dim FocusControl As New FocusControl(Control)
@@ -691,8 +710,8 @@ Public Module ControlMaster
         ''' are built per container; the last control of one container is not linked to the first of
         ''' the next.
         ''' </summary>
-        Public Function SetNextFocusFields(ByVal NextFocusFieldType As NextFocusFieldTypes) As Control
-            Dim Control0 As Control = Nothing
+        Public Function SetNextFocusFields(ByVal NextFocusFieldType As NextFocusFieldTypes) As System.Windows.Forms.Control
+            Dim Control0 As System.Windows.Forms.Control = Nothing
             Dim Control As Object = Nothing
             Sort(New Sorter(NextFocusFieldType))
             For Each FocusControl As FocusControl In Me

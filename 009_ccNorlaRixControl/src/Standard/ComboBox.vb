@@ -11,9 +11,9 @@ Namespace Standard
    ''' Only the Text of each entry is stored, so selection and undo work on strings, not on the
    ''' objects.
    ''' </summary>
-   Public Sub Fill(ByVal List() As Text.ITextPropertyObject)
+   Public Sub Fill(ByVal List() As cc.NorlaRix.Text.ITextPropertyObject)
       Me.Clear()
-      For Each Entry As Text.ITextPropertyObject In List
+      For Each Entry As cc.NorlaRix.Text.ITextPropertyObject In List
          Me.Items.Add(Entry.Text)
       Next
    End Sub
@@ -53,7 +53,7 @@ Namespace Standard
       End If
       Return Nothing
    End Function
-   Public Function SelectItem(ByVal Item As Text.ITextPropertyObject) As Boolean
+   Public Function SelectItem(ByVal Item As cc.NorlaRix.Text.ITextPropertyObject) As Boolean
 
       ' A null item returns False without touching the selection.
       If Not Item Is Nothing Then Return Me.SelectItem(Item.Text)

@@ -278,7 +278,7 @@ Namespace Standard
 
         Private mSortedDataType As ColumnDataTypes
         <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-        Public ReadOnly Property SortedDataType As Boolean
+        Public ReadOnly Property SortedDataType As ColumnDataTypes
             Get
                 Return mSortedDataType
             End Get
@@ -632,7 +632,7 @@ Namespace Standard
                 Dim HSort As New Bag
                 HSort.IntegerValue("Column") = SortedColumn
                 HSort.BooleanValue("Ascending") = SortedAscending
-                HSort.BooleanValue("DataType") = CBool(SortedDataType.ToString)
+                HSort.TextValue("DataType") = SortedDataType.ToString
                 RValue.BagValue("Sort") = HSort
             End If
 
@@ -643,14 +643,15 @@ Namespace Standard
         End Function
 
         ''' <summary>
-        ''' Assigning the name here turns on the saving of later changes under that name. It then
-        ''' applies whatever bag is stored for it.
+        ''' Applies whatever bag is stored under the name, then assigning the name turns on the saving
+        ''' of later changes under it; the restored widths would otherwise save the layout before its
+        ''' sort is read back.
         ''' </summary>
         Public Sub SetLayout(ByVal LayoutName As String) Implements ILayoutControl.SetLayout
 
             Me.IsEnableLayout = True
+            SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
             mLayoutName = LayoutName
-            SetLayout(My.LayoutMaster.RegistrySettingBag(LayoutName))
 
         End Sub
 
@@ -747,14 +748,14 @@ Namespace Standard
         ''' </summary>
         Public Sub SaveLayout() Implements ILayoutControl.SaveLayout
             If mLayoutName <> "" AndAlso Application.Name <> String.Empty Then
-                My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
+                cc.My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
             End If
         End Sub
 
         'Layout On-Off
         Private mIsEnableLayout As Boolean
         <Category("Advanced"), Browsable(True)> _
-        Public Property IsEnableLayout() As Boolean
+        Public Property IsEnableLayout() As Boolean Implements ILayoutControl.IsEnableLayout
             Get
                 Return mIsEnableLayout
             End Get

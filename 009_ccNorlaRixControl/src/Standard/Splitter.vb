@@ -106,15 +106,18 @@ Public Class Splitter
         IsEnableLayout = True
         Me.LayoutName = LayoutName
 
-        SetLayout(My.LayoutMaster.RegistrySettingBag(LayoutName))
+        SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
 
+    End Sub
+    Public Sub SaveLayout() Implements ILayoutControl.SaveLayout
+        cc.My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
     End Sub
     Protected Overrides Sub OnSplitterMoved(ByVal sevent As SplitterEventArgs)
         MyBase.OnSplitterMoved(sevent)
         ' Saving happens only when a layout name was set explicitly, never for the name-based
         ' fallback. IsEnableLayout is not checked here.
         If mLayoutName <> "" Then
-            My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
+            cc.My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
         End If
     End Sub
 

@@ -23,7 +23,7 @@ Partial Class RtfText
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.RichTextBox1 = New System.Windows.Forms.RichTextBox()
+        Me.RichTextBox1 = New cc.NorlaRix.Control.Text.ExtendedRichTextBox()
         Me.SuspendLayout()
         '
         'RichTextBox1
@@ -45,6 +45,6 @@ Partial Class RtfText
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents RichTextBox1 As System.Windows.Forms.RichTextBox
+    Friend WithEvents RichTextBox1 As cc.NorlaRix.Control.Text.ExtendedRichTextBox
 End Class
 End Namespace

@@ -264,7 +264,7 @@ Partial Public Class RtfText
         item.Image = My.Resources.RichTextMenu.Paste32
         item.ImagePosition = cc.NorlaRix.Control.Bar.ImagePosition.Top
         item.ItemStyle = cc.NorlaRix.Control.Bar.ItemStyles.ImageAndText
-        item.Text = My.Texts.Paste
+        item.Text = cc.My.Texts.Paste
         Bar.Items.Add(item)
 
         item = New Bar.Ribbon.RibbonBarItem("rtfCut")
@@ -275,7 +275,7 @@ Partial Public Class RtfText
 
         item = New Bar.Ribbon.RibbonBarItem("rtfCopy")
         item.Image = My.Resources.RichTextMenu.Copy16
-        item.Text = My.Texts.Copy
+        item.Text = cc.My.Texts.Copy
 
         Bar.Items.Add(item)
 
@@ -347,12 +347,12 @@ Partial Public Class RtfText
             Case CommandIds.Empty
                 Doit = True
                 Return
-            Case CommandIds.[New]
+            Case CommandIds.CmdNew
                 ' This only asks when there are unsaved changes. The save runs through
                 ' DoBeforeCommand so a listener can cancel it. The document is cleared whether or
                 ' not the save happened.
                 If Changed AndAlso [Do].Msg([To].Language("Die Änderungen speichern", "Salvare le modifiche", "Do you want to save the changes"), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    Dim EV As New RichTextMenuBeforeEventArgs(CommandIds.[Save], Nothing)
+                    Dim EV As New RichTextMenuBeforeEventArgs(CommandIds.CmdSave, Nothing)
                     DoBeforeCommand(EV)
                     If EV.Cancel = False Then
                         DoCommand(EV)
@@ -361,33 +361,33 @@ Partial Public Class RtfText
                 Clear()
                 Changed = True
 
-            Case CommandIds.[Open]
+            Case CommandIds.CmdOpen
                 If OpenFromFile() Then
                     Changed = True
                 End If
-            Case CommandIds.[Save]
+            Case CommandIds.CmdSave
                 ' When the values carry IsSaveAsOnSave = True, no file is written here. The
                 ' command still reaches the AfterCommand listeners.
                 If e.Values.BooleanValue("IsSaveAsOnSave") = False Then
                     SaveToFile()
                 End If
-            Case CommandIds.SaveAs
+            Case CommandIds.CmdSaveAs
                 SaveToFile(SaveAsName())
-            Case CommandIds.Undo
+            Case CommandIds.CmdUndo
                 RichTextBox1.Undo()
-            Case CommandIds.Redo
+            Case CommandIds.CmdRedo
                 RichTextBox1.Redo()
-            Case CommandIds.Cut
+            Case CommandIds.CmdCut
                 RichTextBox1.Cut()
-            Case CommandIds.Copy
+            Case CommandIds.CmdCopy
                 RichTextBox1.Copy()
-            Case CommandIds.Paste
+            Case CommandIds.CmdPaste
                 RichTextBox1.Paste()
-            Case CommandIds.Delete
+            Case CommandIds.CmdDelete
                 RichTextBox1.SelectedText = ""
-            Case CommandIds.SelectAll
+            Case CommandIds.CmdSelectAll
                 RichTextBox1.SelectAll()
-            Case CommandIds.Find
+            Case CommandIds.CmdFind
                 If e.Data Is Nothing Then
                     If FindFrm Is Nothing Then
                         FindFrm = New RichTextFind
@@ -402,7 +402,7 @@ Partial Public Class RtfText
                 End If
                 Doit = False
                 Return
-            Case CommandIds.FindNext
+            Case CommandIds.CmdFindNext
                 If LastFindText > "" Then
                     ' This wraps the search. When the last hit started at or after the last
                     ' character, the next search starts at index 0. A failed search returned -1,
@@ -412,7 +412,7 @@ Partial Public Class RtfText
                     LastFindIndex = RichTextBox1.Find(LastFindText, LastFindIndex + 1, RichTextBoxFinds.None)
                 End If
                 Doit = False
-            Case CommandIds.Replace
+            Case CommandIds.CmdReplace
                 ' This overwrites the current selection, which a preceding Find has set to the
                 ' hit. With no data, nothing is replaced.
                 If e.Data Is Nothing = False Then
@@ -420,13 +420,13 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.Preview
+            Case CommandIds.CmdPreview
                 RichTextBox1.Preview()
-            Case CommandIds.Print
+            Case CommandIds.CmdPrint
                 RichTextBox1.Print()
-            Case CommandIds.PageSetup
+            Case CommandIds.CmdPageSetup
                 RichTextBox1.PageSetup()
-            Case CommandIds.FontBold
+            Case CommandIds.CmdFontBold
                 Dim Font As System.Drawing.Font = Nothing
                 If RichTextBox1.SelectionFont IsNot Nothing Then
                     If RichTextBox1.SelectionFont.Bold Then
@@ -447,7 +447,7 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.FontItalic
+            Case CommandIds.CmdFontItalic
                 Dim Font As System.Drawing.Font = Nothing
                 If RichTextBox1.SelectionFont IsNot Nothing Then
                     If RichTextBox1.SelectionFont.Italic Then
@@ -462,7 +462,7 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.FontUnderline
+            Case CommandIds.CmdFontUnderline
                 Dim Font As System.Drawing.Font = Nothing
                 If RichTextBox1.SelectionFont IsNot Nothing Then
                     If RichTextBox1.SelectionFont.Underline Then
@@ -477,7 +477,7 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.FontStrike
+            Case CommandIds.CmdFontStrikethrough
                 Dim Font As System.Drawing.Font = Nothing
                 If RichTextBox1.SelectionFont IsNot Nothing Then
                     If RichTextBox1.SelectionFont.Strikeout Then
@@ -494,9 +494,9 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.Bullets
+            Case CommandIds.CmdParagraphBullets
                 RichTextBox1.SelectionBullet = Not RichTextBox1.SelectionBullet
-            Case CommandIds.BulletsNum
+            Case CommandIds.CmdParagraphBulletsNumeric
                 Dim inrtf As String = RichTextBox1.SelectedRtf
                 Dim gesamttext As Boolean = False
                 ' With no selection, the numbering works on the whole document's RTF.
@@ -542,7 +542,7 @@ Partial Public Class RtfText
                     End If
 
                 End If
-            Case CommandIds.BulletsIndIn
+            Case CommandIds.CmdParagraphBulletsIndIn
                 If RichTextBox1.SelectionFont IsNot Nothing Then
                     If RichTextBox1.SelectionBullet Then
                         ' Steps are 10 pixels. The indent is clamped at 0 so it never goes
@@ -560,7 +560,7 @@ Partial Public Class RtfText
                         End If
                     End If
                 End If
-            Case CommandIds.BulletsIndOut
+            Case CommandIds.CmdParagraphBulletsIndOut
                 If RichTextBox1.SelectionFont IsNot Nothing Then
                     If RichTextBox1.SelectionBullet Then
                         ' There is no upper limit on the indent.
@@ -569,20 +569,20 @@ Partial Public Class RtfText
                         RichTextBox1.SelectionIndent += 10
                     End If
                 End If
-            Case CommandIds.AlignLeft
+            Case CommandIds.CmdParagraphAlignLeft
                 RichTextBox1.SelectionAlignment = System.Windows.Forms.HorizontalAlignment.Left
-            Case CommandIds.AlignCenter
+            Case CommandIds.CmdParagraphAlignCenter
                 RichTextBox1.SelectionAlignment = System.Windows.Forms.HorizontalAlignment.Center
-            Case CommandIds.AlignRight
+            Case CommandIds.CmdParagraphAlignRight
                 RichTextBox1.SelectionAlignment = System.Windows.Forms.HorizontalAlignment.Right
-            Case CommandIds.AlignJustify
+            Case CommandIds.CmdParagraphAlignJustify
                 ' HorizontalAlignment has no justify value, so justify is set through rich-edit
                 ' messages on the control's handle.
                 Dim mRichTextJustify As New clsRichTextJustify
                 Dim start As Integer = RichTextBox1.SelectionStart
                 Dim leng As Integer = RichTextBox1.SelectionLength
                 mRichTextJustify.Justify(RichTextBox1.Handle, start, leng)
-            Case CommandIds.TextColor
+            Case CommandIds.CmdTextColor
                 ' Data that is not a Color is ignored. The colour also becomes the menu's default;
                 ' the settings are read, changed and assigned back as a whole.
                 If e.Data IsNot Nothing AndAlso TypeOf (e.Data) Is System.Drawing.Color Then
@@ -592,7 +592,7 @@ Partial Public Class RtfText
                     sett.TextColor = c
                     Menu.DefaultSettings = sett
                 End If
-            Case CommandIds.TextBackColor
+            Case CommandIds.CmdTextBackColor
                 If e.Data IsNot Nothing AndAlso TypeOf (e.Data) Is System.Drawing.Color Then
                     Dim c As System.Drawing.Color = CType(e.Data, System.Drawing.Color)
                     RichTextBox1.SelectionBackColor = c
@@ -603,7 +603,7 @@ Partial Public Class RtfText
             ' This accepts either a Font or a font name. The font is built with the selection's
             ' size and style only to check the name. When that fails, the menu's font box is set
             ' back to the selection's font.
-            Case CommandIds.Font
+            Case CommandIds.CmdFontName
                 Dim FontName As String = ""
                 If TypeOf (e.Data) Is System.Drawing.Font Then
                     FontName = CType(e.Data, System.Drawing.Font).Name
@@ -624,7 +624,7 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.FontSize
+            Case CommandIds.CmdFontSize
                 If IsNumeric(e.Data) AndAlso RichTextBox1.SelectionFont IsNot Nothing Then
                     Dim Font As System.Drawing.Font = My.ControlMaster.FontFromName(RichTextBox1.SelectionFont.Name, CSng(e.Data), RichTextBox1.SelectionFont.Style)
                     If Font IsNot Nothing Then
@@ -641,20 +641,20 @@ Partial Public Class RtfText
                 Else
                     Doit = False
                 End If
-            Case CommandIds.PageBreak
+            Case CommandIds.CmdPageBreak
                 ' This replaces the selection with an RTF fragment holding a paragraph mark
                 ' followed by a page break.
                 RichTextBox1.SelectedRtf = "{\rtf1 \par \page}"
-            Case CommandIds.Picture
+            Case CommandIds.CmdPicture
                 Dim Filter As New cc.NorlaRix.Data.FileFilter
                 Filter.Add(New Data.ImagesFilterItem)
                 Filter.AddAllFilesItem()
                 ' The picture is inserted by pasting it from the clipboard, so whatever the
                 ' clipboard held before is replaced and then cleared. The chosen folder is
                 ' remembered under "RtfEditor.PicDir".
-                Dim Image As Data.File = Data.File.OpenFile(My.LayoutMaster.DefaultDirValue("RtfEditor.PicDir"), "", "", Filter)
+                Dim Image As Data.File = Data.File.OpenFile(cc.My.LayoutMaster.DefaultDirValue("RtfEditor.PicDir"), "", "", Filter)
                 If Image IsNot Nothing Then
-                    My.LayoutMaster.DirValue("RtfEditor.PicDir") = Image.Dir
+                    cc.My.LayoutMaster.DirValue("RtfEditor.PicDir") = Image.Dir
 
                     Dim img As Bitmap = New Bitmap(Image.LongName)
 
@@ -875,7 +875,7 @@ Partial Public Class RtfText
     Public Function OpenFromFile() As Boolean Implements IRichTextEditor.OpenFromFile
         Dim DefaultDir As String = Menu.DefaultSettings.DefaultDirName
         If DefaultDir = "" Then
-            DefaultDir = My.LayoutMaster.TextValue("RichTextEditor.DefaultOpenDir")
+            DefaultDir = cc.My.LayoutMaster.TextValue("RichTextEditor.DefaultOpenDir")
             If DefaultDir = "" Then
                 DefaultDir = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             End If
@@ -885,7 +885,7 @@ Partial Public Class RtfText
 
         Dim Fi As Data.File = Data.File.OpenFile(New Data.Dir(DefaultDir), "", "*.Rtf", Filter)
         If Fi IsNot Nothing Then
-            My.LayoutMaster.DirValue("RichTextEditor.DefaultOpenDir") = Fi.Dir
+            cc.My.LayoutMaster.DirValue("RichTextEditor.DefaultOpenDir") = Fi.Dir
             Dim sett As RtfTextSettings = Menu.DefaultSettings
             sett.DefaultDirName = Fi.Dir.LongName
             Menu.DefaultSettings = sett
@@ -946,7 +946,7 @@ Partial Public Class RtfText
     Private Function SaveAsName() As String
         Dim DefaultDir As String = Menu.DefaultSettings.DefaultDirName
         If DefaultDir = "" Then
-            DefaultDir = My.LayoutMaster.TextValue("RichTextEditor.DefaultSaveDir")
+            DefaultDir = cc.My.LayoutMaster.TextValue("RichTextEditor.DefaultSaveDir")
             If DefaultDir = "" Then
                 DefaultDir = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             End If
@@ -957,7 +957,7 @@ Partial Public Class RtfText
         ' cancelled.
         Dim Fi As Data.File = Data.File.SaveAs(FileName, "*.Rtf", Filter)
         If Fi IsNot Nothing Then
-            My.LayoutMaster.DirValue("RichTextEditor.DefaultSaveDir") = Fi.Dir
+            cc.My.LayoutMaster.DirValue("RichTextEditor.DefaultSaveDir") = Fi.Dir
             Dim sett As RtfTextSettings = Menu.DefaultSettings
             sett.DefaultDirName = Fi.Dir.LongName
             Menu.DefaultSettings = sett

@@ -42,7 +42,7 @@ Partial Class TreeClnEditor
         Me.ValuePanel1.ExpandedHeight = 168
         Me.ValuePanel1.Location = New System.Drawing.Point(98, 0)
         Me.ValuePanel1.MinimumSize = New System.Drawing.Size(320, 2)
-        Me.ValuePanel1.MoveButtonsAlignment = cc.NorlaRix.Control.Standard.VerticalAlignment.Top
+        Me.ValuePanel1.MoveButtonsAlignment = cc.NorlaRix.Control.VerticalAlignment.Top
         Me.ValuePanel1.Name = "ValuePanel1"
         Me.ValuePanel1.ReadOnly = False
         Me.ValuePanel1.Size = New System.Drawing.Size(366, 175)

@@ -349,12 +349,12 @@ Public Class TreeClnEditor
         End Get
     End Property
 
-    Dim mMoveButtonsAlignment As cc.NorlaRix.Control.Standard.VerticalAlignment
-    Public Property MoveButtonsAlignment() As cc.NorlaRix.Control.Standard.VerticalAlignment Implements ITreeClnEditor.MoveButtonsAlignment
+    Dim mMoveButtonsAlignment As cc.NorlaRix.Control.VerticalAlignment
+    Public Property MoveButtonsAlignment() As cc.NorlaRix.Control.VerticalAlignment Implements ITreeClnEditor.MoveButtonsAlignment
         Get
             Return mMoveButtonsAlignment
         End Get
-        Set(ByVal Value As cc.NorlaRix.Control.Standard.VerticalAlignment)
+        Set(ByVal Value As cc.NorlaRix.Control.VerticalAlignment)
             mMoveButtonsAlignment = Value
         End Set
     End Property
@@ -371,7 +371,7 @@ Public Class TreeClnEditor
     ''' <summary>
     ''' Affects only the value panel. The caption and extension panels stay as they are.
     ''' </summary>
-    Public Property Enabled() As Boolean
+    Public Property Enabled() As Boolean Implements ITreeClnEditor.Enabled
         Get
             Return Panels.ValuePanel.Enabled
         End Get
@@ -381,7 +381,7 @@ Public Class TreeClnEditor
     End Property
 
     <System.ComponentModel.Category("Advanced")> _
-    Public Property CaptionPanelWidth() As Integer
+    Public Property CaptionPanelWidth() As Integer Implements ITreeClnEditor.CaptionPanelWidth
         Get
             Return Panels.CaptionPanel.Control.Width
         End Get
@@ -546,7 +546,7 @@ Public Class TreeClnEditor
     ''' when its parent editor has no TreeCln or an empty one. A top-level editor is always
     ''' editable.
     ''' </summary>
-    Public Sub Fill(ByVal Parent As ITreeClnsEditor, ByVal TreeCln As ITreeCln)
+    Public Sub Fill(ByVal Parent As ITreeClnsEditor, ByVal TreeCln As ITreeCln) Implements ITreeClnEditor.Fill
         Fill(Parent)
         If ParentEditor Is Nothing Then
             Panels.ValuePanel.ReadOnly = False
@@ -646,7 +646,7 @@ Public Class TreeClnEditor
     ''' Created on first access. Every member that goes through Panels creates the wrapper if it is
     ''' not there yet.
     ''' </summary>
-    Public ReadOnly Property Panels() As ITreeClnEditorPanels
+    Public ReadOnly Property Panels() As ITreeClnEditorPanels Implements ITreeClnEditor.Panels
         Get
             If mPanels Is Nothing Then
                 mPanels = New TreeClnEditorPanels(Me)
@@ -677,7 +677,7 @@ Public Class TreeClnEditor
         End Set
     End Property
 
-    Public Property UnDoText() As String Implements cc.NorlaRix.Control.UnDo.IUndoableObject.Text
+    Public Property UnDoText() As String Implements cc.NorlaRix.Control.UnDo.IUndoableObject.UnDoText
         Get
             Return mUnDoText
         End Get

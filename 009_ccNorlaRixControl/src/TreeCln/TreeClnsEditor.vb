@@ -222,7 +222,7 @@ Partial Public Class TreeClnsEditor
     ''' Every level gets the same expanded height, so switching levels keeps the size. Nothing
     ''' happens while no level is open.
     ''' </summary>
-    Public Sub SetEditorHeight(Value As Integer)
+    Public Sub SetEditorHeight(Value As Integer) Implements ITreeClnsEditor.SetEditorHeight
         Dim Edit As TreeClnEditor
         If IsExpanded Then
             For Each Edit In TreeClnEditors
@@ -527,7 +527,7 @@ Partial Public Class TreeClnsEditor
     Private mMaxTreeClnLevels As Integer
     Private Initialized As Boolean
     <Category("Advanced")>
-    Public Property FocusBackColor As Color
+    Public Property FocusBackColor As Color Implements ITreeClnsEditor.FocusBackColor
         Get
             Return mFocusBackColor
         End Get
@@ -540,7 +540,7 @@ Partial Public Class TreeClnsEditor
     Private mBackColor As Color
     Private mFocusBackColor As Color
     <Category("Advanced")>
-    Public Property SplitterColor As Color
+    Public Property SplitterColor As Color Implements ITreeClnsEditor.SplitterColor
         Get
             Return mSplitterColor
         End Get

@@ -27,7 +27,7 @@ Public Class ValuePanel
     ''' List of predefined items for AutoComplete part of TextBox.
     ''' </summary>
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Public Property AutoComleteList() As ArrayList
+    Public Property AutoComleteList() As ArrayList Implements ITreeClnEditorValuePanel.AutoComleteList
         Get
             ' Lazily creating the list also turns on SuggestAppend.
             If mAutoComleteList Is Nothing Then
@@ -120,14 +120,14 @@ Public Class ValuePanel
     ''' <summary>
     ''' Sets the focus to the TextBox.
     ''' </summary>
-    Public Shadows Sub Focus()
+    Public Shadows Sub Focus() Implements ITreeClnEditorValuePanel.Focus
         TextBox1.Focus()
     End Sub
 
     ''' <summary>
     ''' Gets if the ValuePanel has no value.
     ''' </summary>
-    Public ReadOnly Property IsEmpty() As Boolean
+    Public ReadOnly Property IsEmpty() As Boolean Implements ITreeClnEditorValuePanel.IsEmpty
         Get
             If OnEditItemSelected Then
                 ' While the edit row is selected, the panel counts as empty only on row 0, the
@@ -142,7 +142,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Gets the ValuePanel as Control.
     ''' </summary>
-    Public ReadOnly Property Control() As System.Windows.Forms.Control
+    Public ReadOnly Property Control() As System.Windows.Forms.Control Implements ITreeClnEditorValuePanel.Control
         Get
             Return Me
         End Get
@@ -155,7 +155,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Gets or sets if TextBox wher user can edit text of value, is readonly.
     ''' </summary>
-    Public Property [ReadOnly]() As Boolean
+    Public Property [ReadOnly]() As Boolean Implements ITreeClnEditorValuePanel.ReadOnly
         Get
             Return TextBox1.ReadOnly
         End Get
@@ -167,7 +167,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Gets or sets if Text od Value can be edited.
     ''' </summary>
-    Public Property Enabled() As Boolean
+    Public Property Enabled() As Boolean Implements ITreeClnEditorValuePanel.Enabled
         Get
             Return TextBox1.Enabled
         End Get
@@ -197,7 +197,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Fills ValuePanel with given TreeCln.
     ''' </summary>
-    Public Overloads Sub Fill(ByVal Parent As ITreeClnEditor, ByVal TreeCln As ITreeCln)
+    Public Overloads Sub Fill(ByVal Parent As ITreeClnEditor, ByVal TreeCln As ITreeCln) Implements ITreeClnEditorValuePanel.Fill
         Fill(Parent)
         mTreeCln = TreeCln
         Fill()
@@ -222,7 +222,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Clears everything.
     ''' </summary>
-    Public Sub Clear()
+    Public Sub Clear() Implements ITreeClnEditorValuePanel.Clear
         mTreeCln = Nothing
         ListBox1.Clear()
         TextBox1.Text = ""
@@ -276,7 +276,7 @@ Public Class ValuePanel
 
 #Region " Update"
 
-    Public Overloads Sub Update()
+    Public Overloads Sub Update() Implements ITreeClnEditorValuePanel.Update
         ' OnUpdate makes the refill raise only SelectedItemChanged, not ItemSelected.
         Dim e As New TreeClnCancelEventArgs(Parent)
         RaiseEvent SelectedItemChanging(Me, e)
@@ -295,7 +295,7 @@ Public Class ValuePanel
     ''' Saves changes to TreeCln.
     ''' </summary>
     ''' <returns>Returns True on success</returns>
-    Public Function Save() As Boolean
+    Public Function Save() As Boolean Implements ITreeClnEditorValuePanel.Save
         ' Saves only when something is pending and the save button allows it. Returns True in both
         ' cases, so the Enter handler treats 'nothing to save' as success.
         If ButtonSave.Enabled AndAlso IsChanged Then
@@ -315,7 +315,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Gets or Sets ActiveItem of ValuePanel.
     ''' </summary>
-    Public Property ActiveItem() As ITreeClnItem
+    Public Property ActiveItem() As ITreeClnItem Implements ITreeClnEditorValuePanel.ActiveItem
         Get
             Return CType(TextBox1.Tag, ITreeClnItem)
         End Get
@@ -338,7 +338,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Inserts a new entry into the TreeCln.
     ''' </summary>
-    Public Sub DoInsert()
+    Public Sub DoInsert() Implements ITreeClnEditorValuePanel.DoInsert
         ListBox1.SelectedIndex = 0
     End Sub
 
@@ -815,7 +815,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Collapses the ValuePanel.
     ''' </summary>
-    Public Function Collapse() As Boolean
+    Public Function Collapse() As Boolean Implements ITreeClnEditorValuePanel.Collapse
         If IsExpanded AndAlso Not ParentsEditor Is Nothing Then
             Dim e As New TreeClnCancelEventArgs(Parent)
             RaiseEvent Collapsing(Me, e)
@@ -846,7 +846,7 @@ Public Class ValuePanel
     ''' <summary>
     ''' Expands the ValuePanel.
     ''' </summary>
-    Public Shadows Function Expand() As Boolean
+    Public Shadows Function Expand() As Boolean Implements ITreeClnEditorValuePanel.Expand
         ' mIsExpanded starts True, so FirstDone is what lets the first call run at all. After that
         ' the body runs only when the panel is collapsed.
         If Not (IsExpanded And FirstDone) AndAlso Not ParentsEditor Is Nothing Then
@@ -866,7 +866,7 @@ Public Class ValuePanel
                 ListBox1.Refresh()
                 ' Pending window messages are processed here, before the minimum height is raised.
                 ' Queued user input can also run at this point.
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
 
                 Me.MinimumSize = New Size(MinWidth, MinHeight)
                 TextBox1.Width = ListBox1.Width
@@ -971,7 +971,7 @@ Public Class ValuePanel
     ''' Gets or sets the height of the Expanded ValuePanel
     ''' </summary>
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Public Property ExpandedHeight() As Int32
+    Public Property ExpandedHeight() As Int32 Implements ITreeClnEditorValuePanel.ExpandedHeight
         Get
             ' Never below 100 px. The raised value is written back.
             If mExpandedHeight < MinHeight Then
@@ -1122,7 +1122,7 @@ Public Class ValuePanel
 
 #Region " UnDoText"
 
-    Public Property UnDoText() As String
+    Public Property UnDoText() As String Implements ITreeClnEditorValuePanel.UnDoText
         Get
             Return mUnDoText
         End Get
@@ -1137,7 +1137,7 @@ Public Class ValuePanel
 
     Private mUnDoMaster As cc.NorlaRix.Control.UnDo.UnDoMaster
 
-    Public Property UnDoMaster() As cc.NorlaRix.Control.UnDo.UnDoMaster
+    Public Property UnDoMaster() As cc.NorlaRix.Control.UnDo.UnDoMaster Implements ITreeClnEditorValuePanel.UnDoMaster
         Get
             Return mUnDoMaster
         End Get
@@ -1146,7 +1146,7 @@ Public Class ValuePanel
             ' Reads ParentEditor captions, so Fill(Parent) must run before UnDoMaster is set.
             UnDoText = ParentEditor.ItemCaption
             TextBox1.UnDoMaster = Value
-            TextBox1.UnDoText = ParentEditor.ItemCaption & " " & My.Texts.Text
+            TextBox1.UnDoText = ParentEditor.ItemCaption & " " & cc.My.Texts.Text
             ListBox1.UnDoMaster = Value
             ListBox1.UnDoText = ParentEditor.ItemsCaption
             HasUnDo = Not Value Is Nothing
@@ -1183,7 +1183,7 @@ Public Class ValuePanel
         End If
     End Sub
 
-    Public Sub UnDo(ByVal Item As cc.NorlaRix.Control.UnDo.IUnDoInfo)
+    Public Sub UnDo(ByVal Item As cc.NorlaRix.Control.UnDo.IUnDoInfo) Implements ITreeClnEditorValuePanel.UnDo
         Dim ui As UnDoInfo = DirectCast(Item.Value, UnDoInfo)
         ' Toggles only when the recorded state differs from the current one.
         If IsExpanded <> ui.IsExpanded Then

@@ -229,13 +229,14 @@ Public Class Application
 
     ''' <summary>
     ''' Mono raises Idle at every turn of its message loop, also when no message came; so the measure
-    ''' starts again only when a message came since the last Idle.
+    ''' starts again only when a message came since the last Idle. WM_ENTERIDLE (&amp;H121), which a
+    ''' modal loop sends while it waits, tells of idleness and does not count.
     ''' </summary>
     Private Shared HadMessage As Boolean = True
     Private Class MessageWatch
         Implements Windows.Forms.IMessageFilter
         Public Function PreFilterMessage(ByRef m As Windows.Forms.Message) As Boolean Implements Windows.Forms.IMessageFilter.PreFilterMessage
-            HadMessage = True
+            If m.Msg <> &H121 Then HadMessage = True
             Return False
         End Function
     End Class

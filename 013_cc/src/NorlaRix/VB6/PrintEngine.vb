@@ -4,8 +4,9 @@ Namespace NorlaRix.VB6
     ''' <summary>
     ''' The engine behind VB6: a printer in the way of VB6's Printer object, on System.Drawing.Printing.
     ''' Text, lines and blocks are put on the current page at CurrentX/CurrentY, in millimetres (in the
-    ''' device's own units with NoScaleSetting); EndDoc sends the pages to Document's printer, NewPage
-    ''' starts the next one. A position given as Nothing or "" keeps the current one. Attr holds
+    ''' device's own units with NoScaleSetting: hundredths of an inch on a printer, pixels on a form);
+    ''' EndDoc sends the pages to Document's printer, NewPage starts the next one. Millimetres are
+    ''' turned into the device's units here, since libgdiplus (Mono) places text without the page unit. A position given as Nothing or "" keeps the current one. Attr holds
     ''' letters: B bold, I italic, U underline, S strikeout, R right-aligned at x, C centred at x.
     ''' Colours are VB6 colours (&amp;HBBGGRR).
     ''' </summary>
@@ -39,7 +40,7 @@ Namespace NorlaRix.VB6
         ''' </summary>
         Public mLeftMargin As Single
 
-        Private Pages As New List(Of List(Of Action(Of Graphics))) From {New List(Of Action(Of Graphics))}
+        Private Pages As New List(Of List(Of Action(Of Graphics, Single))) From {New List(Of Action(Of Graphics, Single))}
         Private CurrentFont As New Font("Arial", 10)
 
         Public Sub New()
@@ -73,9 +74,9 @@ Namespace NorlaRix.VB6
             If Attr IsNot Nothing AndAlso Attr.ToUpper.Contains("R") Then Px -= Measured.Width
             If Attr IsNot Nothing AndAlso Attr.ToUpper.Contains("C") Then Px -= Measured.Width / 2
             Dim Left As Single = Px + mLeftMargin
-            Put(Form, Sub(g)
+            Put(Form, Sub(g, k)
                           Using Brush As New SolidBrush(ColorTranslator.FromOle(CInt(ForeColor)))
-                              g.DrawString(Text, TextFont, Brush, Left, Py)
+                              g.DrawString(Text, TextFont, Brush, Left * k, Py * k)
                           End Using
                       End Sub)
             Moved(Px, Py, Px + Measured.Width, Measured.Height, NewLine)
@@ -91,9 +92,9 @@ Namespace NorlaRix.VB6
         Public Sub pLine(x1 As Single, y1 As Single, x2 As Single, y2 As Single, Color As Long, BlF As String)
             Dim Shift As Single = mLeftMargin
             Dim Box As String = If(BlF, "").ToUpper
-            Put(Nothing, Sub(g)
+            Put(Nothing, Sub(g, k)
                              Dim LineColor As Color = ColorTranslator.FromOle(CInt(Color))
-                             Dim Area As New RectangleF(Math.Min(x1, x2) + Shift, Math.Min(y1, y2), Math.Abs(x2 - x1), Math.Abs(y2 - y1))
+                             Dim Area As New RectangleF((Math.Min(x1, x2) + Shift) * k, Math.Min(y1, y2) * k, Math.Abs(x2 - x1) * k, Math.Abs(y2 - y1) * k)
                              If Box.Contains("F") Then
                                  Using Brush As New SolidBrush(LineColor)
                                      g.FillRectangle(Brush, Area)
@@ -104,7 +105,7 @@ Namespace NorlaRix.VB6
                                  End Using
                              Else
                                  Using Pen As New Pen(LineColor, 0)
-                                     g.DrawLine(Pen, x1 + Shift, y1, x2 + Shift, y2)
+                                     g.DrawLine(Pen, (x1 + Shift) * k, y1 * k, (x2 + Shift) * k, y2 * k)
                                  End Using
                              End If
                          End Sub)
@@ -121,13 +122,13 @@ Namespace NorlaRix.VB6
             Dim Measured As SizeF = Measure(t, TextFont, Width)
             Dim Px As Single = Position(xPosize, CurrentX), Py As Single = Position(yPosize, CurrentY)
             Dim Block As New RectangleF(Px + mLeftMargin, Py, Width, mTop + Measured.Height + BottonOF)
-            Put(Nothing, Sub(g)
+            Put(Nothing, Sub(g, k)
                              If Backcolor <> 0 Then
                                  Using Brush As New SolidBrush(ColorTranslator.FromOle(CInt(Backcolor)))
-                                     g.FillRectangle(Brush, Block)
+                                     g.FillRectangle(Brush, Block.X * k, Block.Y * k, Block.Width * k, Block.Height * k)
                                  End Using
                              End If
-                             g.DrawString(t, TextFont, Brushes.Black, New RectangleF(Block.X, Block.Y + mTop, Width, Measured.Height))
+                             g.DrawString(t, TextFont, Brushes.Black, New RectangleF(Block.X * k, (Block.Y + mTop) * k, Width * k, Measured.Height * k))
                          End Sub)
             Moved(Px, Py, Px + Width, Block.Height, NewLine)
         End Sub
@@ -157,7 +158,7 @@ Namespace NorlaRix.VB6
         End Function
 
         Public Sub NewPage()
-            Pages.Add(New List(Of Action(Of Graphics)))
+            Pages.Add(New List(Of Action(Of Graphics, Single)))
             CurrentX = LeftMargin : CurrentY = 0
         End Sub
 
@@ -169,16 +170,16 @@ Namespace NorlaRix.VB6
             Try
                 Document.Print()
             Finally
-                Pages = New List(Of List(Of Action(Of Graphics))) From {New List(Of Action(Of Graphics))}
+                Pages = New List(Of List(Of Action(Of Graphics, Single))) From {New List(Of Action(Of Graphics, Single))}
                 CurrentX = LeftMargin : CurrentY = 0
             End Try
         End Sub
 
         Private PageIndex As Integer
         Private Sub Document_PrintPage(sender As Object, e As PrintPageEventArgs)
-            SetUnit(e.Graphics)
+            ' A printer's page unit is the hundredth of an inch.
             For Each Draw In Pages(PageIndex)
-                Draw(e.Graphics)
+                Draw(e.Graphics, If(NoScaleSetting, 1, 100 / 25.4F))
             Next
             PageIndex += 1
             e.HasMorePages = PageIndex < Pages.Count
@@ -191,15 +192,13 @@ Namespace NorlaRix.VB6
             Next
         End Sub
 
-        Private Sub SetUnit(g As Graphics)
-            If Not NoScaleSetting Then g.PageUnit = GraphicsUnit.Millimeter
-        End Sub
-
-        Private Sub Put(Form As Object, Draw As Action(Of Graphics))
+        ''' <summary>
+        ''' Draws at once on a form, in pixels, or keeps the drawing for the current page.
+        ''' </summary>
+        Private Sub Put(Form As Object, Draw As Action(Of Graphics, Single))
             If TypeOf Form Is System.Windows.Forms.Control Then
                 Using g As Graphics = CType(Form, System.Windows.Forms.Control).CreateGraphics
-                    SetUnit(g)
-                    Draw(g)
+                    Draw(g, If(NoScaleSetting, 1, g.DpiX / 25.4F))
                 End Using
             Else
                 Pages(Pages.Count - 1).Add(Draw)

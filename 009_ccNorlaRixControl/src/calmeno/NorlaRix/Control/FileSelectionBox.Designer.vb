@@ -1,5 +1,5 @@
 Imports cc.NorlaRix.Control
-Namespace Global.calmeno.NorlaRix.Control
+Namespace Global.cc.NorlaRix.Control
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FileSelectionBox
     Inherits System.Windows.Forms.UserControl

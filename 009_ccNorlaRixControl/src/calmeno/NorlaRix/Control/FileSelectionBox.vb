@@ -1,10 +1,9 @@
 Option Explicit On
 Imports cc.NorlaRix.Control
-Imports calmeno.NorlaRix.Data
-Imports calmeno.NorlaRix.Control
-Imports calmeno.NorlaRix.Control.UnDo
+Imports cc.NorlaRix.Data
+Imports cc.NorlaRix.Control.UnDo
 
-Namespace Global.calmeno.NorlaRix.Control
+Namespace Global.cc.NorlaRix.Control
 <System.ComponentModel.DefaultEvent("AfterFileBoxSelection")>
 Partial Public Class FileSelectionBox
 Implements IUndoableObject, IChangeableControl
@@ -26,7 +25,7 @@ Implements IUndoableObject, IChangeableControl
 
     Public Sub Fill()
     End Sub
-    Public Sub [Clear]() Implements IChangeableControl.Clear
+    Public Sub [Clear]()
         OnClear = True
         TextBox1.Clear()
         OnClear = False
@@ -86,7 +85,7 @@ Implements IUndoableObject, IChangeableControl
     Dim mValue As File
     Dim mFile As File
     <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property Value As File Implements IChangeableControl.Value
+    Public Property Value As File
         Get
             ' This returns Nothing when the text is empty, while InitializeComponent has not yet
             ' finished, and in the designer.
@@ -130,7 +129,7 @@ Implements IUndoableObject, IChangeableControl
             ' lookup.
             If mDefaultDir Is Nothing Then
                 If LayoutName IsNot Nothing Then
-                    mDefaultDir = My.LayoutMaster.DefaultDirValue(LayoutName)
+                    mDefaultDir = cc.My.LayoutMaster.DefaultDirValue(LayoutName)
                 Else : mDefaultDir = Dir.SpecialDirs.DesktopDirectory
                 End If
             End If
@@ -165,7 +164,7 @@ Implements IUndoableObject, IChangeableControl
                 Dim Bag = New Bag
                 Bag.DirValue("DefaultDir") = CType(File, FileId).Dir
                 Bag.TextValue("DefaultName") = File.Name
-                My.LayoutMaster.RegistrySettingBag(FileBoxBeforeEventArgs.LayoutName) = Bag
+                cc.My.LayoutMaster.RegistrySettingBag(FileBoxBeforeEventArgs.LayoutName) = Bag
             End If
 
             ' Handlers see the events in this order: AfterChange (if the flag flipped),
@@ -390,7 +389,7 @@ Public Class FileBoxBeforeEventArgs
     End Sub
 End Class
 
-Public Class CancelEventArgs
+Public Class ControlCancelEventArgs
     Inherits System.EventArgs
     Public Cancel As Boolean
 End Class
@@ -509,12 +508,12 @@ Public Class ListSortEventArgs
     End Property
     Public Property IsAscending As Boolean
         Get
-            Return SortOrder = calmeno.NorlaRix.Control.SortOrder.Ascending
+            Return SortOrder = cc.NorlaRix.Control.SortOrder.Ascending
         End Get
         Set(ByVal Value As Boolean)
             ' False always stores Descending. Any other SortOrder value can only be set through
             ' SortOrder.
-            If Value Then mSortOrder = calmeno.NorlaRix.Control.SortOrder.Ascending Else mSortOrder = calmeno.NorlaRix.Control.SortOrder.Descending
+            If Value Then mSortOrder = cc.NorlaRix.Control.SortOrder.Ascending Else mSortOrder = cc.NorlaRix.Control.SortOrder.Descending
         End Set
     End Property
     Public Property SortOrder As SortOrder

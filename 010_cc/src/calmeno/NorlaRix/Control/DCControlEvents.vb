@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 ''' <summary>
 ''' Stellt alle Events bereit
 ''' </summary>
@@ -49,8 +49,8 @@ Public Class DCControlEvents
         Try
             ' The new style and tint are stored on My.DCControlMaster before handlers run, so
             ' handlers read the new values there, and they stay stored even when a handler throws.
-            My.DCControlMaster.mRibbonStyle = e.RibbonStyle
-            My.DCControlMaster.mColorTint = e.ColorTint
+            Global.My.DCControlMaster.mRibbonStyle = e.RibbonStyle
+            Global.My.DCControlMaster.mColorTint = e.ColorTint
             RaiseEvent AfterRibbonStyleChange(Me, e)
         Catch ex As Exception
             [Do].Msg("DoAfterRibbonStyleChange", ex)

@@ -1,6 +1,6 @@
-Imports calmeno.NorlaRix
+Imports cc.NorlaRix
 
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 ''' <summary>
 ''' Color picker whose own captions and its dialog's captions are replaced through DotNetBar's
 ''' localization event.

@@ -1,9 +1,9 @@
 Imports System.Drawing
-Imports calmeno.NorlaRix.Data
-Imports calmeno.NorlaRix.Graphic
+Imports cc.NorlaRix.Data
+Imports cc.NorlaRix.Graphic
 Imports DevComponents.DotNetBar
 
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 ''' <summary>
 ''' Tile button for one file; OrigImage keeps the unscaled image while ItemImage may hold a sizing
 ''' copy.
@@ -85,7 +85,7 @@ Public Class FileItem
             Text = String.Empty
         End If
         If ItemImage Is Nothing Then
-            Image = My.Resources.DocEmpty48
+            Image = Global.My.Resources.DocEmpty48
         Else
             ' The thumbnail is centered in a MaxImageSize box so every tile has the same
             ' footprint.

@@ -1,10 +1,10 @@
 Imports System.Drawing
-Imports calmeno.NorlaRix.Data
-Imports calmeno.NorlaRix.Graphic
+Imports cc.NorlaRix.Data
+Imports cc.NorlaRix.Graphic
 Imports DevComponents.DotNetBar
 
 
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 ''' <summary>
 ''' Holds the item, its file and its image as they were at construction; later reassignment of the
 ''' item's File or ItemImage is not seen here.

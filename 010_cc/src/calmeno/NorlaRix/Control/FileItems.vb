@@ -1,6 +1,6 @@
-Imports calmeno.NorlaRix.Data
+Imports cc.NorlaRix.Data
 
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 Public Class FileItems : Inherits List(Of FileItem)
     Public ReadOnly FileItemsList As FileItemsList
     '--------------------------------------------------------
@@ -23,7 +23,7 @@ Public Class FileItems : Inherits List(Of FileItem)
         Return Item(File) IsNot Nothing
     End Function
     '--------------------------------------------------------
-    Public Sub AddFilesTo(ByVal Files As Files)
+    Public Sub AddFilesTo(ByVal Files As Data.Files)
         ' Cleared items are skipped; the rest are added in list order.
         For Each I As FileItem In Me
             If I.File IsNot Nothing Then Files.Add(I.File)

@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 ''' <summary>
 ''' Ermöglicht die Bestimmung des ImageResizing über die Compressionsate
 ''' </summary>

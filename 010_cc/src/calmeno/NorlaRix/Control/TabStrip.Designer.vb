@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Class TabStrip

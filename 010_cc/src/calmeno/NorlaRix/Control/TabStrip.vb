@@ -1,8 +1,8 @@
 Imports System.ComponentModel
 Imports DevComponents.DotNetBar
-Imports calmeno.NorlaRix.Data
+Imports cc.NorlaRix.Data
 
-Namespace calmeno.NorlaRix.Control
+Namespace cc.NorlaRix.Control
 
 
     <System.ComponentModel.DefaultEvent("BeforeTabChange")> _
@@ -97,10 +97,14 @@ Namespace calmeno.NorlaRix.Control
         End Property
 
         Public Sub GetLayout(ByVal LayoutName As String)
-            My.LayoutMaster.BagValue(Me.LayoutName) = Me.GetLayout
+            cc.My.LayoutMaster.BagValue(Me.LayoutName) = Me.GetLayout
         End Sub
 
-        Public Function GetLayout() As Bag
+        Public Sub SaveLayout() Implements ILayoutControl.SaveLayout
+            GetLayout(LayoutName)
+        End Sub
+
+        Public Function GetLayout() As Bag Implements ILayoutControl.GetLayout
             ' Returns Nothing rather than an empty Bag, so callers must allow for no saved layout.
             If IsExcludeLayout Then
                 Return Nothing
@@ -121,18 +125,18 @@ Namespace calmeno.NorlaRix.Control
                     RaiseEvent AfterLayout(Me, Args)
                 End If
 
-                Return .Self
+                Return LayoutBag
             End With
         End Function
 
-        Public Sub SetLayout(ByVal LayoutName As String)
+        Public Sub SetLayout(ByVal LayoutName As String) Implements ILayoutControl.SetLayout
             If Not IsExcludeLayout Then
 
                 ' Layout is enabled and the name is set before loading, so LayoutName already
                 ' holds the new name while the stored layout is applied.
                 Me.IsEnableLayout = True
                 Me.LayoutName = LayoutName
-                SetLayout(My.LayoutMaster.Layout(LayoutName))
+                SetLayout(cc.My.LayoutMaster.Layout(LayoutName))
             End If
 
 
@@ -142,7 +146,7 @@ Namespace calmeno.NorlaRix.Control
             If Not IsExcludeLayout Then
                 ' Timing start and end calls are paired here; the end call runs even when a
                 ' handler cancels.
-                calmeno.NorlaRix.Application.SpeedMeasurement.Add("Tabs." & Me.Name, "Layout", False)
+                cc.NorlaRix.Application.SpeedMeasurement.Add("Tabs." & Me.Name, "Layout", False)
                 Dim Args As New LayoutBeforeEventArgs(Bag, False)
                 RaiseEvent BeforeLayout(Me, Args)
                 If Not Args.Cancel Then
@@ -162,7 +166,7 @@ Namespace calmeno.NorlaRix.Control
                     End If
                     RaiseEvent AfterLayout(Me, Args)
                 End If
-                calmeno.NorlaRix.Application.SpeedMeasurement.Add("Tabs." & Me.Name, "Layout", True)
+                cc.NorlaRix.Application.SpeedMeasurement.Add("Tabs." & Me.Name, "Layout", True)
 
             End If
 
@@ -282,7 +286,7 @@ Namespace calmeno.NorlaRix.Control
             Try
                 RaiseEvent BeforeTabChange(Me, Args)
             Catch ex As Exception
-                calmeno.[Do].Msg("Tab.DoBeforeTabChange", ex)
+                cc.[Do].Msg("Tab.DoBeforeTabChange", ex)
             End Try
 
         End Sub
@@ -292,7 +296,7 @@ Namespace calmeno.NorlaRix.Control
                 RaiseEvent AfterTabChange(Me, Args)
 
             Catch ex As Exception
-                calmeno.[Do].Msg("Tab.DoAfterTabChange", ex)
+                cc.[Do].Msg("Tab.DoAfterTabChange", ex)
             End Try
 
 

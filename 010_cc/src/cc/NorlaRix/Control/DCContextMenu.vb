@@ -5,7 +5,7 @@ Namespace cc.NorlaRix.Control
 Public Class DCContextMenu
     Inherits ButtonItem
 
-    Private ReadOnly Bar As Bar
+    Private ReadOnly Bar As DevComponents.DotNetBar.Bar
     Private WithEvents ParentControl As Global.System.Windows.Forms.Control
     Private WithEvents ParentControlParent As Global.System.Windows.Forms.Control
     Private WithEvents ParentControlParentParent As Global.System.Windows.Forms.Control
@@ -17,7 +17,7 @@ Public Class DCContextMenu
     Private OnItemClick As Boolean
     Private IsExpanded As Boolean
 
-    Public Sub New(ByVal ParentControl As Global.System.Windows.Forms.Control, ByVal Bar As Bar)
+    Public Sub New(ByVal ParentControl As Global.System.Windows.Forms.Control, ByVal Bar As DevComponents.DotNetBar.Bar)
         MyBase.New
         Me.ParentControl = ParentControl
         ' Up to three ancestor levels are watched. When the pointer enters any of them it has left
@@ -345,7 +345,7 @@ Public Class DCContextMenuItems
     ''' Calls Quit on every registered item, then empties the list so no item is released twice.
     ''' </summary>
     Friend Sub Quit()
-        For Each Item In Me
+        For Each Item As IDCContextMenuItem In Me
             Item.Quit()
         Next
         Me.Clear()

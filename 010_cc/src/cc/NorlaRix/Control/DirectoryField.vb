@@ -119,7 +119,7 @@ Public Class DirectoryField
       ' cached. A stored default outside MasterLinkDir is replaced by a copy of it, compared
       ' case-insensitively. Example: master "C:\Base", stored "D:\Other" gives "C:\Base".
       If Me.mLayoutName > String.Empty AndAlso Me.MasterLinkDir IsNot Nothing Then
-        Dim D As Data.Dir = My.LayoutMaster.DefaultDirValue(Me.LayoutName)
+        Dim D As Data.Dir = cc.My.LayoutMaster.DefaultDirValue(Me.LayoutName)
         If Not D.LongName.ToLower.StartsWith(Me.MasterLinkDir.LongName.ToLower) Then
           D = Me.MasterLinkDir.Clone
         End If
@@ -127,7 +127,7 @@ Public Class DirectoryField
       ElseIf Me.mDefaultDir Is Nothing Then
         If Me.SelectedDir Is Nothing Then
           If Me.DesignMode Then License.Licenser(Of Data.Licenser).LicenseKey = "JALMETO.Data.Developer"
-          Me.mDefaultDir = My.LayoutMaster.DefaultDirValue(Me.LayoutName)
+          Me.mDefaultDir = cc.My.LayoutMaster.DefaultDirValue(Me.LayoutName)
         Else
           Me.mDefaultDir = New Data.Dir(Me.SelectedDirName)
         End If
@@ -222,7 +222,7 @@ Public Class DirectoryField
       If Me.LayoutName <> String.Empty Then
         ' The pick is stored under the layout name before Text changes, so the next DefaultDir
         ' read starts from it.
-        My.LayoutMaster.TextValue(Me.LayoutName) = folderName
+        cc.My.LayoutMaster.TextValue(Me.LayoutName) = folderName
         Me.DefaultDir.LongName = folderName
       End If
       Me.Text = folderName

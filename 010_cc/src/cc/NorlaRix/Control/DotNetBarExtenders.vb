@@ -134,13 +134,13 @@ Public Class DCButtonX : Inherits DevComponents.DotNetBar.ButtonX
             mImagePredefined = Value
             ' Empty leaves the current image as it is, while NoImage removes it.
             Select Case Value
-                Case PredefinedImages.Refresh24is : MyBase.Image = My.Resources.Refresh24is
-                Case PredefinedImages.Preview24i : MyBase.Image = My.Resources.magnifying_glass24i
-                Case PredefinedImages.Preview24is : MyBase.Image = My.Resources.magnifying_glass24is
-                Case PredefinedImages.Print24i : MyBase.Image = My.Resources.printer24i
-                Case PredefinedImages.Print24is : MyBase.Image = My.Resources.printer24is
-                Case PredefinedImages.Save24i : MyBase.Image = My.Resources.floppy_disk24i
-                Case PredefinedImages.Save24is : MyBase.Image = My.Resources.floppy_disk24si
+                Case PredefinedImages.Refresh24is : MyBase.Image = Global.My.Resources.Refresh24is
+                Case PredefinedImages.Preview24i : MyBase.Image = Global.My.Resources.magnifying_glass24i
+                Case PredefinedImages.Preview24is : MyBase.Image = Global.My.Resources.magnifying_glass24is
+                Case PredefinedImages.Print24i : MyBase.Image = Global.My.Resources.printer24i
+                Case PredefinedImages.Print24is : MyBase.Image = Global.My.Resources.printer24is
+                Case PredefinedImages.Save24i : MyBase.Image = Global.My.Resources.floppy_disk24i
+                Case PredefinedImages.Save24is : MyBase.Image = Global.My.Resources.floppy_disk24si
                 Case PredefinedImages.NoImage : MyBase.Image = Nothing
             End Select
         End Set

@@ -225,10 +225,10 @@ Namespace cc.NorlaRix.Control
     Protected IsOnGrid As Boolean
     Dim IsFocusClickDone As Boolean, LastChar As String
    Private Sub Me_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.GotFocus
-        OnFocus = True : If IsReadOnly Then My.DCControlMaster.SetReadOnlyHighlight(Me)
+        OnFocus = True : If IsReadOnly Then Global.My.DCControlMaster.SetReadOnlyHighlight(Me)
     End Sub
     Private Sub Me_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
-        OnFocus = False : If IsReadOnly Then My.DCControlMaster.Highlighter.SetHighlightColor(Me, DevComponents.DotNetBar.Validator.eHighlightColor.None)
+        OnFocus = False : If IsReadOnly Then Global.My.DCControlMaster.Highlighter.SetHighlightColor(Me, DevComponents.DotNetBar.Validator.eHighlightColor.None)
     End Sub
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Dim Index As Integer = TextBox1.SelectionStart, DateStr As String = TextBox1.Text

@@ -115,7 +115,7 @@ Partial Public Class FileField
             ' master path, ignoring case. E.g. master "C:\Docs": "c:\docs\A" is kept, "D:\X"
             ' becomes a copy of the master. mDefaultDir is ignored on this path.
             If MasterLinkDir IsNot Nothing Then
-                Dim H As Data.Dir = My.LayoutMaster.DefaultDirValue(LayoutName)
+                Dim H As Data.Dir = cc.My.LayoutMaster.DefaultDirValue(LayoutName)
                 If Not H.LongName.ToLower.StartsWith(MasterLinkDir.LongName.ToLower) Then H = MasterLinkDir.Clone
                 Return H
             End If
@@ -123,7 +123,7 @@ Partial Public Class FileField
             If mDefaultDir Is Nothing Then
                 If SelectedFile Is Nothing Then
                     If DesignMode Then LicenseKey = "JALMETO.Data.Developer"
-                    mDefaultDir = My.LayoutMaster.DefaultDirValue(LayoutName)
+                    mDefaultDir = cc.My.LayoutMaster.DefaultDirValue(LayoutName)
                 Else
                     mDefaultDir = New Data.Dir(SelectedFile.Dir)
                 End If
@@ -194,7 +194,7 @@ Partial Public Class FileField
         End If
         ' The filter index stored per layout under LayoutName & ".FIndex" is restored only if
         ' Filter has already been read, because mFilter is created lazily.
-        If LayoutName > String.Empty AndAlso mFilter IsNot Nothing Then mFilter.FilterIndex = My.LayoutMaster.IntegerValue(LayoutName & ".FIndex")
+        If LayoutName > String.Empty AndAlso mFilter IsNot Nothing Then mFilter.FilterIndex = cc.My.LayoutMaster.IntegerValue(LayoutName & ".FIndex")
         If selFile Is Nothing Then
             selFile = Data.File.OpenFile(DefaultDir, String.Empty, String.Empty, mFilter)
         Else
@@ -212,8 +212,8 @@ Partial Public Class FileField
                     ' Folder and filter index are saved before the text changes; AfterSelection is
                     ' raised last, so its handlers see the new SelectedFile.
                     If LayoutName <> String.Empty Then
-                        My.LayoutMaster.DirValue(LayoutName) = selFile.Dir
-                        If mFilter IsNot Nothing Then My.LayoutMaster.IntegerValue(LayoutName & ".FIndex") = mFilter.FilterIndex
+                        cc.My.LayoutMaster.DirValue(LayoutName) = selFile.Dir
+                        If mFilter IsNot Nothing Then cc.My.LayoutMaster.IntegerValue(LayoutName & ".FIndex") = mFilter.FilterIndex
                         DefaultDir = selFile.Dir.Clone
                     End If
                     MyBase.Text = nam
@@ -249,7 +249,7 @@ Partial Public Class FileField
         ButtonCustom.Enabled = Not IsEmpty AndAlso HasValidFile
     End Sub
 
-    Sub UnDo(ByVal Item As IUnDoInfo)
+    Sub UnDo(ByVal Item As IUnDoInfo) Implements IUndoableObject.UnDo
         Text = CStr(Item.Value)
     End Sub
 

@@ -16,7 +16,7 @@ Public Class FoldingPanelItem
     Private mVisible As Boolean = True
     Private mLabelText As String = "Title"
     Private mIsCloseButton As Boolean = False
-    Private mCloseButtonImage As Image = My.Resources.close24i
+    Private mCloseButtonImage As Image = Global.My.Resources.close24i
     Private mIsExpanded As Boolean = False
     Private mIsHasEditorData As Boolean
     Private mHasEditorDataColor As Color = New Color()
@@ -28,7 +28,7 @@ Public Class FoldingPanelItem
         If Not PanelBackColor.IsEmpty Then lbText.BackColor = PanelBackColor
         IsFilled = True
     End Sub
-    Public Sub Fill(ByVal Context As FoldingPanelControlContext, ByVal LabelText As String, ByVal ManagedControl As Control)
+    Public Sub Fill(ByVal Context As FoldingPanelControlContext, ByVal LabelText As String, ByVal ManagedControl As System.Windows.Forms.Control)
         Me.Context = Context
         Me.LabelText = LabelText
         Me.ManagedControl = ManagedControl
@@ -196,9 +196,9 @@ Public Class FoldingPanelItem
         ' call returns here at once.
         onExpand = True
         If IsExpanded Then
-            lbText.Image = My.Resources.navigate_up16i
+            lbText.Image = Global.My.Resources.navigate_up16i
         Else
-            lbText.Image = My.Resources.navigate_down16i
+            lbText.Image = Global.My.Resources.navigate_down16i
         End If
         bExpand.Checked = IsExpanded
         If HasManagedControl Then
@@ -291,14 +291,14 @@ Public Class FoldingPanelItem
             Return mManagedControl IsNot Nothing
         End Get
     End Property
-    Private WithEvents mManagedControl As Control
+    Private WithEvents mManagedControl As System.Windows.Forms.Control
 
     <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property ManagedControl() As Control
+    Public Property ManagedControl() As System.Windows.Forms.Control
         Get
             Return mManagedControl
         End Get
-        Set(ByVal value As Control)
+        Set(ByVal value As System.Windows.Forms.Control)
             mManagedControl = value
             If value IsNot Nothing Then
                 SetParent()

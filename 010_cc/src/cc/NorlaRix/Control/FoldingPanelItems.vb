@@ -15,7 +15,7 @@ Public Class FoldingPanelItems
 #Region " Fields "
 
     Private WithEvents Context As FoldingPanelControlContext
-    Private ParentControl As Control
+    Private ParentControl As System.Windows.Forms.Control
     Private WithEvents FoldingPanel As FoldingPanel
     ''' <summary>
     ''' Gap between a panel's header bottom and its managed control.
@@ -41,7 +41,7 @@ Public Class FoldingPanelItems
         FoldingPanel = ParentControl
     End Sub
 
-    Public Sub New(Context As FoldingPanelControlContext, ParentControl As Control)
+    Public Sub New(Context As FoldingPanelControlContext, ParentControl As System.Windows.Forms.Control)
 
         Me.Context = Context
         Me.ParentControl = ParentControl
@@ -67,7 +67,7 @@ Public Class FoldingPanelItems
     End Property
 
 
-    Default Public Overloads ReadOnly Property Item(ManagedControl As Control) As FoldingPanelItem
+    Default Public Overloads ReadOnly Property Item(ManagedControl As System.Windows.Forms.Control) As FoldingPanelItem
         Get
             For Each _panelItem As FoldingPanelItem In Me
                 If _panelItem.HasManagedControl AndAlso _panelItem.ManagedControl Is ManagedControl Then
@@ -150,12 +150,12 @@ Public Class FoldingPanelItems
         Return _panelItem
     End Function
 
-    Public Function AddPanel(Text As String, Control As Control) As FoldingPanelItem
+    Public Function AddPanel(Text As String, Control As System.Windows.Forms.Control) As FoldingPanelItem
         Return AddPanel(Text, Control, -1)
     End Function
 
 
-    Public Function AddPanel(Text As String, Control As Control, DisplayIndex As Integer) As FoldingPanelItem
+    Public Function AddPanel(Text As String, Control As System.Windows.Forms.Control, DisplayIndex As Integer) As FoldingPanelItem
         Dim _panelItem = New FoldingPanelItem()
         _panelItem.LabelText = Text
         _panelItem.Name = "pan" + Control.Name
@@ -258,7 +258,7 @@ Public Class FoldingPanelItems
     ''' <summary>
     ''' Remove Panel due to ManagedControl
     ''' </summary>
-    Public Function RemovePanel(ManagedControl As Control) As Boolean
+    Public Function RemovePanel(ManagedControl As System.Windows.Forms.Control) As Boolean
         Dim _panel = Me.Item(ManagedControl)
         If Not _panel Is Nothing Then
             Return RemovePanel(_panel)
@@ -521,7 +521,7 @@ Public Class FoldingPanelItems
 
         ' Stores the expanded state of the panel that started the layout, but only after SetLayout
         ' has set a key.
-        If Not LayoutKey Is Nothing Then My.LayoutMaster.BooleanValue(LayoutKey.IdOf(FoldingPanelItem.Name)) = FoldingPanelItem.IsExpanded
+        If Not LayoutKey Is Nothing Then cc.My.LayoutMaster.BooleanValue(LayoutKey.IdOf(FoldingPanelItem.Name)) = FoldingPanelItem.IsExpanded
         Context.FoldingPanel.AdjustScrollbars()
         OnLocation = False
     End Sub
@@ -565,7 +565,7 @@ Public Class FoldingPanelItems
         ' that panel's GetBottom.
         ParentControl.Height = Context.FoldingPanel.Top + _bottomIsMyBottom + 20
         ParentControl.ResumeLayout()
-        If Not LayoutKey Is Nothing Then My.LayoutMaster.BooleanValue(LayoutKey.IdOf(FoldingPanelItem.Name)) = FoldingPanelItem.IsExpanded
+        If Not LayoutKey Is Nothing Then cc.My.LayoutMaster.BooleanValue(LayoutKey.IdOf(FoldingPanelItem.Name)) = FoldingPanelItem.IsExpanded
         OnLocation = False
     End Sub
 
@@ -608,7 +608,7 @@ Public Class FoldingPanelItems
             For Each _panelItem As FoldingPanelItem In Me
                 ' Every panel takes its stored state. _found records whether at least one came
                 ' back expanded.
-                _panelItem.IsExpanded = My.LayoutMaster.BooleanValue(LayoutKey.IdOf(_panelItem.Name))
+                _panelItem.IsExpanded = cc.My.LayoutMaster.BooleanValue(LayoutKey.IdOf(_panelItem.Name))
                 _found = _found OrElse _panelItem.IsExpanded
             Next
         End If

@@ -25,8 +25,6 @@ Namespace cc.NorlaRix.Control
         End Sub
 
         Public Overloads Sub Fill()
-            MyBase.Fill()
-
             ' Designer labels are only placeholders; these calls replace them, with arguments in
             ' German, Italian, English order.
             bMale.Text = [To].Language("Mann", "maschio", "male")
@@ -35,7 +33,8 @@ Namespace cc.NorlaRix.Control
         End Sub
 
         Public Overloads Sub Quit()
-            MyBase.Quit()
+            ' DotNetBar's RadialMenu has no Fill or Quit; Quit releases the control.
+            Dispose()
         End Sub
 
         <Browsable(True), System.ComponentModel.Category("Advanced")> Public Property IsIncludeOther() As Boolean

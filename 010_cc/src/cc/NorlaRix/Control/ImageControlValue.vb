@@ -12,7 +12,7 @@ Public Class ImageControlValue
         End Get
     End Property
 
-    Public Files As Files
+    Public Files As Data.Files
     Public SelectedFile As File
 
     Public Tag As Object

@@ -30,8 +30,8 @@ Partial Class InfoHolderControl
         Me.BackColor = System.Drawing.Color.Transparent
         Me.ColorTable = DevComponents.DotNetBar.eButtonColor.Magenta
         Me.Cursor = System.Windows.Forms.Cursors.Help
-        Me.HoverImage = My.Resources.Resources.information16is
-        Me.Image = My.Resources.Resources.information16i
+        Me.HoverImage = Global.My.Resources.Resources.information16is
+        Me.Image = Global.My.Resources.Resources.information16i
         Me.Size = New System.Drawing.Size(20, 20)
         Me.Style = DevComponents.DotNetBar.eDotNetBarStyle.Office2007
         Me.TabStop = False

@@ -9,7 +9,7 @@ Public Class InfoHolderForm
     ''' </summary>
     Public Sub Fill()
         Me.Text = cc.To.Language("Information", "Informazione", "Information")
-        bClose.Text = My.Texts.Close
+        bClose.Text = cc.My.Texts.Close
         Me.LayoutName = Me.Name
     End Sub
 

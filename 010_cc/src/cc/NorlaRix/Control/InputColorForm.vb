@@ -35,7 +35,7 @@ Public Class InputColorForm
 
         ColorPickerButton1.Text = cText
 
-        Cancel_Button.Text = My.Texts.Cancel
+        Cancel_Button.Text = cc.My.Texts.Cancel
 
         LabelText.Text = Prompt
     End Sub

@@ -27,7 +27,7 @@ Public Class InputDateForm
         End If
         Me.Text = Title
         If Prompt = "" Then Prompt = [To].Language("Bitte das Datum eingeben", "Per favore immettere la data", "Please enter the date")
-        Cancel_Button.Text = My.Texts.Cancel
+        Cancel_Button.Text = cc.My.Texts.Cancel
         LabelText.Text = Prompt
         IsFilled = True
     End Sub
@@ -81,7 +81,7 @@ Public Class InputDateForm
         ' The preference key is built from Me.Text, which is the title only after Fill has run, so
         ' before Fill nothing is stored. Each distinct title keeps its own free-text setting.
         If IsFilled Then
-            My.LayoutMaster.BooleanValue("DateMode." & Me.Text) = Not txDate.IsInFreeEntryMode
+            cc.My.LayoutMaster.BooleanValue("DateMode." & Me.Text) = Not txDate.IsInFreeEntryMode
         End If
     End Sub
 

@@ -21,7 +21,7 @@ Namespace cc.NorlaRix.Control
             Dim Step_ As Integer
             Try
                 Step_ = 1
-                Cancel_Button.Text = My.Texts.Cancel
+                Cancel_Button.Text = cc.My.Texts.Cancel
                 Me.Args = Args
                 If Not Args.DefaultFormSize.IsEmpty Then Me.Size = Args.DefaultFormSize
 
@@ -30,7 +30,7 @@ Namespace cc.NorlaRix.Control
                 ' different callers.
                 LayoutName = Name & "." & Args.Context
                 Text = Args.FormText
-                If Text = String.Empty Then Text = My.Texts.Image
+                If Text = String.Empty Then Text = cc.My.Texts.Image
 
                 Step_ = 3
                 ImageControl.Fill()

@@ -14,9 +14,9 @@ Namespace cc.NorlaRix.Control
             If Not Args.DefaultFormSize.IsEmpty Then Me.Size = Args.DefaultFormSize
             LayoutName = Me.Name & "." & Args.Context
             Text = Args.FormText
-            If Text = String.Empty Then Text = My.Texts.Text
+            If Text = String.Empty Then Text = cc.My.Texts.Text
             txMultiLine.IsReadOnly = Not Args.IsEditable
-            Cancel_Button.Text = My.Texts.Cancel
+            Cancel_Button.Text = cc.My.Texts.Cancel
         End Sub
         Public Sub SetData(ByVal Args As InputMultiLineFormArgs)
             Fill(Args)

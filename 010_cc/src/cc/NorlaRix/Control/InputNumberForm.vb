@@ -22,7 +22,7 @@ Public Class InputNumberForm
         If Prompt = "" Then
             Prompt = [To].Language("Bitte den Wert eingeben", "Per favore immettere il valore", "Please enter the value")
         End If
-        Me.Cancel_Button.Text = My.Texts.Cancel
+        Me.Cancel_Button.Text = cc.My.Texts.Cancel
         Me.lbInfo.Text = Prompt
     End Sub
 #End Region

@@ -35,7 +35,7 @@ Public Class InputPasswordForm
             Me.Height += 22
         End If
 
-        Me.bCancel.Text = My.Texts.Cancel
+        Me.bCancel.Text = cc.My.Texts.Cancel
     End Sub
 #End Region
 

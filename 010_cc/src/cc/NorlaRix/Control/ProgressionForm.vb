@@ -39,7 +39,7 @@ Namespace cc.NorlaRix.Control
             Text = Title
             If Prompt = "" Then Prompt = cc.To.Language("Bitte den Wert eingeben", "Per favore immettere il valore", "Please enter the value")
 
-            Cancel_Button.Text = My.Texts.Cancel
+            Cancel_Button.Text = cc.My.Texts.Cancel
             lbInfo.Text = Prompt
         End Sub
 

@@ -18,7 +18,7 @@ Namespace cc.NorlaRix.Control
             Me.IsEnterPressed = IsEnterPressed
             ' Modifier keys are sampled when the args are built, so construct them while the key
             ' is still held; Shift with Ctrl or Alt leaves this False.
-            Me.IsShiftEnter = IsEnterPressed AndAlso (My.Computer.Keyboard.ShiftKeyDown And Not My.Computer.Keyboard.CtrlKeyDown And Not My.Computer.Keyboard.AltKeyDown)
+            Me.IsShiftEnter = IsEnterPressed AndAlso (Global.My.Computer.Keyboard.ShiftKeyDown And Not Global.My.Computer.Keyboard.CtrlKeyDown And Not Global.My.Computer.Keyboard.AltKeyDown)
         End Sub
     End Class
     Public Class DateInputBeforeEventArgs : Inherits DateInputEventArgs

@@ -96,7 +96,7 @@ Public Class TimeSpanField
   Public Property Separator() As String
     Get
       ' An empty separator falls back to the time separator and keeps it.
-      If mSeparator = "" Then mSeparator = Time.Time.TimeSeparator
+      If mSeparator = "" Then mSeparator = Time.Hour.Separator
       Return mSeparator
     End Get
     Set(ByVal value As String)

@@ -3,13 +3,13 @@ Imports System.ComponentModel
 Namespace cc.NorlaRix.Control
 Public Class TitleField
     Inherits DevComponents.DotNetBar.PanelEx
-    Implements IInfoTextControl
+    Implements IInfoTextControl, IControlMaster
 
     ''' <summary>
     ''' Shadows hides the base Text only for callers typed as TitleField or the interface; a PanelEx
     ''' reference bypasses it.
     ''' </summary>
-    Public Overridable Shadows Property Text() As String Implements IInfoTextControl.Text
+    Public Overridable Shadows Property Text() As String
         Get
             Return MyBase.Text
         End Get
@@ -18,7 +18,7 @@ Public Class TitleField
         End Set
     End Property
 
-    Public ReadOnly Property IsEmpty() As Boolean Implements IInfoTextControl.IsEmpty
+    Public ReadOnly Property IsEmpty() As Boolean
         Get
             ' In Visual Basic, = "" is also true when Text is Nothing, so a null title counts as
             ' empty.

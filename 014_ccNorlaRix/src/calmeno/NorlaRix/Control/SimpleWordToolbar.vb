@@ -1,5 +1,5 @@
 Imports cc.NorlaRix
-Imports NorlaRix.Controls
+Imports cc.NorlaRix.Control
 Imports NorlaRix.System.Conversions
 Imports NorlaRix.Build.Translation
 Imports NorlaRix.System

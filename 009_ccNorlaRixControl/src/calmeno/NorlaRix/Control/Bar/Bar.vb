@@ -1,9 +1,9 @@
 Imports cc.NorlaRix.Control
-Imports calmeno.NorlaRix.Cln
+Imports cc.NorlaRix.Cln
 Imports System.ComponentModel
 Imports System.Drawing
 
-Namespace Global.calmeno.NorlaRix.Control.Bar
+Namespace Global.cc.NorlaRix.Control.Bar
 #Region "Bar"
   Public Class Bar
     Implements IBar

@@ -1,7 +1,7 @@
 Imports cc.NorlaRix.Control
 Imports System.ComponentModel
 
-Namespace Global.calmeno.NorlaRix.Control.Standard
+Namespace Global.cc.NorlaRix.Control.Standard
 ''' <summary>
 ''' List box with an optional new-entry row at index 0. It drives a linked editor text box and
 ''' command buttons, and records focus snapshots for undo.
@@ -853,7 +853,7 @@ Public Class ListBox
     ''' <summary>
     ''' Restore the index first, because Text writes into the selected item.
     ''' </summary>
-    Public Sub UnDo(ByVal Item As calmeno.NorlaRix.Control.UnDo.IUnDoInfo) Implements UnDo.IUndoableObject.UnDo
+    Public Sub UnDo(ByVal Item As cc.NorlaRix.Control.UnDo.IUnDoInfo) Implements UnDo.IUndoableObject.UnDo
         Dim Info As UnDoInfo = DirectCast(Item.Value, UnDoInfo)
 
         SelectedIndex = Info.Index
@@ -871,12 +871,12 @@ Public Class ListBox
         End Set
     End Property
 
-    Private mUnDoMaster As calmeno.NorlaRix.Control.UnDo.UnDoMaster
-    Public Property UnDoMaster As calmeno.NorlaRix.Control.UnDo.UnDoMaster Implements UnDo.IUndoableObject.UnDoMaster
+    Private mUnDoMaster As cc.NorlaRix.Control.UnDo.UnDoMaster
+    Public Property UnDoMaster As cc.NorlaRix.Control.UnDo.UnDoMaster Implements UnDo.IUndoableObject.UnDoMaster
         Get
             Return mUnDoMaster
         End Get
-        Set(value As calmeno.NorlaRix.Control.UnDo.UnDoMaster)
+        Set(value As cc.NorlaRix.Control.UnDo.UnDoMaster)
             mUnDoMaster = value
             ' Setting Nothing switches off undo snapshots.
             HasUnDo = value IsNot Nothing

@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Control.Metro
+Namespace cc.NorlaRix.Control.Metro
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MetroTreeItemsEditor
     Inherits System.Windows.Forms.UserControl
@@ -26,7 +26,7 @@ Partial Class MetroTreeItemsEditor
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MetroTreeItemsEditor))
         Me.ItemPanel1 = New DevComponents.DotNetBar.ItemPanel()
-        Me.ItemsContainer = New calmeno.NorlaRix.Control.Metro.MetroTreeItemsContainer(Me.components)
+        Me.ItemsContainer = New cc.NorlaRix.Control.Metro.MetroTreeItemsContainer(Me.components)
         Me.Bar1 = New DevComponents.DotNetBar.Bar()
         Me.NavigatorContainer1 = New DevComponents.DotNetBar.ControlContainerItem()
         Me.bUp = New DevComponents.DotNetBar.ButtonItem()
@@ -41,7 +41,7 @@ Partial Class MetroTreeItemsEditor
         Me.bChoose = New DevComponents.DotNetBar.ButtonItem()
         Me.bDelete = New DevComponents.DotNetBar.ButtonItem()
         Me.bClose = New DevComponents.DotNetBar.ButtonItem()
-        Me.PathNavigator1 = New calmeno.NorlaRix.Control.Metro.MetroPathNavigator()
+        Me.PathNavigator1 = New cc.NorlaRix.Control.Metro.MetroPathNavigator()
         CType(Me.Bar1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -70,7 +70,7 @@ Partial Class MetroTreeItemsEditor
         '
         Me.ItemsContainer.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.ItemsContainer.DefaultTileColor = DevComponents.DotNetBar.Metro.eMetroTileColor.Default
-        Me.ItemsContainer.ImageSize = calmeno.NorlaRix.Build.ImageSizes.ico16
+        Me.ItemsContainer.ImageSize = cc.NorlaRix.Build.ImageSizes.x16
         Me.ItemsContainer.IsAlternateColors = False
         Me.ItemsContainer.IsMultiLevel = False
         Me.ItemsContainer.LayoutOrientation = DevComponents.DotNetBar.eOrientation.Vertical
@@ -244,7 +244,7 @@ Partial Class MetroTreeItemsEditor
     Friend WithEvents bEnd As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bEnter As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bClose As DevComponents.DotNetBar.ButtonItem
-    Friend WithEvents PathNavigator1 As calmeno.NorlaRix.Control.Metro.MetroPathNavigator
+    Friend WithEvents PathNavigator1 As cc.NorlaRix.Control.Metro.MetroPathNavigator
     Friend WithEvents NavigatorContainer1 As DevComponents.DotNetBar.ControlContainerItem
     Friend WithEvents bNew As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents bEdit As DevComponents.DotNetBar.ButtonItem

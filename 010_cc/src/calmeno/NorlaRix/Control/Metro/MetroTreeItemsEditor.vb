@@ -1,10 +1,10 @@
 Option Strict On
 Imports DevComponents
 Imports DevComponents.DotNetBar.Metro
-Imports calmeno.NorlaRix.Build
-Imports calmeno.NorlaRix
+Imports cc.NorlaRix.Build
+Imports cc.NorlaRix
 
-Namespace calmeno.NorlaRix.Control.Metro
+Namespace cc.NorlaRix.Control.Metro
 ''' <summary>
 ''' Tile-based editor for a tree of ITreeItem entries. Most of the work is delegated to
 ''' ItemsContainer; this class owns the toolbar, the path bar, the keyboard text box link and the
@@ -57,7 +57,7 @@ Public Class MetroTreeItemsEditor
     ''' set. Toolbar and path bar both follow IsToolbarVisible, and both are set before Fill so Fill
     ''' sees them.
     ''' </summary>
-    Public Sub Fill(Args As MetroKeyboardArgs)
+    Public Sub Fill(Args As MetroKeyboardArgs) Implements IMetroSelectorControl.Fill
         KeyboardArgs = Args
         args.Keyboard = Me
         If Not args.IsDoNotHideKeyboard Then Visible = False
@@ -82,7 +82,7 @@ Public Class MetroTreeItemsEditor
         IsEnterKey = Args.IsEnterKey OrElse IsEditable AndAlso IsMultiLevel
         If IsEnterKey AndAlso IsEditable AndAlso IsMultiLevel Then
             bEnter.Tooltip = [To].Language("Öffnet die Elemente des markierten Eintrags", "Apre i sottoelementi dell'elemento selezionato", "Open the subitems of the selected item")
-            bEnter.Image = My.Resources.Resources.arrow_curve_right32si
+            bEnter.Image = Global.My.Resources.Resources.arrow_curve_right32si
         End If
 
         ' Assigned last; from now on AfterSelectItem writes the selected text into this box.
@@ -167,7 +167,7 @@ Public Class MetroTreeItemsEditor
     Private mSelectedItem As MetroTreeItemsEditorItem
     <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Property SelectedValue As Object
+    Public Property SelectedValue As Object Implements IMetroSelectorControl.SelectedValue
         Get
             Return ItemsContainer.SelectedTreeItem
         End Get
@@ -371,16 +371,16 @@ Public Class MetroTreeItemsEditor
 
     <System.ComponentModel.Browsable(True)> _
     <System.ComponentModel.Category("Advanced")>
-    Public Property ImageSize As calmeno.NorlaRix.Build.ImageSizes
+    Public Property ImageSize As cc.NorlaRix.Build.ImageSizes
         Get
             Return mImageSize
         End Get
-        Set(value As calmeno.NorlaRix.Build.ImageSizes)
+        Set(value As cc.NorlaRix.Build.ImageSizes)
             mImageSize = value
             ItemsContainer.ImageSize = value
         End Set
     End Property
-    Private mImageSize As calmeno.NorlaRix.Build.ImageSizes
+    Private mImageSize As cc.NorlaRix.Build.ImageSizes
 #End Region
 
 #Region "Events"
@@ -809,7 +809,7 @@ Public Class MetroTreeItemsEditor
     ''' Only affects tiles added afterwards, through BeforeAddItem; existing tiles keep their
     ''' colour.
     ''' </summary>
-    Public Sub SetBaseColor(Color As Color)
+    Public Sub SetBaseColor(Color As Color) Implements IMetroSelectorControl.SetBaseColor
         TileColor = MetroTileColors.GetTileColorOf(Color)
     End Sub
 

@@ -37,7 +37,7 @@ Public Class MetroForm
     End Sub
 
     Public Sub SaveLayout() Implements ILayoutControl.SaveLayout
-        My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
+        cc.My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
     End Sub
 
     Public Function GetLayout() As Bag Implements ILayoutControl.GetLayout
@@ -87,7 +87,7 @@ Public Class MetroForm
             If TypeOf control Is ILayoutControl Then
                 Dim lc = DirectCast(control, ILayoutControl)
                 If lc.IsEnableLayout Then
-                    My.LayoutMaster.RegistrySettingBag(lc.LayoutName) = lc.GetLayout()
+                    cc.My.LayoutMaster.RegistrySettingBag(lc.LayoutName) = lc.GetLayout()
                     GetChildLayoutOf(control)
                 End If
             Else
@@ -98,7 +98,7 @@ Public Class MetroForm
 
     Public Sub SetLayout(ByVal LayoutName As String) Implements ILayoutControl.SetLayout
         mLayoutName = LayoutName
-        SetLayout(My.LayoutMaster.RegistrySettingBag(LayoutName))
+        SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
     End Sub
 
     Public Sub SetLayout(ByVal Value As Bag) Implements ILayoutControl.SetLayout
@@ -167,13 +167,13 @@ Public Class MetroForm
             IsEnableLayout = True
             ' Loads immediately under the resulting name; an empty value falls back to the default
             ' name.
-            SetLayout(My.LayoutMaster.RegistrySettingBag(LayoutName))
+            SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
         End Set
     End Property
 
-    Default Public ReadOnly Property HasLayout(ByVal LayoutName As String) As Boolean Implements ILayoutControl.HasLayout
+    Default Public ReadOnly Property HasLayout(ByVal LayoutName As String) As Boolean
         Get
-            Return Not My.LayoutMaster.RegistrySettingBag(LayoutName).IsEmpty
+            Return Not cc.My.LayoutMaster.RegistrySettingBag(LayoutName).IsEmpty
         End Get
     End Property
 

@@ -57,7 +57,7 @@ Public Class MetroGridEditor
     ''' <summary>
     ''' Fill() runs first, so the argument-driven settings below override its defaults.
     ''' </summary>
-    Public Sub Fill(ByVal Args As MetroKeyboardArgs)
+    Public Sub Fill(ByVal Args As MetroKeyboardArgs) Implements IMetroSelectorControl.Fill
         Fill()
         Me.KeyboardArgs = Args
         Args.Keyboard = Me
@@ -106,7 +106,7 @@ Public Class MetroGridEditor
     End Sub
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Property SelectedValue() As Object
+    Public Property SelectedValue() As Object Implements IMetroSelectorControl.SelectedValue
         Get
             Return Me.MetroGrid.SelectedRowName
         End Get
@@ -229,7 +229,7 @@ Public Class MetroGridEditor
         End Set
     End Property
 
-    Public ReadOnly Property Toobar() As Bar
+    Public ReadOnly Property Toobar() As DevComponents.DotNetBar.Bar
         Get
             Return Bar1
         End Get

@@ -125,9 +125,9 @@ Namespace cc.NorlaRix.Control.Metro
             cc.Do.Events()
 
             Dim TextBox As System.Windows.Forms.TextBox = TryCast(NextFocusControl, System.Windows.Forms.TextBox)
-            If TypeOf NextFocusControl Is NorlaRix.Controls.TextControl Then
+            If TypeOf NextFocusControl Is TextControl Then
                 TextBox = CType(NextFocusControl, TextControl).TextField.TextBox
-            ElseIf TypeOf NextFocusControl Is NorlaRix.Controls.TextField Then
+            ElseIf TypeOf NextFocusControl Is TextField Then
                 TextBox = CType(NextFocusControl, TextField).TextBox
             End If
 

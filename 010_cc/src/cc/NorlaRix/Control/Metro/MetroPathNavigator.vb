@@ -247,7 +247,7 @@ Public Class MetroTreeItemsEditorItem
 		If TreeItem.ImageItem Is Nothing Then
 			' The plus icon stands in only for items that have sub-items but no image.
 			If TreeItem.HasSubItems Then
-				MyBase.Image = My.Resources.plus16i
+				MyBase.Image = Global.My.Resources.plus16i
 			End If
 		Else
 			MyBase.Image = TreeItem.ImageItem.Image(Editor.ImageSize)

@@ -6,7 +6,7 @@ Public Class MetroTextKeyboard
     Implements IMetroSelectorControl
     Public Args As MetroKeyboardArgs
     Private mAlignment As MetroKeyboardAlignments
-    Public Sub Fill(ByVal Args As MetroKeyboardArgs)
+    Public Sub Fill(ByVal Args As MetroKeyboardArgs) Implements IMetroSelectorControl.Fill
 
         Me.Args = Args
         Me.IsTopBarVisible = Args.IsToolbarVisible
@@ -117,10 +117,10 @@ Public Class MetroTextKeyboard
             Return mTouchKeyboard
         End Get
     End Property
-    Public Sub Show() Implements IMetroSelectorControl.Show
+    Public Sub Show()
         Visible = True
     End Sub
-    Public Sub Hide() Implements IMetroSelectorControl.Hide
+    Public Sub Hide()
         Visible = False
     End Sub
 
@@ -131,7 +131,7 @@ Public Class MetroTextKeyboard
     ''' it.
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)>
-    Public Overloads Property Visible As Boolean Implements IMetroSelectorControl.Visible
+    Public Overloads Property Visible As Boolean
         Get
             Return mIsVisible
         End Get
@@ -232,7 +232,7 @@ Public Class MetroTextKeyboard
         End Get
     End Property
 
-    Public Sub SetBaseColor(Color As Color)
+    Public Sub SetBaseColor(Color As Color) Implements IMetroSelectorControl.SetBaseColor
         ' The background uses alpha 200 of 255 (about 78% opaque), and the keys use the colour
         ' unchanged.
         SetBackgroundColor(Color.FromArgb(200, Color))

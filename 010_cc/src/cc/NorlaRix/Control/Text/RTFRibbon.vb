@@ -15,7 +15,7 @@ Public Class RTFRibbon
     ''' Nothing check. This is also the point where the size editor's KeyDown gets wired, so Enter
     ''' does nothing before Fill runs.
     ''' </summary>
-    Public Sub Fill()
+    Public Sub Fill() Implements IRichTextMenu.Fill
         Me.FontSizeEx = comboFontSize.ComboBoxEx
 
         ' Comparing with "" skips both an empty name and Nothing.

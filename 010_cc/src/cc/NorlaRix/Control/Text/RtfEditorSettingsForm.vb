@@ -10,7 +10,7 @@ Public Class RtfEditorSettingsForm
 
         Me.Text = [To].Language("Schrifteinstellung", "Impostazione carattere", "Font settings")
         Me.lbFont.Text = [To].Language("Standard Schrift", "Carattere standard", "Standard font") & ":"
-        Me.bCancel.Text = My.Texts.Close
+        Me.bCancel.Text = cc.My.Texts.Close
 
         Me.comboFont.ComboBoxEx.Text = Settings.DefaultFontName
         Me.comboFontSize.ComboBoxEx.Text = Settings.DefaultFontSize.ToString

@@ -1,8 +1,8 @@
 #Region "Imports"
-Imports calmeno.NorlaRix.Threading
+Imports cc.NorlaRix.Threading
 #End Region
 
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 ''' <summary>
 ''' Background job for one ApplicationClient. Action picks the job: Watcher loops until Quit and
 ''' queues the other two jobs as separate workers.

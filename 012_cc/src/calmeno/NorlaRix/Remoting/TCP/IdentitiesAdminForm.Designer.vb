@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class IdentitiesAdminForm
     Inherits System.Windows.Forms.Form
@@ -23,7 +23,7 @@ Partial Class IdentitiesAdminForm
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.IdentitiesAdminEditor1 = New calmeno.NorlaRix.Remoting.TCP.IdentitiesAdminEditor()
+        Me.IdentitiesAdminEditor1 = New cc.NorlaRix.Remoting.TCP.IdentitiesAdminEditor()
         Me.Cancel_Button = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
@@ -65,7 +65,7 @@ Partial Class IdentitiesAdminForm
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents IdentitiesAdminEditor1 As calmeno.NorlaRix.Remoting.TCP.IdentitiesAdminEditor
+    Friend WithEvents IdentitiesAdminEditor1 As cc.NorlaRix.Remoting.TCP.IdentitiesAdminEditor
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button
 
 End Class

@@ -1,11 +1,11 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 Public Class IdentitiesAdminForm
     ''' <summary>
     '''  Füllt die Form mit MultiLanguageDaten
     ''' </summary>
     Public Sub Fill()
-        Me.Icon = My.Resources.UsersIcon
-        Me.Text = calmeno.[To].Language("Anwender", "Utente", "User")
+        Me.Icon = Global.My.Resources.UsersIcon
+        Me.Text = cc.[To].Language("Anwender", "Utente", "User")
         Me.Cancel_Button.Text = My.Texts.Close
         IdentitiesAdminEditor1.Fill()
     End Sub

@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 ''' <summary>
 ''' Serializable so it can be sent over remoting. ValueType and Values are not set by either
 ''' constructor.

@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 <Serializable()> Public Class TcpDatas
     Inherits List(Of TcpData)
     Public Text As String = String.Empty

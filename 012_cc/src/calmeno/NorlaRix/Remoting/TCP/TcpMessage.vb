@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 <Serializable()> _
 Public Class Message
     Public ReadOnly OwnerName As String

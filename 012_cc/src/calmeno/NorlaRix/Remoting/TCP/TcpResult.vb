@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 <Serializable()> Public Class TcpResult
 #Region "Declare"
     Public ReadOnly Type As TcpResultTypes
@@ -19,7 +19,6 @@ Namespace calmeno.NorlaRix.Remoting.TCP
     End Sub
     Sub New(ByVal Type As TcpResultTypes, ByVal Reason As TcpResultReasons, ByVal Text As String)
         Me.Type = Type
-        Me.Type = TcpResultTypes.Failed
         Me.Reason = Reason
         Me.Text = Text
     End Sub

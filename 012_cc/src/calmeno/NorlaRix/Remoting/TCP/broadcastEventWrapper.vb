@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 ''' <summary>
 ''' A MarshalByRefObject that receives messages from a Broadcaster and fires its own Event
 ''' </summary>
@@ -89,7 +89,7 @@ Public Class BroadcastEventWrapper
     End Function
 
     Private Sub Log(ByVal Text As String)
-        If LogFile Is Nothing Then LogFile = Remoting.Application.LogFile
+        If LogFile Is Nothing Then LogFile = cc.NorlaRix.Application.LogFile
         If Not LogFile Is Nothing Then LogFile.Log(Text)
     End Sub
 

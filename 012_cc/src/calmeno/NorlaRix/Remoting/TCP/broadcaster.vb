@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Remoting.TCP
+Namespace cc.NorlaRix.Remoting.TCP
 ''' <summary>
 ''' The server that receives messages from a remote object and calls the client delegates running on this server
 ''' </summary>
@@ -86,7 +86,7 @@ Public Class Broadcaster
     ''' lookup is tried again on the next call.
     ''' </summary>
     Private Sub Log(ByVal Text As String)
-        If LogFile Is Nothing Then LogFile = Remoting.Application.LogFile
+        If LogFile Is Nothing Then LogFile = cc.NorlaRix.Application.LogFile
         If Not LogFile Is Nothing Then LogFile.Log(Text)
     End Sub
 

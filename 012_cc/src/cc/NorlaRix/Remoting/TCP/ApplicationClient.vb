@@ -11,6 +11,8 @@ Public Class ApplicationClient
         Me.IsUseBGWork = IsUseBGWork
         Me.UserText = UserText
         mIdentity = New Identity(UserText)
+        ' The broadcasts are filtered on the identity of the connection: the one that logs in.
+        TcpInfo.Identity = mIdentity
         ' UserName is taken from the parsed Identity, so it can differ from the raw UserText
         ' passed in.
         Me.UserName = mIdentity.Name

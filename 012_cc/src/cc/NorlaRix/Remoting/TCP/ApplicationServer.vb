@@ -251,7 +251,7 @@ Public MustInherit Class ApplicationServer
 
     Public Function GetDataByName(ByVal ValueName As String) As TcpData
         Try
-            Return Datas.Item(ValueName)
+            Return Datas.GetDataByName(ValueName)
         Catch ex As Exception
 
         End Try
@@ -260,7 +260,7 @@ Public MustInherit Class ApplicationServer
 
     Public Function GetDataByValueType(ByVal ValueType As String) As TcpData
         Try
-            Return Datas.Item(ValueType)
+            Return Datas.GetDataByValueType(ValueType)
         Catch ex As Exception
 
         End Try

@@ -441,7 +441,7 @@ Namespace cc.NorlaRix.Remoting.TCP
                 ' seconds set in the constructor. DoEvents keeps this thread's message queue
                 ' processed while it waits.
                 Do Until StartTime.AddSeconds(TimeOut) <= Now OrElse IsQuit
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     If BCResponse Then
                         Log("BC server event received")
                         Return True

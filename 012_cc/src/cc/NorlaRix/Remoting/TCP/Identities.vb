@@ -123,4 +123,70 @@ Namespace cc.NorlaRix.Remoting.TCP
 
   End Class
 
+  ''' <summary>
+  ''' The identities logged in at an ApplicationServer, looked up by their Name.
+  ''' </summary>
+  ''' <remarks>Travels by value to the clients, which list it (IdentitiesSelector).</remarks>
+  <Serializable()>
+  Public Class Identities
+    Inherits Global.System.Collections.Generic.List(Of Identity)
+
+    <NonSerialized()>
+    Public ReadOnly Server As ApplicationServer
+
+    Public Sub New(ByVal Server As ApplicationServer)
+      Me.Server = Server
+    End Sub
+
+    ''' <summary>
+    ''' Adds the identity, or takes the place of the one with its Name, and stamps its login time.
+    ''' </summary>
+    Public Sub Login(ByVal Identity As Identity)
+      SyncLock Me
+        Dim Known As Identity = Me.Item(Identity.Name)
+        If Known IsNot Nothing Then MyBase.Remove(Known)
+        Identity.LoginTime = Now
+        MyBase.Add(Identity)
+      End SyncLock
+    End Sub
+
+    Public Overloads Function Contains(ByVal Name As String) As Boolean
+      Return Me.Item(Name) IsNot Nothing
+    End Function
+
+    Default Public Overloads ReadOnly Property Item(ByVal Name As String) As Identity
+      Get
+        For Each Identity As Identity In Me.ToArray()
+          If Identity.Name = Name Then Return Identity
+        Next
+        Return Nothing
+      End Get
+    End Property
+
+    ''' <summary>
+    ''' Drops the messages queued for each identity that are older than Mins minutes.
+    ''' </summary>
+    Public Sub ClearMessages(ByVal Mins As Integer)
+      Dim Limit As Date = Now.AddMinutes(-Mins)
+      For Each Identity As Identity In Me.ToArray()
+        If Identity.HasDatas Then
+          Identity.Datas.RemoveAll(Function(Data) TypeOf Data.Value Is Message AndAlso CType(Data.Value, Message).Time < Limit)
+        End If
+      Next
+    End Sub
+
+    ''' <summary>
+    ''' The names and texts of the identities, one a line.
+    ''' </summary>
+    Public Overrides Function ToString() As String
+      Dim Result As String = ""
+      For Each Identity As Identity In Me.ToArray()
+        If Result > "" Then Result &= vbCrLf
+        Result &= Identity.Name + " " + Identity.Text
+      Next
+      Return Result
+    End Function
+
+  End Class
+
 End Namespace

@@ -42,7 +42,9 @@ Namespace cc.NorlaRix.Remoting.TCP
 		Private Function Box() As cc.NorlaRix.Data.DataBox
 			If mBox Is Nothing Then
 				mBox = New cc.NorlaRix.Data.DataBox
-				mBox.FromXml(My.LayoutMaster.TextValue("ShutDownTexts"))
+				' Nothing is saved before the first text: an empty value would not parse.
+				Dim Xml As String = My.LayoutMaster.TextValue("ShutDownTexts")
+				If Xml > "" Then mBox.FromXml(Xml)
 			End If
 			Return mBox
 		End Function
@@ -107,7 +109,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 				RaiseEvent BeforeDownMessage(Me, Iea)
 				If Not Iea.Cancel Then
 					Try
-						If Not Me.ApplicationClient.IsConnected Then
+						If Me.ApplicationClient.IsConnected Then
 							Me.ApplicationClient.Server.DownMessage(Iea.Message)
 							RaiseEvent AfterDownMessage(Me, Iea)
 						Else
@@ -127,7 +129,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 				RaiseEvent BeforeShutDown(Me, Iea)
 				If Not Iea.Cancel Then
 					Try
-						If Not Me.ApplicationClient.IsConnected Then
+						If Me.ApplicationClient.IsConnected Then
 							Me.ApplicationClient.Server.ShutDown(Iea.Message)
 							RaiseEvent AfterShutDown(Me, Iea)
 						Else
@@ -145,7 +147,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 				RaiseEvent BeforeClearShutDown(Me, Iea)
 				If Not Iea.Cancel Then
 					Try
-						If Not Me.ApplicationClient.IsConnected Then
+						If Me.ApplicationClient.IsConnected Then
 							Me.ApplicationClient.Server.ClearShutDown()
 							RaiseEvent AfterClearShutDown(Me, Iea)
 						Else
@@ -165,7 +167,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 				RaiseEvent BeforeRemoteSupport(Me, Iea)
 				If Not Iea.Cancel Then
 					Try
-						If Not Me.ApplicationClient.IsConnected Then
+						If Me.ApplicationClient.IsConnected Then
 							Me.ApplicationClient.SendRemoteAssistance(recepient)
 							RaiseEvent AfterRemoteSupport(Me, Iea)
 						Else

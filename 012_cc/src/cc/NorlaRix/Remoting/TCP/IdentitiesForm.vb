@@ -2,7 +2,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 Public Class IdentitiesForm
 
     Public Sub Fill()
-        Me.Icon = My.Resources.UsersIcon
+        Me.Icon = Global.My.Resources.UsersIcon
         ' Replaces the designer's English title and button text at runtime.
         Me.Text = cc.To.Language("Anwender", "Utente", "User")
         Cancel_Button.Text = My.Texts.Close

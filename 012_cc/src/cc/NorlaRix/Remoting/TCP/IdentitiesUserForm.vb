@@ -22,7 +22,7 @@ Namespace cc.NorlaRix.Remoting.TCP
     Public Sub Fill()
       ' Call after construction: the icon, title, button text and the editor's own texts are set
       ' only here.
-      Me.Icon = My.Resources.UsersIcon
+      Me.Icon = Global.My.Resources.UsersIcon
       Me.Text = cc.To.Language("Anwender", "Utente", "User")
       Me.Cancel_Button.Text = My.Texts.Close
       Me.IdentitiesUserEditor1.Fill()
@@ -52,7 +52,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 
 #Region "IdentitiesUserEditor Events"
 
-    Private Sub IdentitiesUserForm_AfterSendMessage(ByVal sender As Object, ByVal e As IdentitiesMessageEventArgs) Handles Me.AfterSendMessage
+    Private Sub IdentitiesUserForm_AfterSendMessage(ByVal sender As Object, ByVal e As IdentitiesMessageEventArgs) Handles IdentitiesUserEditor1.AfterSendMessage
       RaiseEvent AfterSendMessage(Me, e)
     End Sub
 

@@ -37,8 +37,8 @@ Namespace cc.NorlaRix.Remoting.TCP
       ' uniqueness is not checked here.
       Me.mText = Text
       Me.mName = cc.Get.NewId()
-      Me.mComputerName = My.Computer.Name
-      Me.mUserName = My.User.Name
+      Me.mComputerName = Global.My.Computer.Name
+      Me.mUserName = Global.My.User.Name
     End Sub
 
     ''' <summary>
@@ -131,7 +131,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 
 
     Friend Sub ClearDatas()
-
+      If Me.mDatas IsNot Nothing Then Me.mDatas.Clear()
     End Sub
 
     Friend ReadOnly Property HasDatas As Boolean

@@ -183,7 +183,7 @@ Namespace cc.NorlaRix.Remoting.TCP
       Get
         ' An unset or empty value falls back to the application culture in upper case, e.g. "de"
         ' becomes "DE".
-        If Me.mCultureId = Nothing Then Me.mCultureId = My.Application.Culture.TwoLetterISOLanguageName.ToUpper
+        If Me.mCultureId = Nothing Then Me.mCultureId = Global.My.Application.Culture.TwoLetterISOLanguageName.ToUpper
         Return Me.mCultureId
       End Get
       Set(ByVal Value As String)
@@ -296,7 +296,6 @@ Namespace cc.NorlaRix.Remoting.TCP
 
     Public Event StateChanging As IServiceEditor.StateChangingEventHandler Implements IServiceEditor.StateChanging
     Public Event StateChanged As IServiceEditor.StateChangedEventHandler Implements IServiceEditor.StateChanged
-    Public Event ServiceStatusChanged As IServiceEditor.ServiceStatusChangedEventHandler Implements IServiceEditor.ServiceStatusChanged
 
 #End Region
     ''' <summary>

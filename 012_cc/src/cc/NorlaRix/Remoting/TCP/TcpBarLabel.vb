@@ -3,7 +3,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 Public Class TcpBarLabel
     Inherits Label
     Public Sub New()
-        Image = My.Resources.AmpelRed16
+        Image = Global.My.Resources.AmpelRed16
         ImageAlign = ContentAlignment.MiddleLeft
         Name = "TcpPanel"
         Size = New Size(18, 18)
@@ -25,11 +25,11 @@ Public Class TcpBarLabel
         If Value = LastState Then Return
         Select Case Value
             Case ConnectionStates.Connected
-                Image = My.Resources.ampelgreen16
+                Image = Global.My.Resources.ampelgreen16
             Case ConnectionStates.Connecting
-                Image = My.Resources.ampelyel16
+                Image = Global.My.Resources.ampelyel16
             Case Else
-                Image = My.Resources.ampelred16
+                Image = Global.My.Resources.ampelred16
         End Select
         LastState = Value
     End Sub

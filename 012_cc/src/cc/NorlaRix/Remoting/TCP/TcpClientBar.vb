@@ -138,7 +138,7 @@ Public Class TcpClientBar
                 Me.lbConnImage.Visible = False
             Case Else
                 ' Every other state, Initializing included, shows the error icon.
-                Me.lbConnImage.Image = My.Resources.TcpError24
+                Me.lbConnImage.Image = Global.My.Resources.TcpError24
         End Select
     End Sub
     Private Sub SetLabelText(ByVal State As TcpClientStates)
@@ -182,11 +182,11 @@ Public Class TcpClientBar
     Private Sub SetLightButton(ByVal State As TcpClientStates)
         Select Case State
             Case TcpClientStates.Initializing, TcpClientStates.Initialized, TcpClientStates.Connecting, TcpClientStates.BCConnecting
-                lbLightImage.Image = My.Resources.AmpelYel24
+                lbLightImage.Image = Global.My.Resources.AmpelYel24
             Case TcpClientStates.Connected, TcpClientStates.BCConnected
-                lbLightImage.Image = My.Resources.AmpelGreen24
+                lbLightImage.Image = Global.My.Resources.AmpelGreen24
             Case Else
-                lbLightImage.Image = My.Resources.AmpelRed24
+                lbLightImage.Image = Global.My.Resources.AmpelRed24
         End Select
     End Sub
     Private Sub HideProgress()
@@ -208,7 +208,7 @@ Public Class TcpClientBar
     Public Property ImageConnecting() As Image
         Get
             If mImageConnecting Is Nothing Then
-                mImageConnecting = My.Resources.TcpConnecting24
+                mImageConnecting = Global.My.Resources.TcpConnecting24
             End If
             Return mImageConnecting
         End Get
@@ -222,7 +222,7 @@ Public Class TcpClientBar
     Public Property ImageConnected() As Image
         Get
             If mImageConnected Is Nothing Then
-                mImageConnected = My.Resources.TcpConnected24
+                mImageConnected = Global.My.Resources.TcpConnected24
             End If
             Return mImageConnected
         End Get
@@ -237,7 +237,7 @@ Public Class TcpClientBar
         Get
             If mImageBCConnecting Is Nothing Then
                 ' Same default as ImageConnecting, so both kinds look alike unless set.
-                mImageBCConnecting = My.Resources.TcpConnecting24
+                mImageBCConnecting = Global.My.Resources.TcpConnecting24
             End If
             Return mImageBCConnecting
         End Get
@@ -251,7 +251,7 @@ Public Class TcpClientBar
     Public Property ImageBCConnected() As Image
         Get
             If mImageBCConnected Is Nothing Then
-                mImageBCConnected = My.Resources.TcpConnected24
+                mImageBCConnected = Global.My.Resources.TcpConnected24
             End If
             Return mImageBCConnected
         End Get

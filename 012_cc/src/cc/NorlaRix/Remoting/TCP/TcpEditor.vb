@@ -35,7 +35,7 @@ Public Class TcpEditor
 		' before the port is written.
 		IsServerMode = Value.IsServerMode
 		If IsServerMode Then
-			TextServerName.Text = My.Computer.Name
+			TextServerName.Text = Global.My.Computer.Name
 		Else
 			TextServerName.Text = Settings.ServerName
 		End If
@@ -67,7 +67,7 @@ Public Class TcpEditor
 			' Offers the local machine name only when the box is still empty, so a typed name is
 			' kept.
 			If Value AndAlso TextServerName.Text = "" Then
-				TextServerName.Text = My.Computer.Name
+				TextServerName.Text = Global.My.Computer.Name
 			End If
 			bTest.Visible = Not Value
 			If Value Then
@@ -89,7 +89,7 @@ Public Class TcpEditor
 		Set(ByVal Value As Boolean)
 			mServerMode = Value
 			If Value AndAlso TextServerName.Text = "" Then
-				TextServerName.Text = My.Computer.Name
+				TextServerName.Text = Global.My.Computer.Name
 			End If
 			TextServerName.Enabled = Not Value
 			LabelServer.Enabled = Not Value

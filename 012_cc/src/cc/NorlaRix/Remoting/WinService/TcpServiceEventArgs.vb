@@ -1,6 +1,6 @@
 Imports System.ServiceProcess
 Namespace cc.NorlaRix.Remoting.WinService
-	Public Class TcpServiceEventArgs
+	Public Class ServiceEventArgs
 #Region " Ctor  "
 		' Declarations
 		Public ReadOnly Service As ServiceController
