@@ -4,6 +4,7 @@
 cd "$(dirname "$0")"
 export MONO_IOMAP=all Temp="${Temp:-/tmp}"
 dotnet build NorlaRix.sln -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
+bash tools/servers.sh start; trap 'bash tools/servers.sh stop' EXIT   # local SMTP, POP3, chat servers
 runner="$(dotnet nuget locals global-packages -l | sed 's/^[^/]*//')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 results=tests/bin/Debug/results.xml
 rm -f "$results"

@@ -41,8 +41,10 @@ Public Class Threading003Tests
         AddHandler Master.StateChanged, Sub(s, e) Add("state " & e.Args.ToString & " " & e.PercentProgress)
         AddHandler Master.Ended, Sub(s, e) Add("end")
         Dim Job = Master.Add(New CountingWork With {.Steps = 3})
-        Assert.True(WaitUntil(Function() Events.Contains("end")))
-        Assert.Equal({"start", "state 1 10", "state 2 20", "state 3 30", "end"}, Events)
+        Assert.True(WaitUntil(Function() Events.Count = 5))
+        ' Without a window's message loop the worker passes its reports on through the thread pool,
+        ' so only the set of events is fixed, not their order.
+        Assert.Equal({"end", "start", "state 1 10", "state 2 20", "state 3 30"}, Events.OrderBy(Function(x) x))
         Assert.Empty(Master.Jobs)
         Assert.Throws(Of Exception)(Sub() Job.Start())
     End Sub

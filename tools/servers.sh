@@ -17,7 +17,7 @@ up() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 stop_all() {
     for n in smtp chat; do [ -f "$STATE/$n.pid" ] && kill "$(cat "$STATE/$n.pid")" 2>/dev/null; rm -f "$STATE/$n.pid"; done
     [ -f "$STATE/dovecot.conf" ] && /usr/sbin/dovecot -c "$STATE/dovecot.conf" stop 2>/dev/null
-    true
+    for i in $(seq 50); do up $SMTP_PORT || up $POP3_PORT || up $POP3S_PORT || up $CHAT_PORT || break; sleep 0.1; done
 }
 case "$1" in
 start)
@@ -40,7 +40,8 @@ start)
     "${as[@]}" /usr/bin/python3 tools/mail/smtp.py "$STATE" $SMTP_PORT $PASSWORD "$STATE/cert.pem" "$STATE/key.pem" \
         </dev/null >"$STATE/smtp.log" 2>&1 9>&- &
     echo $! >"$STATE/smtp.pid"
-    mono stubs/ChatServer/bin/Debug/ChatServer.exe $CHAT_PORT </dev/null >"$STATE/chat.log" 2>&1 9>&- &
+    cp --remove-destination stubs/ChatServer/bin/Debug/ChatServer.exe "$STATE/"   # a rebuild can't touch it
+    mono "$STATE/ChatServer.exe" $CHAT_PORT </dev/null >"$STATE/chat.log" 2>&1 9>&- &
     echo $! >"$STATE/chat.pid"
     for i in $(seq 100); do
         up $SMTP_PORT && up $POP3_PORT && up $POP3S_PORT && up $CHAT_PORT && exit 0

@@ -1,6 +1,7 @@
 ' Stand-in written for this code base: the Xceed.Zip types and members that 004_ccNorlaRix calls,
-' not the vendor's library. The archive is read and written with System.IO.Compression (ZipArchive
-' in update mode); with a password, SharpZipLib reads and writes it (ZipCrypto). Entries are named
+' not the vendor's library. The archive is listed and written with System.IO.Compression (ZipArchive
+' in update mode); with a password, SharpZipLib writes it (ZipCrypto). Entries are read with
+' SharpZipLib, which needs the password of an encrypted one, and their CRC is checked. Entries are named
 ' "dir/x" in the zip file and "\dir\x" (FullName) to the callers. Changes made between BeginUpdate and
 ' EndUpdate are kept in memory and written at the outermost EndUpdate; other changes at once.
 Imports Xceed.Compression
@@ -302,22 +303,19 @@ Namespace Xceed.Zip
             If Pending.TryGetValue(Name, Content) Then
                 If Content Is Nothing Then Throw New FileNotFoundException("The archive has no entry " & FullName)
                 Output.Write(Content, 0, Content.Length)
-            ElseIf String.IsNullOrEmpty(DefaultDecryptionPassword) Then
-                Using Zip As System.IO.Compression.ZipArchive = System.IO.Compression.ZipFile.OpenRead(mPath)
-                    Dim Entry = Zip.Entries.FirstOrDefault(Function(e) String.Equals(e.FullName, Name, StringComparison.OrdinalIgnoreCase))
-                    If Entry Is Nothing Then Throw New FileNotFoundException("The archive has no entry " & FullName)
-                    Using Input As Stream = Entry.Open()
-                        Input.CopyTo(Output)
-                    End Using
-                End Using
             Else
-                Using Zip As New SZL.ZipFile(mPath)
-                    Zip.Password = DefaultDecryptionPassword
+                ' SharpZipLib refuses an encrypted entry without a password; the CRC refuses a wrong one.
+                Using Zip As New SZL.ZipFile(mPath), Buffer As New MemoryStream
+                    If Not String.IsNullOrEmpty(DefaultDecryptionPassword) Then Zip.Password = DefaultDecryptionPassword
                     Dim Index As Integer = Zip.FindEntry(Name, True)
                     If Index < 0 Then Throw New FileNotFoundException("The archive has no entry " & FullName)
                     Using Input As Stream = Zip.GetInputStream(Index)
-                        Input.CopyTo(Output)
+                        Input.CopyTo(Buffer)
                     End Using
+                    Dim Crc As New ICSharpCode.SharpZipLib.Checksum.Crc32
+                    Crc.Update(Buffer.ToArray)
+                    If Crc.Value <> Zip(Index).Crc Then Throw New IOException("Wrong password or damaged entry: " & FullName)
+                    Buffer.WriteTo(Output)
                 End Using
             End If
         End Sub
