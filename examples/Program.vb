@@ -6,7 +6,7 @@ Module Program
 
     Function Main(Args As String()) As Integer
         If Args.Length = 0 Then
-            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, tcpserver, tcpservice, tcpclient, zip")
+            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, dccontrols, tcpserver, tcpservice, tcpclient, mailsend, mailread, mailopen, zip, ai")
             Return 1
         End If
         Dim Rest = Args.Skip(1).ToArray
@@ -14,10 +14,15 @@ Module Program
             Case "threading" : Return ThreadingExample.Run(Rest)
             Case "core" : Return CoreExample.Run(Rest)
             Case "controls" : Return ControlsExample.Run(Rest)
+            Case "dccontrols" : Return DCControlsExample.Run(Rest)
             Case "zip" : Return CompressionExample.Run(Rest)
             Case "tcpserver" : Return RemotingTcpExample.Server(Rest, False)
             Case "tcpservice" : Return RemotingTcpExample.Server(Rest, True)
             Case "tcpclient" : Return RemotingTcpExample.Client(Rest)
+            Case "ai" : Return AIExample.Run(Rest)
+            Case "mailsend" : Return RemotingMailExample.Send(Rest)
+            Case "mailread" : Return RemotingMailExample.Read(Rest)
+            Case "mailopen" : Return RemotingMailExample.Open(Rest)
             Case Else
                 Console.WriteLine("unknown example: " & Args(0))
                 Return 1

@@ -139,6 +139,13 @@ Namespace DevComponents.AdvTree
             End Get
         End Property
 
+        ''' <summary>Adds Count empty cells after the others.</summary>
+        Public Sub AddCells(ByVal Count As Integer)
+            For i As Integer = 1 To Count
+                mCells.Add(New Cell())
+            Next
+        End Sub
+
         Public Property Selectable As Boolean = True
         Public Property ExpandVisibility As eNodeExpandVisibility
         Public Property NodesIndent As Integer

@@ -176,6 +176,8 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property DragDropSupport As Boolean
+        Public Property ItemWidth As Integer
+        Public Property ReserveLeftSpace As Boolean
     End Class
 
     ''' <summary>One step of a ProgressSteps bar.</summary>

@@ -185,10 +185,10 @@ Namespace AI
                 ' In VB an unset (Nothing) field also equals String.Empty, so the first read loads
                 ' the stored code and, if none exists, creates and persists a new one.
                 If mBaseCode = String.Empty Then
-                    mBaseCode = My.LayoutMaster.TextValue("AIMasterCode")
+                    mBaseCode = cc.My.LayoutMaster.TextValue("AIMasterCode")
                     If mBaseCode = String.Empty Then
                         mBaseCode = My.AIMaster.GetNewLicenseCode
-                        My.LayoutMaster.TextValue("AIMasterCode") = mBaseCode
+                        cc.My.LayoutMaster.TextValue("AIMasterCode") = mBaseCode
                     End If
                 End If
                 Return mBaseCode
@@ -198,7 +198,7 @@ Namespace AI
                 ' writes nothing to the layout.
                 If mBaseCode <> value Then
                     mBaseCode = value
-                    My.LayoutMaster.TextValue("AIMasterCode") = value
+                    cc.My.LayoutMaster.TextValue("AIMasterCode") = value
                 End If
             End Set
         End Property
@@ -208,7 +208,7 @@ Namespace AI
                 ' Zero ticks means unset; the fallback to Now is not persisted, so until the
                 ' setter runs each new session reports its own start time.
                 If mActivationDate.Ticks = 0 Then
-                    mActivationDate = My.LayoutMaster.DateValue("AIActivationDate")
+                    mActivationDate = cc.My.LayoutMaster.DateValue("AIActivationDate")
                     If mActivationDate.Ticks = 0 Then
                         mActivationDate = Now
                     End If
@@ -217,7 +217,7 @@ Namespace AI
             End Get
             Set(value As Date)
                 mActivationDate = value
-                My.LayoutMaster.DateValue("AIActivationDate") = value
+                cc.My.LayoutMaster.DateValue("AIActivationDate") = value
             End Set
         End Property
 
@@ -225,13 +225,13 @@ Namespace AI
             Get
                 ' Re-reads the layout value for as long as the cached value stays at zero ticks.
                 If mBaseCheckTime.Ticks = 0 Then
-                    mBaseCheckTime = My.LayoutMaster.DateValue("AIBaseCheckTime")
+                    mBaseCheckTime = cc.My.LayoutMaster.DateValue("AIBaseCheckTime")
                 End If
                 Return mBaseCheckTime
             End Get
             Set(value As Date)
                 mBaseCheckTime = value
-                My.LayoutMaster.DateValue("AIBaseCheckTime") = value
+                cc.My.LayoutMaster.DateValue("AIBaseCheckTime") = value
             End Set
         End Property
 

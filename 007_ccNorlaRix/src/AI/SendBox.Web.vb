@@ -50,9 +50,8 @@ Namespace AI
 
             Dim VFile As NorlaRix.Remoting.Web.WebFile
 
-            ' The file is always read from the server directory "Base"; Nothing comes back only
-            ' when the server returns no file.
-            VFile = My.AIMaster.AIWebClient.WebClient.GetWebFile("Base", Filename)
+            ' Nothing comes back only when the server returns no file.
+            VFile = My.AIMaster.AIWebClient.WebClient.GetWebFile(ServerDirName, Filename)
 
             If VFile IsNot Nothing Then
                 result = New Data.DataBox("Base")

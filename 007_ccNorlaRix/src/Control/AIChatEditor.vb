@@ -215,7 +215,7 @@ Public Class AIChatEditor
         bCompose.Checked = False
     End Sub
 
-    Private Sub AIChatEntrysEditor_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
+    Private Sub AIChatEntrysEditor_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
         AIChatEntrysEditor.Visible = True
 
         AIChatEntrysEditor.Invalidate()

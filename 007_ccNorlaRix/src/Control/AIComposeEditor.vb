@@ -22,8 +22,8 @@ Public Class AIComposeEditor
 
         lbInfo.Text = cc.To.Language(Str1, Str2, Str3)
         bClear.Tooltip = cc.To.Language("Textfeld löschen", "Svuota il campo di testo", "Clear text field")
-        bCopy.Tooltip = My.Texts.Copy
-        bPastePaste.Tooltip = My.Texts.Paste
+        bCopy.Tooltip = cc.My.Texts.Copy
+        bPastePaste.Tooltip = cc.My.Texts.Paste
 
         EnableButtons()
     End Sub
@@ -114,9 +114,9 @@ Public Class AIComposeEditor
             ' Copies the selection if there is one, otherwise the whole text. Clipboard errors are
             ' ignored, including SetText rejecting empty text.
             If txPrompt.TextBox.SelectedText > String.Empty Then
-                My.Computer.Clipboard.SetText(txPrompt.TextBox.SelectedText)
+                Global.cc.NorlaRix.My.Computer.Clipboard.SetText(txPrompt.TextBox.SelectedText)
             Else
-                My.Computer.Clipboard.SetText(txPrompt.TextBox.Text)
+                Global.cc.NorlaRix.My.Computer.Clipboard.SetText(txPrompt.TextBox.Text)
             End If
 
         Catch ex As Exception

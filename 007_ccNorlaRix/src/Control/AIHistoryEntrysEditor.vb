@@ -41,21 +41,21 @@ Public Class AIHistoryEntrysEditor
         IsHideNodeConnector = True
 
         If Convert.ToBoolean(Context.AISettings.IsDarkMode) Then
-            DeleteImage = My.Resources.navigate_cross1xihell
-            DeleteHiImage = My.Resources.Delete16ligred
+            DeleteImage = Global.cc.NorlaRix.My.Resources.navigate_cross1xihell
+            DeleteHiImage = Global.cc.NorlaRix.My.Resources.Delete16ligred
         Else
-            DeleteImage = My.Resources.navigate_cross1xidBlk
-            DeleteHiImage = My.Resources.Delete16blkred
+            DeleteImage = Global.cc.NorlaRix.My.Resources.navigate_cross1xidBlk
+            DeleteHiImage = Global.cc.NorlaRix.My.Resources.Delete16blkred
         End If
 
         MyBase.Fill()
 
         Indent = -2
 
-        FirstColumn.Text = Texts.Creation
+        FirstColumn.Text = AIHistoryEntry.Texts.Creation
 
         styleRoot = Styles.GetStyle(AITextControlContext.Colors.ChatResponseDark, SystemColors.Window)
-        styleRoot.Font = Bold(Font)
+        styleRoot.Font = [Get].Bold(Font)
         styleRoot.BorderBottom = DevComponents.DotNetBar.eStyleBorderType.Solid
         styleRoot.MarginTop = 3
         styleRoot.MarginBottom = 2

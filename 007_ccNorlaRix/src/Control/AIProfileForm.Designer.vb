@@ -1,7 +1,7 @@
 Namespace Control
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class AIProfileForm
-    Inherits System.Windows.Forms.Form
+    Inherits cc.NorlaRix.Control.Form
 
     'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <System.Diagnostics.DebuggerNonUserCode()> _

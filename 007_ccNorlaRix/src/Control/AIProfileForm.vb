@@ -9,10 +9,10 @@ Public Class AIProfileForm
     Public Sub Fill(ByVal Context As AITextControlContext)
         Me.Context = Context
         Me.Text = AI.AIProfile.DefaultText
-        Me.bSave.Text = My.Texts.Save
-        Me.bAdd.Text = Language("Profil hinzufügen", "Aggiungere un Profilo", "Add a Profilo")
-        Me.bDelete.Text = Language("Das Profil?löschen", "Cancellare?il Profilo", "Delete the?Profile").Replace("?", vbCrLf)
-        Me.bCancel.Text = My.Texts.Close
+        Me.bSave.Text = cc.My.Texts.Save
+        Me.bAdd.Text = [To].Language("Profil hinzufügen", "Aggiungere un Profilo", "Add a Profilo")
+        Me.bDelete.Text = [To].Language("Das Profil?löschen", "Cancellare?il Profilo", "Delete the?Profile").Replace("?", vbCrLf)
+        Me.bCancel.Text = cc.My.Texts.Close
         Me.AIProfileEditor1.Fill(Context)
         Me.SetButtonBC()
         Me.EnableButtons()
@@ -64,7 +64,7 @@ Public Class AIProfileForm
 
     Private Sub bDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bDelete.Click
         Dim AIProfileText As String = AI.AIProfile.DefaultText
-        Dim mymsg As String = Language(
+        Dim mymsg As String = [To].Language(
             String.Format("Soll die {0} gelöscht werden?", AIProfileText),
             String.Format("Cancellare il {0}?", AIProfileText),
             String.Format("Do you want to delete the {0}", AIProfileText))
@@ -107,14 +107,14 @@ Public Class AIProfileForm
     Private Sub hMoveText()
         Dim i As Integer = Me.cloneProfiles.IndexOf(AIProfile)
         If i > 0 Then
-            Me.bUp.Text = Language("Nach oben (Position ", "Verso l'alto (posizione ", "Move up (position ") & i & ")"
+            Me.bUp.Text = [To].Language("Nach oben (Position ", "Verso l'alto (posizione ", "Move up (position ") & i & ")"
         Else
-            Me.bUp.Text = Language("Nach oben", "Verso l'alto", "Move up")
+            Me.bUp.Text = [To].Language("Nach oben", "Verso l'alto", "Move up")
         End If
         If i < Me.cloneProfiles.Count - 1 Then
-            Me.bDown.Text = Language("Nach unten (Position ", "Verso basso (posizione ", "Move down (position ") & (i + 2) & ")"
+            Me.bDown.Text = [To].Language("Nach unten (Position ", "Verso basso (posizione ", "Move down (position ") & (i + 2) & ")"
         Else
-            Me.bDown.Text = Language("Nach unten", "Verso basso", "Move down")
+            Me.bDown.Text = [To].Language("Nach unten", "Verso basso", "Move down")
         End If
     End Sub
 
@@ -127,7 +127,7 @@ Public Class AIProfileForm
         ' keeps the dialog open; Yes keeps it open while validation errors disable Save; No closes
         ' without saving.
         If Me.AIProfileEditor1.IsChanged AndAlso Not (Me.DialogResult = DialogResult.OK) Then
-            Dim mymsg As String = Language("Sollen die Änderungen gespeichert werden", "Salvare le modifiche", "Do you want to save the changes")
+            Dim mymsg As String = [To].Language("Sollen die Änderungen gespeichert werden", "Salvare le modifiche", "Do you want to save the changes")
             Select Case [Do].Msg(mymsg, MsgBoxStyle.YesNoCancel)
                 Case MsgBoxResult.Cancel
                     e.Cancel = True

@@ -194,7 +194,7 @@ Public Class AIProfileSelector
     Public Event AfterSetingsClick(sender As Object, e As System.EventArgs)
 
     Private Sub lbUpdate_Click(sender As Object, e As EventArgs) Handles lbUpdate.Click
-        My.AIMaster.MakeUpdate()
+        Global.cc.NorlaRix.My.AIMaster.MakeUpdate()
     End Sub
     Private Sub lbAppInfo_Click(sender As Object, e As EventArgs) Handles lbAppInfo.Click
         ' Same height-as-state toggle as lbAIModel, with 124 for open and 48 for closed.
@@ -322,7 +322,7 @@ Public Class AIProfileSelector
     End Property
 
     Private Sub bOpen_Click(sender As Object, e As EventArgs) Handles bOpen.Click
-        Dim File = My.LayoutMaster.GetOpenFile(Me.Context.LayoutId + ".FileAipt", String.Empty, My.AIMaster.GetFileFilter(True), bOpen.Tooltip)
+        Dim File = cc.My.LayoutMaster.GetOpenFile(Me.Context.LayoutId + ".FileAipt", String.Empty, Global.cc.NorlaRix.My.AIMaster.GetFileFilter(True), bOpen.Tooltip)
         If File IsNot Nothing Then
             If Context.AIProfiles.AddProfileFrom(File) Then
 
@@ -332,7 +332,7 @@ Public Class AIProfileSelector
 
     Private Sub bSaveAs_Click(sender As Object, e As EventArgs) Handles bSaveAs.Click
         ' The suggested file name is the selected profile's text with ".aipt" appended.
-        Dim File = My.LayoutMaster.GetFile(Me.Context.LayoutId + ".FileAipt", Context.SelectedAIProfile.Text + ".aipt", My.AIMaster.GetFileFilter(True), bSaveAs.Tooltip)
+        Dim File = cc.My.LayoutMaster.GetFile(Me.Context.LayoutId + ".FileAipt", Context.SelectedAIProfile.Text + ".aipt", Global.cc.NorlaRix.My.AIMaster.GetFileFilter(True), bSaveAs.Tooltip)
         If File IsNot Nothing Then
             If Context.AIProfiles.SaveProfileAs(File) Then
 

@@ -23,7 +23,7 @@ Public Class AIProposeEditor
         Else
             SetData(Context.ChatTemplates)
 
-            bExecute.Image = My.Resources.paper_jet232is
+            bExecute.Image = Global.cc.NorlaRix.My.Resources.paper_jet232is
             bExecute.Text = [To].Language("Senden", "Invia", "Send")
             bExecute.Tooltip = [To].Language("Die Aufforderung senden", "Invia il commando", "Send the prompt")
         End If
@@ -34,8 +34,8 @@ Public Class AIProposeEditor
         lbInfo.Text = [To].Language(sDE, sIT, sEN)
 
         bClear.Tooltip = [To].Language("Textfeld löschen", "Svuota il campo di testo", "Clear text field")
-        bCopy.Tooltip = My.Texts.Copy
-        bPastePaste.Tooltip = My.Texts.Paste
+        bCopy.Tooltip = cc.My.Texts.Copy
+        bPastePaste.Tooltip = cc.My.Texts.Paste
         If IsChatBound Then
             bOpen.Tooltip = [To].Language("öffne eine Chat Parameter Vorlage", "aprire un modello di parametri Chat ", "open a Chat parameter template")
             bSaveAs.Tooltip = [To].Language("die aktuelle Chat Parameter Vorlage speichern als", "salva il modello di parametri Chat attivo con nome", "save the active Chat parameter template as")
@@ -184,9 +184,9 @@ Public Class AIProposeEditor
         ' swallowed, so copying then does nothing.
         Try
             If txPrompt.TextBox.SelectedText > String.Empty Then
-                My.Computer.Clipboard.SetText(txPrompt.TextBox.SelectedText)
+                Global.cc.NorlaRix.My.Computer.Clipboard.SetText(txPrompt.TextBox.SelectedText)
             Else
-                My.Computer.Clipboard.SetText(txPrompt.TextBox.Text)
+                Global.cc.NorlaRix.My.Computer.Clipboard.SetText(txPrompt.TextBox.Text)
             End If
         Catch ex As Exception
         End Try
@@ -206,7 +206,7 @@ Public Class AIProposeEditor
 
     Private Sub bOpen_Click(sender As Object, e As EventArgs) Handles bOpen.Click
         ' Open and save use the same per-layout key "<LayoutId>.FileChatAipt".
-        Dim File As Data.File = My.LayoutMaster.GetOpenFile(Context.LayoutId & ".FileChatAipt", String.Empty, My.AIMaster.GetFileFilter(False), bOpen.Tooltip)
+        Dim File As Data.File = cc.My.LayoutMaster.GetOpenFile(Context.LayoutId & ".FileChatAipt", String.Empty, Global.cc.NorlaRix.My.AIMaster.GetFileFilter(False), bOpen.Tooltip)
         If File IsNot Nothing Then
             If Context.ChatTemplates.AddTemplatesFrom(File) Then
             End If
@@ -215,7 +215,7 @@ Public Class AIProposeEditor
 
 
     Private Sub bSaveAs_Click(sender As Object, e As EventArgs) Handles bSaveAs.Click
-        Dim File As Data.File = My.LayoutMaster.GetFile(Context.LayoutId & ".FileChatAipt", "ChatTemplate.aict", My.AIMaster.GetFileFilter(False), bSaveAs.Tooltip)
+        Dim File As Data.File = cc.My.LayoutMaster.GetFile(Context.LayoutId & ".FileChatAipt", "ChatTemplate.aict", Global.cc.NorlaRix.My.AIMaster.GetFileFilter(False), bSaveAs.Tooltip)
         If File IsNot Nothing Then
             If Context.ChatTemplates.SaveTemplatesAs(File) Then
             End If

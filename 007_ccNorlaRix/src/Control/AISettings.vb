@@ -15,7 +15,7 @@ Public Class AISettings
     Private mIsDarkMode As Decimal = -1
     Public Property IsDarkMode As Decimal
         Get
-            Return -1
+            Return mIsDarkMode
         End Get
         Set(Value As Decimal)
             If mIsDarkMode <> Value Then
@@ -30,7 +30,7 @@ Public Class AISettings
 
     Public ReadOnly Property IsFirstSettingsDone As Boolean
         Get
-            Return My.LayoutMaster.BooleanValue("MyAIM.IsFSDone")
+            Return cc.My.LayoutMaster.BooleanValue("MyAIM.IsFSDone")
         End Get
     End Property
 
@@ -41,7 +41,7 @@ Public Class AISettings
             ' saved, and the current language stays.
             If Not IsLanguageDone Then
                 IsLanguageDone = True
-                Dim V As World.LanguageIds = My.LayoutMaster.IntegerValue("MyAIM.Language")
+                Dim V As World.LanguageIds = cc.My.LayoutMaster.IntegerValue("MyAIM.Language")
                 If V Then Application.LanguageId = V
             End If
             Return Application.LanguageId
@@ -50,8 +50,8 @@ Public Class AISettings
             ' Zero is ignored, and the layout store is written only when its value differs.
             If Value Then
                 Application.LanguageId = Value
-                Dim V As World.LanguageIds = My.LayoutMaster.IntegerValue("MyAIM.Language")
-                If V <> Value Then My.LayoutMaster.IntegerValue("MyAIM.Language") = Value
+                Dim V As World.LanguageIds = cc.My.LayoutMaster.IntegerValue("MyAIM.Language")
+                If V <> Value Then cc.My.LayoutMaster.IntegerValue("MyAIM.Language") = Value
             End If
         End Set
     End Property
@@ -67,7 +67,7 @@ Public Class AISettings
 
         If Temperature = 0 Then
             B.TextValue("Temperature") = "0"
-            B.TextValue("IsDarkMode") = "0"
+            B.BooleanValue("IsDarkMode") = IsDarkMode
         Else
             B.DecimalValue("Temperature") = Temperature.ToString
             B.BooleanValue("IsDarkMode") = IsDarkMode

@@ -1,7 +1,7 @@
 Namespace Control
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class AITemplateForm
-    Inherits System.Windows.Forms.Form
+    Inherits cc.NorlaRix.Control.Form
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -14,11 +14,11 @@ Public Class AITemplateForm
     Sub Fill(Context As AITextControlContext)
         Me.Context = Context
         Text = AITemplate.DefaultText
-        bSave.Text = My.Texts.Save
+        bSave.Text = cc.My.Texts.Save
         Dim dt As String = AITemplate.DefaultText
         bAdd.Text = [To].Language($"{dt} hinzufügen", $"Aggiungere un {dt}?", $"Add a {dt}")
         bDelete.Text = [To].Language($"Die {dt} löschen", $"Cancellare il {dt}?", $"Delete the {dt}")
-        bCancel.Text = My.Texts.Close
+        bCancel.Text = cc.My.Texts.Close
         AITemplateEditor1.Fill(Context)
         SetButtonBC()
         EnableButtons()

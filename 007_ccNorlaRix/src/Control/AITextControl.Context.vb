@@ -54,17 +54,17 @@ Public Class AITextControlContext
         ''' <summary>
         ''' Arguments are given in the order German, Italian, English.
         ''' </summary>
-        Public Profile As String = Language("Profil", "Profilo", "Profile")
-        Public Compose As String = Language("Verfassen", "Comporre", "Compose")
-        Public Correct As String = Language("Korrigieren", "Correggere", "Correcting")
-        Public Propose As String = Language("Verbessern", "Migliorare", "Improve")
-        Public Translate As String = Language("Übersetzen", "Tradurre", "Translate")
-        Public SaveVersion As String = Language("Version sichern", "Salvare la versione", "Save version")
-        Public Question As String = Language("Chat", "Chat", "Chat")
+        Public Profile As String = [To].Language("Profil", "Profilo", "Profile")
+        Public Compose As String = [To].Language("Verfassen", "Comporre", "Compose")
+        Public Correct As String = [To].Language("Korrigieren", "Correggere", "Correcting")
+        Public Propose As String = [To].Language("Verbessern", "Migliorare", "Improve")
+        Public Translate As String = [To].Language("Übersetzen", "Tradurre", "Translate")
+        Public SaveVersion As String = [To].Language("Version sichern", "Salvare la versione", "Save version")
+        Public Question As String = [To].Language("Chat", "Chat", "Chat")
         Private DE As String = "Wähle links die Parameter aus und vervollständige sie im Textfeld, um der KI möglichst präzise Informationen zu übermitteln."
         Private IT As String = "Seleziona i parametri sulla sinistra e completali nel campo di testo per fornire all'AI le informazioni più accurate possibile."
         Private EN As String = "Select parameters on the left and complete them in the text field to provide the AI with the most accurate information."
-        Public PromptParametersInfo As String = Language(DE, IT, EN)
+        Public PromptParametersInfo As String = [To].Language(DE, IT, EN)
     End Class
     Public Class AITextControlColors
         Public IsDarkMode As Boolean
@@ -163,7 +163,7 @@ Public Class AITextControlContext
                 mAISettings = New AISettings(Me)
                 ' Settings are read from the layout bag under LayoutId, so LayoutId must be set
                 ' before the first access. Quit writes them back under the same key.
-                mAISettings.FromBag(My.LayoutMaster.BagValue(LayoutId))
+                mAISettings.FromBag(cc.My.LayoutMaster.BagValue(LayoutId))
                 ' Colors is shared by all instances, so the dark-mode flag of the most recently
                 ' loaded settings sets the scheme for every editor. CBool maps any non-zero value
                 ' to True.
@@ -310,12 +310,12 @@ Public Class AITextControlContext
         End Get
     End Property
     Public Sub LoadChatTemplates()
-        Dim Box As Data.DataBox = My.AIMaster.Dirs.ChatProfilesFile.NewBox("ChatProfiles")
+        Dim Box As Data.DataBox = Global.cc.NorlaRix.My.AIMaster.Dirs.ChatProfilesFile.NewBox("ChatProfiles")
         ChatTemplates.FromBox(Box)
         Box.Dispose()
     End Sub
     Public Function SaveChatTemplates() As Boolean
-        Dim Box As Data.DataBox = My.AIMaster.Dirs.ChatProfilesFile.NewBox("ChatProfiles")
+        Dim Box As Data.DataBox = Global.cc.NorlaRix.My.AIMaster.Dirs.ChatProfilesFile.NewBox("ChatProfiles")
         ChatTemplates.ToBox(Box)
         SaveChatTemplates = Box.SaveToFile
         Box.Dispose()
@@ -338,7 +338,7 @@ Public Class AITextControlContext
     End Property
     Private Function GetChatFile() As Data.File
         Dim FileName As String = "AIChat.Xml"
-        Return My.AIMaster.Dirs.HistoryDir.File([Get].CleanFileName(FileName))
+        Return Global.cc.NorlaRix.My.AIMaster.Dirs.HistoryDir.File([Get].CleanFileName(FileName))
     End Function
     Public Sub LoadChatEntrys()
         ChatEntrys.Clear()
@@ -453,7 +453,7 @@ Public Class AITextControlContext
     ''' unsaved entries are lost.
     ''' </summary>
     Public Sub Quit()
-        My.LayoutMaster.BagValue(LayoutId) = AISettings.ToBag()
+        cc.My.LayoutMaster.BagValue(LayoutId) = AISettings.ToBag()
         SaveHistory()
         HistoryEntrys.Clear()
     End Sub

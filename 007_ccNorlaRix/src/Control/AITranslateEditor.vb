@@ -18,7 +18,7 @@ Public Class AITranslateEditor
         )
         ' Restores the last language stored for this layout; Quit writes it back under the same
         ' key.
-        Me.txLangauge.Value = My.LayoutMaster.TextValue(Me.Context.LayoutId & ".Language")
+        Me.txLangauge.Value = cc.My.LayoutMaster.TextValue(Me.Context.LayoutId & ".Language")
 
         Me.AiTemplateElementsEditor.Fill(Context)
 
@@ -49,7 +49,7 @@ Public Class AITranslateEditor
     Public Sub Quit()
 
         ' Save before clearing Context, because the storage key is built from Context.LayoutId.
-        My.LayoutMaster.TextValue(Context.LayoutId & ".Language") = Me.txLangauge.Value
+        cc.My.LayoutMaster.TextValue(Context.LayoutId & ".Language") = Me.txLangauge.Value
 
         Me.AiTemplateElementsEditor.Quit()
 

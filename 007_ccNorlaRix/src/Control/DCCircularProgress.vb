@@ -30,7 +30,7 @@ Friend Class DCCircularProgress
     Private Sub bgWorker_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
 
         Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
-        Threading.Thread.CurrentThread.Priority = Threading.ThreadPriority.Highest
+        System.Threading.Thread.CurrentThread.Priority = System.Threading.ThreadPriority.Highest
 
         For i As Integer = 0 To MAX_VALUE
             If (worker.CancellationPending) Then
@@ -40,7 +40,7 @@ Friend Class DCCircularProgress
                 worker.ReportProgress(i)
                 ' MAX_VALUE is also the sleep in milliseconds, so changing it alters both range
                 ' and speed. At 100, a pass of 101 reports takes about 10 s.
-                Threading.Thread.Sleep(MAX_VALUE)
+                System.Threading.Thread.Sleep(MAX_VALUE)
             End If
         Next
     End Sub

@@ -142,6 +142,7 @@ Namespace Bar.Ribbon
         Implements IRibbonBar
         Public Sub New(ByVal Name As String)
             MyBase.New(Name)
+            SetBarItems(New RibbonBarItems(Me))
         End Sub
     End Class
 
@@ -150,6 +151,7 @@ Namespace Bar.Ribbon
         Implements IRibbonBarItem
         Public Sub New(ByVal Name As String)
             MyBase.New(Name)
+            SetSubItems(New RibbonBarItemItems(Me))
         End Sub
     End Class
 End Namespace

@@ -330,7 +330,7 @@ Public Module MailMaster
 
 #Region " TraceEvent "
     Private Sub TraceEvents(ByVal Text As String)
-        RaiseEvent Trace(Text, New MailEventArgs(Text))
+        RaiseEvent Trace(Text, New MailEventArgs With {.BodyTxt = Text})
     End Sub
 
     Public Event Trace As TraceEventHandler
@@ -439,7 +439,7 @@ Public Module MailMaster
                 ' Untyped addresses take their type by position. If no To recipient has been added
                 ' yet, the address becomes To, otherwise CC. With [untyped a, untyped b], a is To
                 ' and b is CC. With [explicit CC x, untyped y], y is To.
-                If ToAddress.Type = EmailAddressTypes.NonType Then
+                If ToAddress.Type = EmailAddressTypes.Empty Then
                     If Not First Then
                         Recipient.RecipientType = MapiMailMessage.RecipientType.To
                     Else

@@ -1,5 +1,5 @@
 Imports cc.NorlaRix
-Namespace Global.calmeno.NorlaRix.Control
+Namespace Control
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class AITemplatesControl
     Inherits System.Windows.Forms.UserControl
@@ -24,7 +24,7 @@ Partial Class AITemplatesControl
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.AiTemplateElementsEditor = New calmeno.NorlaRix.Control.AITemplateElementsEditor()
+        Me.AiTemplateElementsEditor = New cc.NorlaRix.Control.AITemplateElementsEditor()
         Me.SuspendLayout()
         '
         'AiTemplateElementsEditor

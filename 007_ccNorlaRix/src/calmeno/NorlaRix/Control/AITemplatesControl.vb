@@ -1,9 +1,8 @@
 Imports cc.NorlaRix
-Imports calmeno.NorlaRix.AI
+Imports cc.NorlaRix.AI
 
-Namespace Global.calmeno.NorlaRix.Control
+Namespace Control
 Public Class AITemplatesControl
-#If CONFIG = "AI" Then
     Public Sub New()
 
         ' This call is required by the designer.
@@ -62,6 +61,5 @@ Public Class AITemplatesControl
             Me.Refresh()
         End If
     End Sub
-#End If
 End Class
 End Namespace

@@ -7,6 +7,12 @@ Public Class DCButtonX : Inherits DevComponents.DotNetBar.ButtonX
     Enum StyleTypes
         [Empty]
         Microsoft
+        ' the styles of 007's designers; like Empty, they keep the button as set
+        Normal
+        Command
+        EmbossedWait
+        Image
+        VB6SmallControls
     End Enum
 
     Enum PredefinedImages
@@ -19,6 +25,11 @@ Public Class DCButtonX : Inherits DevComponents.DotNetBar.ButtonX
         Print24is
         Save24i
         Save24is
+        ' the images of 007's designers: None, Accept and Play keep the image set, Save24 is Save24i
+        None
+        Accept
+        Play
+        Save24
     End Enum
 
     Private IsFilled As Boolean
@@ -139,7 +150,7 @@ Public Class DCButtonX : Inherits DevComponents.DotNetBar.ButtonX
                 Case PredefinedImages.Preview24is : MyBase.Image = Global.My.Resources.magnifying_glass24is
                 Case PredefinedImages.Print24i : MyBase.Image = Global.My.Resources.printer24i
                 Case PredefinedImages.Print24is : MyBase.Image = Global.My.Resources.printer24is
-                Case PredefinedImages.Save24i : MyBase.Image = Global.My.Resources.floppy_disk24i
+                Case PredefinedImages.Save24i, PredefinedImages.Save24 : MyBase.Image = Global.My.Resources.floppy_disk24i
                 Case PredefinedImages.Save24is : MyBase.Image = Global.My.Resources.floppy_disk24si
                 Case PredefinedImages.NoImage : MyBase.Image = Nothing
             End Select

@@ -50,7 +50,7 @@ Public Class InputPasswordForm
         ElseIf Args.IsAcceptAnyPW Then
             Return Not Me.txPassword.IsEmpty
         Else
-            If Args.Passwords.Contains(Me.txPassword.Text) Then
+            If Args.Passwords.Contains(Me.txPassword.Value) Then
                 Return True
             ElseIf HasMatchPW() Then
                 Return True
@@ -67,7 +67,7 @@ Public Class InputPasswordForm
             If iPos > 0 Then
                 Dim sPbWithoutWildcard As String = sPbWithWildcard.Substring(0, iPos)
                 ' Left returns all of a shorter text, which then cannot equal the prefix.
-                Dim sPassword As String = Strings.Left(txPassword.Text, sPbWithoutWildcard.Length)
+                Dim sPassword As String = Strings.Left(txPassword.Value, sPbWithoutWildcard.Length)
                 If sPbWithoutWildcard = sPassword Then
                     Return True
                 End If

@@ -38,7 +38,7 @@ Public Class ProgressControl
         LabelWidth = 90
     End Sub
 
-    Private mProgression As Execution.Progression
+    Private WithEvents mProgression As Execution.Progression
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property Progression() As Execution.Progression
         Get
@@ -199,6 +199,11 @@ Public Class ProgressControl
             Label.IsBold = value
         End Set
     End Property
+
+    ''' <summary>The control shows itself once its progression reports a step or a text.</summary>
+    Private Sub mProgression_Progress(ByVal sender As Object, ByVal e As EventArgs) Handles mProgression.ProgressState, mProgression.ProgressText
+        If Not Visible Then Visible = True
+    End Sub
 
     Private Sub bBreak_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bBreak.Click
         RaiseEvent AfterBreakClick(Me, e)

@@ -55,7 +55,8 @@ Namespace cc.NorlaRix.Control
                 DialogResult = DialogResult.Cancel
             Else
                 Args.Work.Run(Args.WorkArgs)
-                DialogResult = Windows.Forms.DialogResult.OK
+                ' A Break during the work has already set Cancel, which stays.
+                If DialogResult <> DialogResult.Cancel Then DialogResult = Windows.Forms.DialogResult.OK
             End If
             Close()
         End Sub

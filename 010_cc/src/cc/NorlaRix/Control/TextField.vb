@@ -126,9 +126,9 @@ Public Class TextField
     End Sub
 
     Private Sub TextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        DoChange(True)
         RaiseEvent AfterTextChange(Me, e)
         RaiseEvent AfterValueChange(Me, e)
-        DoChange(True)
     End Sub
 
     Public Event AfterTextChange(ByVal sender As Object, ByVal e As EventArgs)

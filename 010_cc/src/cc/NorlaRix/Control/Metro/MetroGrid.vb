@@ -60,9 +60,9 @@ Public Class MetroGrid
         UnSelectAll()
         Me.Rows.Clear()
         Me.Columns.Clear()
-        ' Nothing converts to the enum's zero value, so the next assignment is always a real
-        ' change of value and is applied again.
-        AutoSizeColumnsMode = Nothing
+        ' Set to None first, so the next assignment is always a real change of value and is
+        ' applied again (the enum has no valid zero value).
+        AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells
         IsAfterSet = False
     End Sub

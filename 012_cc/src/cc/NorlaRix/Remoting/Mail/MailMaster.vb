@@ -1,6 +1,7 @@
 Option Explicit On 
 
 Imports cc.NorlaRix
+Imports cc.NorlaRix.Net
 
 Namespace cc.NorlaRix.Remoting.Mail
 
@@ -109,7 +110,7 @@ Namespace cc.NorlaRix.Remoting.Mail
         ''' An existing client is reused when both server and user name match. Its password is then
         ''' overwritten with the one given here.
         ''' </summary>
-        Default Public ReadOnly Property Pop3Client(ByVal MailServer As String, ByVal UserName As String, ByVal Password As String) As Pop3Client
+        Public ReadOnly Property Pop3Client(ByVal MailServer As String, ByVal UserName As String, ByVal Password As String) As Pop3Client
             Get
                 For Each avClient As Pop3Client In Pop3Clients
                     If avClient.MailServer = MailServer AndAlso avClient.Username = UserName Then
@@ -344,7 +345,7 @@ Namespace cc.NorlaRix.Remoting.Mail
 
 
         Private Sub TraceEvents(ByVal Text As String)
-            RaiseEvent Trace(Me, New MailEventArgs(Text))
+            RaiseEvent Trace(Me, New MailEventArgs With {.BodyTxt = Text})
         End Sub
 #End Region
 

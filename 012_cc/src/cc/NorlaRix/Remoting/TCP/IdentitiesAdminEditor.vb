@@ -20,6 +20,10 @@ Namespace cc.NorlaRix.Remoting.TCP
 			Me.Owner = Me.ApplicationClient.Identity
 			Me.IdentitiesUserEditor1.SetData(ApplicationClient)
 			FillMessages()
+			' The designer leaves the buttons disabled until there is a client to send through.
+			For Each Button As System.Windows.Forms.Button In New System.Windows.Forms.Button() {bDownMsg, bShutDown, bClearShutdown, bRemote, bSaveMsg, bDeleteMsg}
+				Button.Enabled = True
+			Next
 		End Sub
 #End Region
 #Region " Initialisieren "

@@ -268,7 +268,8 @@ Public Class TcpClient
 
 #Region "Start"
     Public Sub ReStart()
-        IsRestart = True
+        ' A stopped client has no worker left that would see the flag.
+        If mIsStopped Then ReStartBW() Else IsRestart = True
     End Sub
 
     Friend Sub ReStartBW()

@@ -11,10 +11,10 @@ Namespace cc.NorlaRix.Remoting.Update
         Property FilterIndex As Integer
         Property BinaryDir As Dir
         Property TargetSubDirectoryPath As String
-        ReadOnly Property AppFiles As Files
-        ReadOnly Property DCFiles As Files
-        ReadOnly Property DesignFiles As Files
-        ReadOnly Property DCDesignFiles As Files
+        ReadOnly Property AppFiles As Data.Files
+        ReadOnly Property DCFiles As Data.Files
+        ReadOnly Property DesignFiles As Data.Files
+        ReadOnly Property DCDesignFiles As Data.Files
 
         ''' <summary>
         ''' FromBox and ToBox move these settings in and out of a DataBox; a property added to one

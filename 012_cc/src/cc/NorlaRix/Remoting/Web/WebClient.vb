@@ -219,7 +219,7 @@ Public Class WebClient(Of WebFileId, WebFile)
 
     Public Sub AssignProxy()
         If WS Is Nothing Then Return
-        If ProxySettings.IsEmpty Then
+        If Not ProxySettings.IsEmpty Then
             WS.Proxy = ProxySettings.Proxy
         Else
             WS.Proxy = Nothing
@@ -258,7 +258,6 @@ Public Class WebClient(Of WebFileId, WebFile)
             Bag.TextValue("URL") = info.URL
             Bag.BooleanValue("DirExists") = info.DirExists
             Bag.BooleanValue("DirAccess") = info.DirAccess
-            Bag.BooleanValue("BinUpFiles") = info.BinUpFiles
         Catch ex As Exception
             Bag.TextValue("Excaption") = ex.Message
         End Try
@@ -322,7 +321,7 @@ Public Class WebClient(Of WebFileId, WebFile)
 
     End Sub
     Public Event Doing(Operation As String, Description As String, Result As String)
-    Public WithEvents State As WebClientArgs
+    Public WithEvents State As New WebClientArgs
 
     Public Class WebClientArgs
         Private NewState As Boolean
@@ -416,7 +415,7 @@ Public Class WebClient(Of WebFileId, WebFile)
             Err = e.err
         End Sub
     End Class
-    Private Function TempFile(TargetDir As Data.Dir, e As WebFileId) As Data.File
+    Private Function TempFile(TargetDir As Data.Dir, e As Object) As Data.File
         Dim pre = TargetDir.LongName & "." & e.Id
         Dim _file = Security.Crypt.Hash.GetHashCode(pre)
         Dim _dir = TempDir(TargetDir)
@@ -500,7 +499,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                     Dim DesignFile As New Data.File(TargetDir.FileDir & ServerFile.Id.Id)
                     DesignFile.IsReadOnly = False
                     DesignFile.Binary = ServerFile.Content
-                    If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                    If Environment.OSVersion.Platform = PlatformID.Win32NT OrElse Environment.OSVersion.Platform = PlatformID.Unix Then
                         DesignFile.LastTime = ServerFile.Id.Time
                     End If
                     If DesignFile.Verify(ServerFile.Id.Length, ServerFile.Id.Time) Then
@@ -544,6 +543,164 @@ Public Class WebClient(Of WebFileId, WebFile)
 
             Return Files
         End If
+    End Function
+
+    ''' <summary>
+    ''' The server's WebFileIds of DirName matching Pattern; Nothing when there are none or on error.
+    ''' </summary>
+    Public Function GetContent(DirName As String, Pattern As String) As WebFileId()
+        Try
+            If Authenticate() Then
+                Log("GetContent", "Get directory content", "in progress")
+                Return WS.GetWebFileIds(PassId, DirName, Pattern)
+            End If
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.GetUpdateItemsErr
+            Log("GetContent", "Get directory content", "Error: " & ex.Message)
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Downloads one file of DirName into TargetDir: whole up to PartialFileKBLen, above it in parts
+    ''' gathered in TargetDir's temp file, so that a broken download goes on with the next part.
+    ''' </summary>
+    Public Function GetFile(DirName As String, e As WebFileId, TargetDir As Data.Dir) As Data.File
+        Dim Id As Object = e
+        Try
+            If Not Authenticate() Then Return Nothing
+            Dim PartLength As Integer = PartialFileKBLen * 1024
+            Args.mText = CStr(Id.Id)
+            If Id.Length <= PartLength Then
+                GetFile = SaveFile(WS.GetWebFile(PassId, DirName, e), TargetDir)
+                If GetFile IsNot Nothing Then
+                    Args.mBytesCompleted += Id.Length
+                    RaiseEvent AfterProgressInfo(Me, Args)
+                End If
+                Return GetFile
+            End If
+            If Not IsInsideDir(TargetDir.FileDir, CStr(Id.Id)) OrElse Not TargetDir.Create Then
+                State.ErrState = ErrStates.GetUpdateItemsErr
+                Log("Download file", CStr(Id.Id), "invalid file name")
+                Return Nothing
+            End If
+            Dim Temp As Data.File = TempFile(TargetDir, e)
+            Dim Parts As Integer = (Id.Length + PartLength - 1) \ PartLength
+            For Part As Integer = TempFilePart(Temp) + 1 To Parts - 1
+                Log("Download file", CStr(Id.Id), "part " & Part & " of " & Parts)
+                Dim PartFile As Object = Nothing
+                For Retry As Integer = 0 To PartialFileRetries
+                    PartFile = WS.GetPartialFile(PassId, DirName, e, PartLength, Part)
+                    If PartFile IsNot Nothing AndAlso PartFile.Content IsNot Nothing Then Exit For
+                Next
+                If PartFile Is Nothing OrElse PartFile.Content Is Nothing Then
+                    State.ErrState = ErrStates.GetUpdateItemsErr
+                    Log("Download file", CStr(Id.Id), "part " & Part & " missing")
+                    Return Nothing
+                End If
+                Temp.Add(CType(PartFile.Content, Byte()))
+                Dim TempFileId As New FileId(Temp.Name)
+                TempFileId.NamePart(1, "_"c) = Part.ToString
+                Temp.Rename(TempFileId.Name)
+                Args.mPartialFilePart = Part
+                Args.mBytesCompleted += CType(PartFile.Content, Byte()).Length
+                RaiseEvent AfterProgressInfo(Me, Args)
+            Next
+            Dim Target As New Data.File(TargetDir.FileDir & CStr(Id.Id))
+            Target.Delete()
+            If Temp.Move(Target.LongName).Done Then
+                Target.LastTime = Id.Time
+                If Target.Verify(Id.Length, Id.Time) Then
+                    Log("File download complete", Target.Name, Target.LengthKB)
+                    Return Target
+                End If
+            End If
+            Temp.Delete()
+            State.ErrState = ErrStates.GetUpdateItemsErr
+            Log("Download file", CStr(Id.Id), "version not matches")
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.GetUpdateItemsErr
+            Log("Download file", CStr(Id.Id), ex.Message)
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Sends a file above PartialFileKBLen in parts, beginning after the last part the server holds.
+    ''' </summary>
+    Public Function SendPartialFile(DirName As String, File As Data.File) As Boolean
+        Try
+            If Not Authenticate() Then Return False
+            Dim Id As WebFileId = WebFileIdOf(File)
+            Dim Content As Byte() = File.Binary
+            Dim PartLength As Integer = PartialFileKBLen * 1024
+            Dim Parts As Integer = (Content.Length + PartLength - 1) \ PartLength
+            For Part As Integer = WS.SendPartialFileStart(PassId, DirName, Id) + 1 To Parts - 1
+                Log("SendFile.Partial", "FileName: " & File.Name, "part " & Part & " of " & Parts)
+                Dim PartFile As Object = Activator.CreateInstance(GetType(WebFile))
+                PartFile.Id = Id
+                PartFile.Content = GetPartialByteStream(Content, PartLength, Part)
+                Dim Sent As Boolean = False
+                For Retry As Integer = 0 To PartialFileRetries
+                    Sent = WS.SendPartialFile(PassId, DirName, PartFile, Part)
+                    If Sent Then Exit For
+                Next
+                If Not Sent Then
+                    State.ErrState = ErrStates.SetDocumentErr
+                    Return False
+                End If
+                Args.mPartialFilePart = Part
+                RaiseEvent AfterProgressInfo(Me, Args)
+            Next
+            Return WS.SendPartialFileEnd(PassId, DirName, Id, Parts)
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.SetDocumentErr
+            Log("SendFile.Partial", "FileName: " & File.Name, "Error: " & ex.Message)
+        End Try
+        Return False
+    End Function
+
+    Public Function SendFile(DirName As String, File As WebFile) As Boolean
+        Try
+            If Authenticate() Then
+                Log("SendFile", "DirName: " & DirName, "in progress")
+                Return WS.SendWebFile(PassId, DirName, File)
+            End If
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.SetDocumentErr
+            Log("SendFile", "DirName: " & DirName, "Error: " & ex.Message)
+        End Try
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The WebFileIds that the server lacks or holds in another version.
+    ''' </summary>
+    Private Function MatchFileIds(DirName As String, WebFileIds() As WebFileId) As WebFileId()
+        Try
+            If Authenticate() Then Return WS.MatchFileIds(PassId, DirName, WebFileIds)
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.GetUpdateItemsErr
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' As MatchFileIds; the server first deletes its files of DirName that WebFileIds don't name.
+    ''' </summary>
+    Private Function MatchFileIdsAndRemove(DirName As String, WebFileIds() As WebFileId) As WebFileId()
+        Try
+            If Authenticate() Then Return WS.MatchFileIdsAndRemove(PassId, DirName, WebFileIds)
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.GetUpdateItemsErr
+        End Try
+        Return Nothing
     End Function
 
     Public Function CreateServerDir(DirName As String) As Boolean
@@ -680,7 +837,7 @@ Public Class WebClient(Of WebFileId, WebFile)
             Log("GetContentErr:", ex.Message)
         End Try
         If Not WebFileIds Is Nothing AndAlso ClientDir.Create Then
-            For Each e In WebFileIds
+            For Each e As Object In WebFileIds
                 GetSyncDir.HasFiles = True
                 Log("WebFileId", e.Id.ToString)
                 If e.Length > 0 AndAlso IsInsideDir(ClientDir.FileDir, e.Id.ToString) Then
@@ -877,7 +1034,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 'Ermittle Bytes und FileCount
                 Dim TotalBytes As Integer
                 Dim FilCount As Integer
-                For Each DC0File In WebFileIds
+                For Each DC0File As Object In WebFileIds
                     Dim WebFileExists As Boolean = False
                     Dim UpFile As Data.File = DCUpdateDir.File(DC0File.Id.ToString)
                     If Not UpFile.Exists Then
@@ -897,7 +1054,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 'Args annehmen
                 Args.mTotalBytes = TotalBytes
                 Args.mNumberOfFiles = FilCount
-                For Each DC0File In WebFileIds
+                For Each DC0File As Object In WebFileIds
                     Dim WebFileExists As Boolean = False
                     Dim UpFile As Data.File = DCUpdateDir.File(DC0File.Id.ToString)
                     If Not UpFile.Exists Then
@@ -946,7 +1103,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 'Ermittle Bytes und FileCount
                 Dim TotalBytes As Integer
                 Dim FilCount As Integer
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Step1 = 6
                     Dim UpFile As Data.File = DesignUpdateDir.File(DesignFile.Id.ToString)
                     Step1 = 7
@@ -970,7 +1127,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 Args.mTotalBytes = TotalBytes
                 Args.mNumberOfFiles = FilCount
                 Step1 = 10
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Step1 = 11
                     Dim UpFile As Data.File = DesignUpdateDir.File(DesignFile.Id.ToString)
                     Step1 = 12
@@ -1012,7 +1169,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 'Ermittle Bytes und FileCount
                 Dim TotalBytes As Integer
                 Dim FilCount As Integer
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Dim UpFile As Data.File = DCDesignUpdateDir.File(DesignFile.Id.ToString)
                     If Not UpFile.Exists Then
                         Dim MainFile = DCDesignMainDir.File(DesignFile.Id.ToString)
@@ -1038,7 +1195,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 'Args annehmen
                 Args.mTotalBytes = TotalBytes
                 Args.mNumberOfFiles = FilCount
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Dim UpFile As Data.File = DCDesignUpdateDir.File(DesignFile.Id.ToString)
                     Dim ExistsInBin As Boolean = False
                     Dim Ext As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
@@ -1136,7 +1293,7 @@ Public Class WebClient(Of WebFileId, WebFile)
             Application.Log("HasBinUpdate.UpdateDir", UpdateDir.LongName)
             Step1 = 2
             If WebFileIds IsNot Nothing Then
-                For Each ServerFile In WebFileIds
+                For Each ServerFile As Object In WebFileIds
                     If ServerFile.Length > 0 AndAlso Not ServerFile.Id.ToString.StartsWith("Design@", StringComparison.CurrentCultureIgnoreCase) Then
                         Step1 = 3
                         Application.Log("HasBinUpdate.WebFileId.Length", ServerFile.Length.ToString)
@@ -1180,7 +1337,7 @@ Public Class WebClient(Of WebFileId, WebFile)
             Dim WebFileIds = GetContent(ServerDCDirName, "*.*")
             If WebFileIds IsNot Nothing Then
                 Step1 = 2
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Step1 = 3
                     Dim UpFile As Data.File = DCUpdateDir.File(DesignFile.Id.ToString)
                     If UpFile.Exists Then
@@ -1215,7 +1372,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 Step1 = 3
                 Application.Log("Count =" & WebFileIds.Length.ToString)
                 Step1 = 4
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Step1 = 5
                     Dim DesFile = DesignsUpdateDir.File(DesignFile.Id.ToString)
                     If DesFile.Exists Then
@@ -1240,7 +1397,7 @@ Public Class WebClient(Of WebFileId, WebFile)
             Dim WebFileIds = GetContent(ServerDesignDirName, "Design.*@*.Zip")
             If WebFileIds IsNot Nothing Then
                 Step1 = 2
-                For Each DesignFile In WebFileIds
+                For Each DesignFile As Object In WebFileIds
                     Step1 = 3
                     Dim DesFile = DesignsUpdateDir.File(DesignFile.Id.ToString)
                     If DesFile.Exists Then
@@ -1308,7 +1465,7 @@ Public Class WebClient(Of WebFileId, WebFile)
         'Ermittle Bytes und FileCount
         Dim TotalBytes As Integer
         mArgs = Nothing
-        For Each UpFile In WebFileIds
+        For Each UpFile As Object In WebFileIds
             TotalBytes += UpFile.Length
         Next
         Args.TotalBytes = TotalBytes
@@ -1358,7 +1515,7 @@ Public Class WebClient(Of WebFileId, WebFile)
             If Not WebFileIds Is Nothing And UpdateDir.Create Then
                 Step1 = 5
                 'Ermittle Bytes und FileCount
-                For Each UpFile In WebFileIds
+                For Each UpFile As Object In WebFileIds
                     If UpFile.Length > 0 AndAlso IsInsideDir(UpdateDir.FileDir, UpFile.Id.ToString) Then
                         Step1 = 6
                         Dim sf As Data.File = UpdateDir.File(UpFile.Id.ToString)
@@ -1424,7 +1581,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 End If
 
                 Step1 = 14
-                For Each UpFile In WebFileIds
+                For Each UpFile As Object In WebFileIds
                     If UpFile.Length > 0 AndAlso IsInsideDir(UpdateDir.FileDir, UpFile.Id.ToString) Then
                         Step1 = 15
                         Dim UpF As Data.File = UpdateDir.File(UpFile.Id.ToString)

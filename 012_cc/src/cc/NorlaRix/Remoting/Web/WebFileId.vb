@@ -13,6 +13,7 @@ Namespace cc.NorlaRix.Remoting.Web
     ''' list of them.
     ''' </summary>
     <WebServiceBinding(ConformsTo:=WsiProfiles.BasicProfile1_1, Name:="IWebService")> _
+    <System.Xml.Serialization.XmlType([Namespace]:="http://Update.jalmeto.it")> _
     Public Class WebFileId : Inherits MarshalByRefObject
 
         ''' <summary>
@@ -47,6 +48,7 @@ Namespace cc.NorlaRix.Remoting.Web
     ''' Pairs a WebFileId with the file's bytes; Err stays Nothing unless a caller sets it.
     ''' </summary>
     <WebServiceBinding(ConformsTo:=WsiProfiles.BasicProfile1_1, Name:="IWebService")>
+    <System.Xml.Serialization.XmlType([Namespace]:="http://Update.jalmeto.it")>
     Public Class WebFile : Inherits MarshalByRefObject
 
         Public Sub New()

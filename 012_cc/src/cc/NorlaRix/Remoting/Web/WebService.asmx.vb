@@ -10,6 +10,7 @@ Namespace cc.NorlaRix.Remoting.Web
 ''' <para>
 ''' </para>
 ''' </summary>
+<System.Web.Services.WebService(Namespace:="http://Update.example")> _
 Public Class WebService : Inherits System.Web.Services.WebService
 
     Public SessionTimeOutMins As Integer = 180
@@ -185,6 +186,26 @@ Public Class WebService : Inherits System.Web.Services.WebService
     ''' </param>
     ''' <returns></returns>
     ''' <remarks></remarks>
+    ''' <summary> Hello
+    ''' <para>   creates the salt without a password, for a user whose account is Anonymus
+    ''' </para>
+    ''' </summary>
+    <WebMethod(Description:="Get Authentication argument")> _
+    Public Function Hello(ByVal AppId As String, ByVal UserId As String) As String
+        If GetUserAccount(AppId, UserId, String.Empty, False) = "Anonymus" Then
+            Return Hallo(AppId, UserId)
+        End If
+        Return String.Empty
+    End Function
+    <WebMethod(Description:="Log the authentication steps")> _
+    Public Sub SetDebugMode(ByVal UserId As String)
+        Application("IsLogAuth") = "1"
+        Log("WebService.SetDebugMode.UserId", UserId)
+    End Sub
+    <WebMethod(Description:="Write a trace line into the log")> _
+    Public Sub Trace(ByVal PassId As String, ByVal AppId As String, ByVal DirName As String, ByVal Args As String)
+        If IsAuthenticated(PassId) Then Log("WebService.Trace." & AppId & "." & DirName, Args)
+    End Sub
     <WebMethod(Description:="Get full Authentication argument")> _
     Public Function HelloYou(ByVal AppId As String, ByVal UserId As String, ByVal Password As String) As String
         If CheckUserLogin(AppId, UserId, Password, True) Then
@@ -322,7 +343,10 @@ Public Class WebService : Inherits System.Web.Services.WebService
     End Function
     <WebMethod(Description:="Get User Account Type")> _
     Public Function GetUserAccount(ByVal AppId As String, ByVal UserId As String, ByVal Password As String) As String
-        If Not (AppId = "" Or UserId = "" Or Password = "") Then
+        Return GetUserAccount(AppId, UserId, Password, True)
+    End Function
+    Private Function GetUserAccount(ByVal AppId As String, ByVal UserId As String, ByVal Password As String, ByVal IsCheckPassword As Boolean) As String
+        If Not (AppId = "" Or UserId = "" Or (IsCheckPassword And Password = "")) Then
             Application("BaseDir") = Nothing
             If Not IsNothing(BaseDir(AppId)) Then
                 Dim ck As New Crypt.CrypterKey("NorlaRix.License", AppId & "YOUR-CRYPTER-KEY-SALT")
@@ -332,7 +356,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
                     db = db.Box("Users")
                     For Each User As Data.DataBox In db.Boxes
                         If User.Value("UserId") = UserId Then
-                            If User.Value("Password") = Password Then
+                            If Not IsCheckPassword OrElse User.Value("Password") = Password Then
                                 Return User.Value("Account")
                             End If
                         End If
@@ -466,7 +490,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
         Get
             If mBinDir Is Nothing Then
                 Dim s As String = System.Reflection.Assembly.GetExecutingAssembly.CodeBase
-                mBinDir = New Dir(s.Substring(8)) 'remove "file:///"
+                mBinDir = New Dir(New System.Uri(s).LocalPath) 'remove "file://"
                 mBinDir = mBinDir.Parent()
             End If
             Return mBinDir
@@ -478,7 +502,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
             Dim vBaseDir As Dir = Me.BaseDir()
             If IsNothing(vBaseDir) Then
                 Dim s As String = System.Reflection.Assembly.GetExecutingAssembly.CodeBase
-                vBaseDir = New Dir(s.Substring(8)) 'remove "file:///"
+                vBaseDir = New Dir(New System.Uri(s).LocalPath) 'remove "file://"
                 vBaseDir = New Dir(vBaseDir.Parent.Parent.FileDir & AppId)
                 vBaseDir.Create()
                 If Application("IsLogAuth") = "1" Then
@@ -587,7 +611,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
             If mLogFile Is Nothing AndAlso LogDir IsNot Nothing Then
                 mLogFile = Application("LogFile")
                 If mLogFile Is Nothing Then
-                    mLogFile = New LogFile(LogDir.FileDir & "WebService.Log", Data.LogFile.LogFileTypes.Text)
+                    mLogFile = New LogFile(LogDir.FileDir & "WebService.Log", Data.LogFile.LogFileTypes.LogText)
                 End If
             End If
             Return mLogFile
@@ -646,7 +670,8 @@ Public Class WebService : Inherits System.Web.Services.WebService
         Try
             If Not IsAuthenticated(PassId) Then Return False
             Dim Dir As Dir = SubDir(DirName)
-            Return Dir.DeleteFiles()
+            Dir.DeleteFiles()
+            Return Dir.Files.Count = 0
         Catch ex As Exception
             LastErr = "WebFile corrupted: " & ex.Message()
             Log("CleanDirContent.Exception", LastErr)
@@ -751,7 +776,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
         Dim FileName As String = DirName & "." & WebFileId.Id
         Dim Nm As String = NorlaRix.Security.Crypt.Hash.GetHashCode(FileName)
         Dim TempDir As Dir = Me.TempDir(DirName)
-        Dim TempFiles As Files = TempDir.Files(Nm & "_*." & "tmp")
+        Dim TempFiles As Data.Files = TempDir.Files(Nm & "_*." & "tmp")
 
         If TempFiles.Count > 0 Then
             Return TempFiles(0)
@@ -1132,7 +1157,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
                 Dim file As New File(InBaseDir(Dir.FileDir & WFId.Id))
                 file.IsReadOnly = False
                 file.Binary = WebFile.Content
-                If System.Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                If System.Environment.OSVersion.Platform = PlatformID.Win32NT OrElse System.Environment.OSVersion.Platform = PlatformID.Unix Then
                     file.LastTime = WFId.Time
                 End If
                 Dim vResult As Boolean
@@ -1173,6 +1198,7 @@ Public Class WebService : Inherits System.Web.Services.WebService
 
 #End Region
 
+    <System.Xml.Serialization.XmlType([Namespace]:="http://Update.jalmeto.it")> _
     Public Structure WSInfo
         Public User As String
         Public Domain As String

@@ -82,7 +82,7 @@ Namespace cc.NorlaRix.Remoting.JALMETO.Update
             ' The settings value is parsed by IsLocalFileSystemWebService on the next line. A
             ' relative or malformed URL in the settings therefore makes construction throw
             ' UriFormatException.
-            Me.Url = My.MySettings.Default.NorlaRix_Remoting_JALMETO_Update_NorlaRix_JALMETO_Update
+            Me.Url = Global.My.MySettings.Default.NorlaRix_Remoting_JALMETO_Update_NorlaRix_JALMETO_Update
             If (Me.IsLocalFileSystemWebService(Me.Url) = true) Then
                 ' Default credentials are switched on only for a localhost URL on port 1024 or
                 ' higher. The flag below marks this as not chosen by the caller, which lets the

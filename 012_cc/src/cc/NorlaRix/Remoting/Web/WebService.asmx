@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="WebService.asmx.vb" Class="cc.NorlaRix.Remoting.Web.WebService" %>
