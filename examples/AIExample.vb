@@ -1,7 +1,8 @@
 ''' <summary>
 ''' 007: a window hosting the AI text assistant (AITextControl). Input: [chat server base URL] [key]
 ''' [seconds]; the URL and the key become the assistant's settings (also set in its settings
-''' dialog); with seconds the window closes by itself. Closing saves profiles, chat and history.
+''' dialog); with seconds its windows (also the licence check's message) close by themselves.
+''' Closing saves profiles, chat and history.
 ''' </summary>
 Module AIExample
 
@@ -13,13 +14,17 @@ Module AIExample
         Host.Controls.Add(AI)
         If Args.Length > 0 Then cc.NorlaRix.AI.OpenAi.BaseUrl = Args(0)
         If Args.Length > 1 Then cc.NorlaRix.AI.OpenAi.ApiKey(AI.Context) = Args(1)
-        AI.Fill()
-        AddHandler Host.FormClosing, Sub() AI.Quit()
         If Args.Length > 2 Then
             Dim Timer As New Timer With {.Interval = CInt(Args(2)) * 1000}
-            AddHandler Timer.Tick, Sub() Host.Close()
+            AddHandler Timer.Tick, Sub()
+                                       For Each F As System.Windows.Forms.Form In Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList
+                                           F.Close()
+                                       Next
+                                   End Sub
             Timer.Start()
         End If
+        AI.Fill()
+        AddHandler Host.FormClosing, Sub() AI.Quit()
         Application.Run(Host)
         Return 0
     End Function

@@ -51,7 +51,7 @@ Module DCControlsExample
                 Return 0
             Case "image"
                 Dim F As New InputImageForm
-                Dim I As New InputImageFormArgs With {.Context = "Example", .IsEditable = True, .IsImageSizing = True}
+                Dim I As New InputImageFormArgs With {.Context = "Example", .IsEditable = True, .IsImageSizing = True, .IsMultiImage = True}
                 I.ControlValue = New ImageControlValue With {.Image = New Drawing.Bitmap(160, 120)}
                 F.SetData(I)
                 If ShowDialog(F, Seconds) Then F.GetData(I) : Console.WriteLine("image: " & If(I.ControlValue.Image Is Nothing, "none", I.ControlValue.Image.Size.ToString))
@@ -76,6 +76,9 @@ Module DCControlsExample
                 Field.Fill()
                 AddHandler Field.AfterSelection, Sub(s, e) Console.WriteLine("folder: " & e.Dir.LongName)
                 Dim Crumbs As New FileDirSelector With {.Dock = DockStyle.Top}
+                Crumbs.Fill()
+                Crumbs.SetData(New cc.NorlaRix.Data.Dir(IO.Directory.GetCurrentDirectory))
+                AddHandler Crumbs.AfterSelectDir, Sub(s, e) Console.WriteLine("crumb: " & e.Dir.LongName)
                 Host.Controls.AddRange({Crumbs, Field})
             Case "duration"
                 Dim Field As New TimeSpanField With {.Dock = DockStyle.Top, .IsSeconds = True}
@@ -125,7 +128,10 @@ Module DCControlsExample
                 Strip.SetLayout("ExampleTabs")
                 AddHandler Strip.AfterTabChange, Sub(s, e) Console.WriteLine("tab: " & e.NewTabItem.Name)
                 AddHandler Host.FormClosing, Sub() Strip.SaveLayout()
-                Host.Controls.Add(Strip)
+                Dim Panel As New TabPanel With {.Dock = DockStyle.Fill}
+                Panel.Add("TabNotes", "Notes", New TextBox With {.Multiline = True})
+                Panel.Add("TabList", "List", New ListBox)
+                Host.Controls.AddRange({Panel, Strip})
             Case "folding"
                 Dim Panel As New FoldingPanel With {.Dock = DockStyle.Fill, .IsOnlyOneExpanded = True, .IsCloseButton = True}
                 Host.Controls.Add(Panel)
@@ -151,11 +157,15 @@ Module DCControlsExample
                 Editor.SetData(Table)
                 AddHandler Editor.AfterDeleteItem, Sub(s, e) Console.WriteLine("delete: " & e.DataRow("Name").ToString)
             Case "keyboard"
+                ' the touch keyboard looks for the program's form (009's Form)
+                Host = New cc.NorlaRix.Control.Form With {.Size = New Drawing.Size(900, 500), .Text = "010 keyboard"}
                 Dim Field As New TextBox With {.Location = New Drawing.Point(10, 10)}
                 Dim NextField As New TextBox With {.Location = New Drawing.Point(300, 10)}
                 Host.Controls.AddRange({NextField, Field})
                 Dim Pad As New MetroKeyboardArgs(Field, Field, MetroKeyboardTypes.Numeric) With {.NextFocusControl = NextField, .Alignment = MetroKeyboardAlignments.Bottom}
                 AddHandler Pad.AfterEnterKey, Sub(s, e) Console.WriteLine("number: " & Field.Text)
+                Dim Keys As New MetroKeyboardArgs(NextField, NextField, MetroKeyboardTypes.Text) With {.NextFocusControl = Field, .Alignment = MetroKeyboardAlignments.Bottom}
+                AddHandler Keys.AfterEnterKey, Sub(s, e) Console.WriteLine("text: " & NextField.Text)
             Case "metroform"
                 Dim F As New MetroForm With {.FormBorderStyle = FormBorderStyle.Sizable, .Text = "010 metro form (keeps its bounds)"}
                 F.LayoutName = "ExampleMetroForm"

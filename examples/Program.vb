@@ -6,7 +6,7 @@ Module Program
 
     Function Main(Args As String()) As Integer
         If Args.Length = 0 Then
-            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, dccontrols, tcpserver, tcpservice, tcpclient, mailsend, mailread, mailopen, zip, ai")
+            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, dccontrols, tcpserver, tcpservice, tcpclient, mailsend, mailread, mailopen, zip, ai, word, license")
             Return 1
         End If
         Dim Rest = Args.Skip(1).ToArray
@@ -20,6 +20,8 @@ Module Program
             Case "tcpservice" : Return RemotingTcpExample.Server(Rest, True)
             Case "tcpclient" : Return RemotingTcpExample.Client(Rest)
             Case "ai" : Return AIExample.Run(Rest)
+            Case "word" : Return Word014Example.Run(Rest)
+            Case "license" : Return License011Example.Run(Rest)
             Case "mailsend" : Return RemotingMailExample.Send(Rest)
             Case "mailread" : Return RemotingMailExample.Read(Rest)
             Case "mailopen" : Return RemotingMailExample.Open(Rest)

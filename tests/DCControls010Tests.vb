@@ -49,6 +49,11 @@ Public Class DCControls010Tests
         Return Nothing
     End Function
 
+    ''' <summary>A user's click on one of the stand-in's item buttons, which take no focus (PerformClick skips them).</summary>
+    Shared Sub ClickOn(Control As System.Windows.Forms.Control)
+        GetType(System.Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Control, {EventArgs.Empty})
+    End Sub
+
     <Fact>
     Sub NumberDialogGivesBackTheTypedNumber()
         Dim F As New InputNumberForm
@@ -219,18 +224,60 @@ Public Class DCControls010Tests
         Dim Args As New InputImageFormArgs With {.Context = "Test", .IsEditable = True, .IsImageSizing = True}
         Args.ControlValue = New ImageControlValue With {.Image = New Drawing.Bitmap(200, 100)}
         F.SetData(Args)
-        Dim EnabledBefore As Boolean, SizeText As String = Nothing
+        Dim EnabledBefore As Boolean, SizeText As String = Nothing, LengthText As String = Nothing
         WorkDialogs(Of InputImageForm)(Sub() Assert.Equal(DialogResult.OK, F.ShowDialog()),
                                        Sub(D)
                                            EnabledBefore = D.OK_Button.Enabled
                                            D.ImageControl.SizingEditor.SliderCompression.Value = New DevComponents.DotNetBar.RangeValue(0, 40)
                                            SizeText = D.ImageControl.SizingEditor.lbSize.Text
+                                           LengthText = D.ImageControl.SizingEditor.lbKB.Text
                                            D.OK_Button.PerformClick()
                                        End Sub)
         Assert.False(EnabledBefore)
         Assert.Equal("200 x 100", SizeText)
+        Assert.NotEmpty(LengthText)   ' the size of the JPEG written
         F.GetData(Args)
         Assert.Equal(New Drawing.Size(200, 100), Args.ControlValue.Image.Size)
+        F.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' With several images the dialog shows them as tiles, each with its size: a click on a tile
+    ''' shows its image, and removing the image drops its tile.
+    ''' </summary>
+    <Fact>
+    Sub ImageDialogShowsSeveralImagesAsTiles()
+        Licensed()
+        Dim Folder = NewTempDir("imagetiles")
+        Dim Files As New cc.NorlaRix.Data.Files
+        For Each Size In {New Drawing.Size(40, 30), New Drawing.Size(20, 10)}
+            Dim Name = Path.Combine(Folder, Size.Width & ".png")
+            Using B As New Drawing.Bitmap(Size.Width, Size.Height)
+                B.Save(Name, Drawing.Imaging.ImageFormat.Png)
+            End Using
+            Files.Add(New cc.NorlaRix.Data.File(Name))
+        Next
+        Dim Args As New InputImageFormArgs With {.Context = "Test", .IsEditable = True, .IsMultiImage = True}
+        Args.ControlValue = New ImageControlValue With {.Files = Files, .SelectedFile = Files(1)}
+        Dim F As New InputImageForm
+        F.SetData(Args)
+        Dim Tiles As String() = Nothing, Shown As Drawing.Size, Clicked As Drawing.Size
+        WorkDialogs(Of InputImageForm)(Sub() Assert.Equal(DialogResult.OK, F.ShowDialog()),
+                                       Sub(D)
+                                           Dim List = D.ImageControl.FileItemsList
+                                           Tiles = List.FileItems.Select(Function(t) t.Text).ToArray
+                                           Shown = D.ImageControl.ImageField.Image.Size
+                                           ClickOn(List.Controls.OfType(Of Button).First)
+                                           Clicked = D.ImageControl.ImageField.Image.Size
+                                           D.ImageControl.ImageField.bRemove.PerformClick()
+                                           D.OK_Button.PerformClick()
+                                       End Sub)
+        Assert.Equal({"40x30", "20x10"}, Tiles)
+        Assert.Equal(New Drawing.Size(20, 10), Shown)
+        Assert.Equal(New Drawing.Size(40, 30), Clicked)
+        F.GetData(Args)
+        Assert.Equal({"20.png"}, Args.ControlValue.Files.Select(Function(x) x.Name).ToArray)
+        Assert.Null(Args.ControlValue.Image)
         F.Dispose()
     End Sub
 
@@ -279,12 +326,15 @@ Public Class DCControls010Tests
         Assert.Contains("Age:", Shown)
     End Sub
 
+    ''' <summary>The chosen file is a small program; the field's open button runs it.</summary>
     <Fact>
-    Sub FileFieldChoosesAFileAndRemembersItsFolderAndFilter()
+    Sub FileFieldChoosesAFileRemembersItsFolderAndFilterAndOpensIt()
         Licensed()
         Dim Folder = NewTempDir("filefield")
-        File.WriteAllText(Path.Combine(Folder, "a.txt"), "a")
-        Dim Field As New FileField With {.LayoutName = "Test010File" & Guid.NewGuid.ToString("N").Substring(0, 8)}
+        Dim Marker = Path.Combine(Folder, "opened")
+        File.WriteAllText(Path.Combine(Folder, "a.txt"), "#!/bin/sh" & vbLf & "touch '" & Marker & "'" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & Path.Combine(Folder, "a.txt")).WaitForExit()
+        Dim Field As New FileField With {.LayoutName = "Test010File" & Guid.NewGuid.ToString("N").Substring(0, 8), .IsAllowOpen = True}
         Field.Filter.Add("Text", "txt")
         Field.Filter.AddAllFilesItem()
         cc.My.LayoutMaster.IntegerValue(Field.LayoutName & ".FIndex") = 2
@@ -301,6 +351,13 @@ Public Class DCControls010Tests
         Assert.Equal(Path.GetFullPath(Folder), Path.GetFullPath(cc.My.LayoutMaster.DirValue(Field.LayoutName).LongName))
         Assert.Equal(2, Field.Filter.FilterIndex)
         Assert.Equal(2, cc.My.LayoutMaster.IntegerValue(Field.LayoutName & ".FIndex"))
+        InputButton(Field, "…").PerformClick()   ' the open button stands before the browse button
+        Dim Waited = 0
+        Do Until File.Exists(Marker) OrElse Waited > 5000
+            Threading.Thread.Sleep(50)
+            Waited += 50
+        Loop
+        Assert.True(File.Exists(Marker))
         Host.Close()
     End Sub
 
@@ -316,6 +373,38 @@ Public Class DCControls010Tests
         Assert.Equal(Path.GetFullPath(Folder), Path.GetFullPath(Field.SelectedDirName))
         Assert.True(Field.ButtonCustom.Enabled)
         Assert.Equal(Field.SelectedDirName, cc.My.LayoutMaster.TextValue(Field.LayoutName))
+        Host.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The crumb bar starts at its folder with the subfolders loaded; a chosen folder loads its own
+    ''' on the way, a handler can refuse one, and a click on a crumb goes back up.
+    ''' </summary>
+    <Fact>
+    Sub CrumbBarWalksDownTheFoldersAndBackUp()
+        Dim Root = NewDir("crumbs")
+        Root("alpha\deep").Create()
+        Root("beta").Create()
+        Dim Bar As New FileDirSelector With {.Dock = DockStyle.Top}
+        Dim Host As New System.Windows.Forms.Form
+        Host.Controls.Add(Bar)
+        Host.Show()
+        Bar.Fill()
+        Bar.SetData(Root)
+        Assert.True(Bar.SelectedDir = Root)
+        Dim Names = Function(Item As DevComponents.DotNetBar.BaseItem) Item.SubItems.Cast(Of FileDirSelector.DirItem).Select(Function(i) i.Dir.Name).OrderBy(Function(n) n).ToArray
+        Assert.Equal({"alpha", "beta"}, Names(Bar.SelectedItem))
+        Dim Chosen As New List(Of String)
+        AddHandler Bar.AfterSelectDir, Sub(s, e) Chosen.Add(e.Dir.Name)
+        AddHandler Bar.BeforeSelectDir, Sub(s, e) e.Cancel = e.Dir.Name = "beta"
+        Bar.SelectedDir = Root("alpha")
+        Assert.Equal({"deep"}, Names(Bar.SelectedItem))
+        Bar.SelectedDir = Root("alpha\deep")
+        Bar.SelectedDir = Root("beta")
+        Assert.True(Bar.SelectedDir = Root("alpha\deep"))
+        Bar.Controls.OfType(Of Button).First(Function(b) b.Text = Root.Name).PerformClick()
+        Assert.True(Bar.SelectedDir = Root)
+        Assert.Equal({"alpha", "deep", Root.Name}, Chosen)
         Host.Close()
     End Sub
 
@@ -488,6 +577,69 @@ Public Class DCControls010Tests
         Assert.Equal("tabB", Again.SelectedTab.Name)
     End Sub
 
+    ''' <summary>The editor that a TabPanelItem puts on its tab when first chosen: tabs of its own.</summary>
+    Class InnerTabs
+        Implements IControl, IFillControl
+        Public ReadOnly Strip As New TabStrip With {.Name = "tsInner"}
+        Public Fills As Integer
+        Public ReadOnly Property Control As System.Windows.Forms.Control Implements IControl.Control
+            Get
+                Return Strip
+            End Get
+        End Property
+        Public Sub Fill() Implements IFillControl.Fill
+            Fills += 1
+            For Each Name In {"tabA", "tabB"}
+                Strip.Tabs.Add(New DevComponents.DotNetBar.SuperTabItem With {.Name = Name, .Text = Name})
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A tab of a TabPanel is filled once, when first chosen (a handler may refuse the choice); its
+    ''' layout brings back the tab chosen inside it.
+    ''' </summary>
+    <Fact>
+    Sub TabPanelFillsATabWhenChosenAndKeepsItsInnerTab()
+        Licensed()
+        Dim Open = Function(Inner As InnerTabs)
+                       Dim Host As New System.Windows.Forms.Form With {.Size = New Drawing.Size(400, 300)}
+                       Dim Panel As New TabPanel With {.Dock = DockStyle.Fill}
+                       Host.Controls.Add(Panel)
+                       Host.Show()
+                       Panel.Add("TabStart", "Start", New TextBox)
+                       Panel.Add("TabOrders", "Orders", Nothing).FillControl = Inner
+                       Return Panel
+                   End Function
+        Dim Choose = Sub(Panel As TabPanel, Text As String) ClickOn(Panel.TabControl.TabStrip.Controls.OfType(Of Button).First(Function(b) b.Text = Text))
+        Dim First As New InnerTabs
+        Dim Panel1 = Open(First)
+        Dim Orders = Panel1.TabPanelItems.Single(Function(i) i.IsName("Orders"))
+        Dim Refuse As TabPanelItem.BeforeExpandChangeEventHandler = Sub(s, e) e.Cancel = True
+        AddHandler Orders.BeforeExpandChange, Refuse
+        Choose(Panel1, "Orders")
+        Assert.Equal("TabStart", Panel1.SelectedTab.Name)
+        Assert.Null(Orders.HostedControl)
+        RemoveHandler Orders.BeforeExpandChange, Refuse
+        Choose(Panel1, "Orders")
+        Choose(Panel1, "Start")
+        Choose(Panel1, "Orders")
+        Assert.Same(First.Strip, Orders.HostedControl)
+        Assert.Equal(1, First.Fills)
+        Assert.True(Orders.IsExpanded)
+        First.Strip.SelectedTab = DirectCast(First.Strip.Tabs("tabB"), DevComponents.DotNetBar.SuperTabItem)
+        Dim Layout As New cc.NorlaRix.Data.Bag
+        Orders.GetLayout(Layout)
+        Panel1.FindForm.Close()
+
+        Dim Again As New InnerTabs
+        Dim Panel2 = Open(Again)
+        Choose(Panel2, "Orders")
+        Panel2.SelectedTab.SetLayout(Layout)
+        Assert.Equal("tabB", Again.Strip.SelectedTab.Name)
+        Panel2.FindForm.Close()
+    End Sub
+
     <Fact>
     Sub FoldingPanelsAddExpandAndRemove()
         Licensed()
@@ -585,6 +737,68 @@ Public Class DCControls010Tests
         Host.Close()
     End Sub
 
+    ''' <summary>A key pressed on the DotNetBar touch keyboard.</summary>
+    Shared Sub PressKey(Keyboard As DevComponents.DotNetBar.Keyboard.KeyboardControl, Key As String)
+        GetType(DevComponents.DotNetBar.Keyboard.KeyboardControl).GetMethod("PressKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Keyboard, {Key})
+    End Sub
+
+    ''' <summary>
+    ''' The touch keyboard opens in the program's form (009's Form, which the keyboard looks for)
+    ''' when its field gets the focus, types into the field and moves on with Enter.
+    ''' </summary>
+    <Fact>
+    Sub TextKeyboardTypesIntoItsFieldAndMovesOn()
+        Licensed()
+        Dim Host As New cc.NorlaRix.Control.Form With {.Size = New Drawing.Size(900, 600)}
+        Dim Field As New TextBox With {.Location = New Drawing.Point(10, 10)}
+        Dim NextField As New TextBox With {.Location = New Drawing.Point(10, 40)}
+        Host.Controls.Add(Field)
+        Host.Controls.Add(NextField)
+        Host.Show()
+        NextField.Focus()
+        Dim Args As New Metro.MetroKeyboardArgs(Field, Field, Metro.MetroKeyboardTypes.Text) With {.NextFocusControl = NextField, .Alignment = Metro.MetroKeyboardAlignments.Bottom}
+        Field.Focus()
+        Dim Keys = Host.Controls.OfType(Of DevComponents.DotNetBar.Keyboard.KeyboardControl).Single
+        Assert.True(Keys.Visible)
+        Assert.IsType(Of Metro.MetroTextKeyboard)(Args.Keyboard)
+        For Each Key In {"h", "i"}
+            PressKey(Keys, Key)
+        Next
+        Assert.Equal("hi", Field.Text)
+        Dim Entered As Boolean
+        AddHandler Args.AfterEnterKey, Sub(s, e) Entered = True
+        PressKey(Keys, "{ENTER}")
+        Assert.True(Entered)
+        Assert.True(NextField.Focused)
+        Host.Close()
+    End Sub
+
+    ''' <summary>A floating pad opens in its own window (MetroKeyboardForm), which Enter closes.</summary>
+    <Fact>
+    Sub FloatingPadOpensInItsOwnWindowAndClosesOnEnter()
+        Dim Host As New System.Windows.Forms.Form With {.Size = New Drawing.Size(500, 500)}
+        Dim Field As New TextBox With {.Location = New Drawing.Point(10, 10)}
+        Dim NextField As New TextBox With {.Location = New Drawing.Point(10, 40)}
+        Host.Controls.Add(Field)
+        Host.Controls.Add(NextField)
+        Host.Show()
+        NextField.Focus()
+        Dim Args As New Metro.MetroKeyboardArgs(Field, Field, Metro.MetroKeyboardTypes.Numeric) With {.NextFocusControl = NextField, .Alignment = Metro.MetroKeyboardAlignments.Floating}
+        Field.Focus()
+        Application.DoEvents()
+        Dim Window = Application.OpenForms.OfType(Of Metro.MetroKeyboardForm).Single
+        Dim Pad = DirectCast(Args.Keyboard, Metro.MetroNumberKeyboard)
+        Assert.Same(Window, Pad.Parent)
+        Assert.True(Window.Visible)
+        Dim Key = Function(k As String) DirectCast(Pad.Controls(0).Controls.Cast(Of System.Windows.Forms.Control).First(Function(c) CStr(c.Tag) = k), Button)
+        Key("7").PerformClick()
+        Assert.Equal("7", Field.Text)
+        Key("{ENTER}").PerformClick()
+        Assert.True(Window.IsDisposed)
+        Assert.True(NextField.Focused)
+        Host.Close()
+    End Sub
+
     <Fact>
     Sub MetroFormComesBackWithItsBounds()
         Licensed()
@@ -638,8 +852,15 @@ Public Class DCControls010Tests
         Assert.Equal("Caption", Label.Label.Text)
 
         Dim Events As New DCControlEvents
+        Dim StyleSeen As DevComponents.DotNetBar.eStyle
+        AddHandler Events.AfterRibbonStyleChange, Sub(s, e) StyleSeen = Global.My.DCControlMaster.mRibbonStyle
         Events.DoAfterRibbonStyleChange(New DCControlEvents.RibbonStyleEventArgs(DevComponents.DotNetBar.eStyle.Metro, Drawing.Color.Teal))
-        Assert.Equal(DevComponents.DotNetBar.eStyle.Metro, Global.My.DCControlMaster.mRibbonStyle)
+        Assert.Equal(DevComponents.DotNetBar.eStyle.Metro, StyleSeen)
+        Dim Colors As New DCColors(New DevComponents.DotNetBar.Rendering.Office2007ColorTable)
+        Dim NewTable As New DevComponents.DotNetBar.Rendering.Office2007ColorTable, TableSeen As Object = Nothing
+        AddHandler Colors.AfterStyleChange, Sub(s, e) TableSeen = Colors.ColorTable
+        Colors.DoAfterStyleChange(New ColorTableEventArgs(NewTable))
+        Assert.Same(NewTable, TableSeen)
         Host.Close()
     End Sub
 

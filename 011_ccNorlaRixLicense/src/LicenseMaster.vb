@@ -208,8 +208,8 @@ Public NotInheritable Class LicenseServer
                     File.Binary = Value.License
                     Server.SetAppId(Value.Domain, Value.AppId)
                     Dim LongName As String = Server.GetLongNameOf("License")
-                    Select Case File.Move(LongName)
-                        Case Data.File.Result.Done
+                    Select Case File.Move(LongName).Done
+                        Case True
                             mFileData = New Server.LicensingFileData
                         Case Else
                             If LongName <> CType(File, Data.FileId).LongName Then

@@ -20,8 +20,8 @@ Partial Public NotInheritable Class Server
             Dim RawId As String = Id
             Id = RegKey(Id)
             Dim TextValue As String = String.Empty
-            If Not FromUser Then TextValue = Registry.Get(Registry.MainKeys.Hkey_Local_Machine, "Microsoft.Update.MSLInfo\CLSID", Id, "")
-            If TextValue = "" Then TextValue = Registry.Get(Registry.MainKeys.HKey_Current_User, "Software\Microsoft\MSLInfo\Referenze", Id, "")
+            If Not FromUser Then TextValue = Registry.Get(Registry.MainKeys.LocalMachine, "Microsoft.Update.MSLInfo\CLSID", Id, "")
+            If TextValue = "" Then TextValue = Registry.Get(Registry.MainKeys.CurrentUser, "Software\Microsoft\MSLInfo\Referenze", Id, "")
             If TextValue = "" And [Default] > "" Then
                 TextValue = SetRegistryKey(RawId, [Default])
             End If
@@ -34,8 +34,8 @@ Partial Public NotInheritable Class Server
             Id = RegKey(Id)
             Dim TextValue() As Byte = Crypt.TextToBytes(value)
             value = Crypt.BytesToTextOld(TextValue)
-            If Not Registry.Set(Registry.MainKeys.Hkey_Local_Machine, "Microsoft.Update.MSLInfo\CLSID", Id, value) Then
-                Registry.Set(Registry.MainKeys.HKey_Current_User, "Software\Microsoft\MSLInfo\Referenze", Id, value)
+            If Not Registry.Set(Registry.MainKeys.LocalMachine, "Microsoft.Update.MSLInfo\CLSID", Id, value) Then
+                Registry.Set(Registry.MainKeys.CurrentUser, "Software\Microsoft\MSLInfo\Referenze", Id, value)
             End If
             Return value
         End Function

@@ -3,7 +3,7 @@ Imports cc.NorlaRix.Text.Time
 Imports cc.NorlaRix.Data
 Imports cc.NorlaRix.Text
 Imports cc.NorlaRix.Security
-Imports LicService
+Imports cc.NorlaRix.License.LicService
 Imports cc.Country.Language
 Imports cc.NorlaRix.Text.Texts
 Imports cc.NorlaRix.Time
@@ -1046,7 +1046,7 @@ Partial Public NotInheritable Class Server
                         Case LicenseServer.LicenseTransportResult.Error
                             [Do].Msg(MsgTexts.Get("M4", "License Server Error") & ": " & LicenseServer.LastEx.ToString)
 
-                        Case LicenseServer.LicenseTransportResult.MaxUsers
+                        Case LicenseServer.LicenseTransportResult.UsersExceed
                             [Do].Msg(MsgTexts.Get("M5", "The maximum of licensed users is exceeded"))
                     End Select
                 End If

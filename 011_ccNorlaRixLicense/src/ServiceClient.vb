@@ -27,8 +27,10 @@ Public Class ServiceClient
             .WellKnownTypeId = "NorlaRix.License.Server"
         End With
         ' The connection is made on a separate thread so the constructor returns at once; Server
-        ' waits for the result.
+        ' waits for the result. The thread then stays in the client's keep-alive loop (Connect), so it
+        ' must not keep the program from ending.
         Dim th As New System.Threading.Thread(AddressOf CreateTcpClient)
+        th.IsBackground = True
         th.Start()
     End Sub
     Private EventReceived As Boolean
@@ -37,6 +39,7 @@ Public Class ServiceClient
         EventReceived = False
         CreationTime = Now
         TcpClient = New Remoting.TCP.TcpClient(TcpClientInfo)
+        TcpClient.Connect()
     End Sub
     Public ReadOnly Property IsConnected() As Boolean
         Get

@@ -60,10 +60,15 @@ Namespace TXTextControl
             bBold.Checked = Current.Bold
             bItalic.Checked = Current.Italic
             bUnderline.Checked = Current.Underline
-            bLeft.Checked = mTextControl.SelectionAlignment = HorizontalAlignment.Left
-            bCenter.Checked = mTextControl.SelectionAlignment = HorizontalAlignment.Center
-            bRight.Checked = mTextControl.SelectionAlignment = HorizontalAlignment.Right
-            bBullets.Checked = mTextControl.SelectionBullet
+            Try
+                bLeft.Checked = mTextControl.SelectionAlignment = HorizontalAlignment.Left
+                bCenter.Checked = mTextControl.SelectionAlignment = HorizontalAlignment.Center
+                bRight.Checked = mTextControl.SelectionAlignment = HorizontalAlignment.Right
+                bBullets.Checked = mTextControl.SelectionBullet
+            Catch ex As NullReferenceException
+                ' Mono's RichTextBox has no paragraph at the caret while it is being made or right
+                ' after text was put in at the end: the paragraph buttons stay as they are.
+            End Try
         End Sub
     End Class
 

@@ -24,7 +24,8 @@ Namespace TXTextControl.Windows.Forms.Ribbon
     Public Class RibbonGroup
         Inherits GroupBox
 
-        Private ReadOnly Items As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True}
+        Private ReadOnly Items As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True,
+            .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
 
         Public Sub New()
             AutoSize = True

@@ -26,6 +26,13 @@ Namespace TXTextControl
         Text
     End Enum
 
+    ''' <summary>Only stored: the settings a document is loaded or saved with.</summary>
+    Public Class LoadSettings
+    End Class
+
+    Public Class SaveSettings
+    End Class
+
     Public Class Selection
         Private ReadOnly Owner As TextControl
 
@@ -100,6 +107,19 @@ Namespace TXTextControl
 
         Public Property ViewMode As ViewMode
 
+        ''' <summary>The last \par before the closing brace ends the last line in RichEdit's RTF (also
+        ''' in what Mono's RichTextBox writes), but Mono reads it as one more line break: it is left out.</summary>
+        Public Shadows Property Rtf As String
+            Get
+                Return MyBase.Rtf
+            End Get
+            Set(ByVal value As String)
+                Dim i As Integer = If(value, "").LastIndexOf("\par")
+                If i >= 0 AndAlso value.Substring(i + 4).Trim(ChrW(0), " "c, ChrW(13), ChrW(10)) = "}" Then value = value.Remove(i, 4)
+                MyBase.Rtf = value
+            End Set
+        End Property
+
         Public Property RulerBar As RulerBar
         Public Property VerticalRulerBar As RulerBar
 
@@ -136,6 +156,23 @@ Namespace TXTextControl
                 ScrollToCaret()
             End Set
         End Property
+
+        ''' <summary>Mono's RichTextBox loses the formatting of what it held before its window is made: it
+        ''' is put back, without a change event.</summary>
+        Protected Overrides Sub CreateHandle()
+            Dim Kept As String = If(TextLength > 0, MyBase.Rtf, Nothing), WasModified As Boolean = Modified
+            MyBase.CreateHandle()
+            If Kept Is Nothing Then Exit Sub
+            IsRestoring = True
+            Rtf = Kept
+            Modified = WasModified
+            IsRestoring = False
+        End Sub
+        Private IsRestoring As Boolean
+
+        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            If Not IsRestoring Then MyBase.OnTextChanged(e)
+        End Sub
 
         Protected Overrides Sub OnSelectionChanged(ByVal e As EventArgs)
             MyBase.OnSelectionChanged(e)

@@ -11,7 +11,7 @@ Partial Public Class LicensingMaster
     Dim Url As String = "http://license.example/NorlaRix.LicenseService.asmx"
     Dim Application As ApplicationData
     Dim mLicenser As Design.Licenser
-    Dim TcpInfo As Global.ServiceClient.TcpLicenseServiceInfo
+    Dim TcpInfo As ServiceClient.TcpLicenseServiceInfo
     Dim mLicense As LicensingFileData
 
     Sub New()
@@ -51,8 +51,8 @@ Partial Public Class LicensingMaster
     End Function
 
     Function StartUp(ByVal Image As Drawing.Image) As Boolean
-        ' Only UnknownUser counts as a failed start-up. Every other licensing state returns True.
-        If Licenser().StartUp("Customer", "YOUR-LICENSE-CLIENT-KEY") = LicensingStates.UnknownUser Then
+        ' Only Empty (no known user) counts as a failed start-up. Every other licensing state returns True.
+        If Licenser().StartUp("Customer", "YOUR-LICENSE-CLIENT-KEY") = LicensingStates.Empty Then
             Return False
         Else
             Return True
@@ -341,7 +341,8 @@ Public Class SchedulerTask
                 Case "Weekly" : .ExecutionBox = Box.Box("Weekly")
                 Case "Daily" : .ExecutionBox = Box.Box("Daily")
             End Select
-            .LastExecutionTime = New Time.Minute(Box.DateValue("LastExecutionTime"))
+            ' A run writes its time into the execution box (ServiceClass, TasksEditor).
+            .LastExecutionTime = New Time.Minute(If(.ExecutionBox, Box).DateValue("LastExecutionTime"))
             ' RepeatMins is always read from the Daily sub-box, whatever the Execution type.
             .RepeatMins = Box.Box("Daily").IntegerValue("RepeatMins")
             .Box = Box

@@ -30,7 +30,8 @@ Namespace AI
                 Return cc.My.LayoutMaster.CryptedValue(Context.ApiId)
             End Get
             Set(value As String)
-                cc.My.LayoutMaster.CryptedValue(Context.ApiId) = value
+                ' an empty key is kept as it is: there is nothing to encrypt
+                If value > String.Empty Then cc.My.LayoutMaster.CryptedValue(Context.ApiId) = value Else cc.My.LayoutMaster.TextValue(Context.ApiId) = String.Empty
             End Set
         End Property
 

@@ -39,7 +39,7 @@ Public Class AIChatEntrysEditor
     Public Sub SetData(AIChatEntrys As AIChatEntrys)
         Me.AIChatEntrys = AIChatEntrys
         Dim Colors = AITextControlContext.Colors
-        BackColor = If(Colors.IsDarkMode, Colors.ChatRequestDark, Colors.ChatRequest)
+        BackColor = If(CBool(Context.IsDarkMode), Colors.ChatRequestDark, Colors.ChatRequest)
         pEntrys.SuspendLayout()
         pEntrys.Controls.Clear()
         For Each E As AIChatEntry In AIChatEntrys
@@ -100,7 +100,7 @@ Public Class AIChatEntrysEditor
             .Image = If(IsRequest, Global.cc.NorlaRix.My.Resources.ChatRequest24is, Global.cc.NorlaRix.My.Resources.ChatResponse24isInv),
             .ImageAlign = ContentAlignment.TopLeft, .TextAlign = ContentAlignment.TopLeft,
             .MaximumSize = New Size(Math.Max(pEntrys.ClientSize.Width - 30, 100), 0), .MinimumSize = New Size(Math.Max(pEntrys.ClientSize.Width - 30, 100), 0)}
-        If Colors.IsDarkMode Then
+        If CBool(Context.IsDarkMode) Then
             Entry.BackColor = If(IsRequest, Colors.ChatRequestDark, Colors.ChatResponseDark)
             Entry.ForeColor = Colors.ChatRequestForeColorDark
         Else

@@ -1,4 +1,5 @@
 Namespace Control
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class AIHistoryEntrysEditor
 
     Private Sub InitializeComponent()

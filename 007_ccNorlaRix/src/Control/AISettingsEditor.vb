@@ -24,6 +24,7 @@ Public Class AISettingsEditor
         For Each c As System.Windows.Forms.Control In New System.Windows.Forms.Control() {bSave, txApiKey, txBaseUrl, cbDarkMode, txTemperature, cbLanguage}
             Controls.Add(c)
         Next
+        Name = "AISettingsEditor"
         ClientSize = New Size(520, 170)
         FormBorderStyle = FormBorderStyle.FixedDialog
         StartPosition = FormStartPosition.CenterParent

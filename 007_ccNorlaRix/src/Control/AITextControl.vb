@@ -99,6 +99,8 @@ Public Class AITextControl
         Progress.Location = New Point((Host.ClientSize.Width - Progress.Width) \ 2, (Host.ClientSize.Height - Progress.Height) \ 2)
         Host.Controls.Add(Progress)
         Progress.BringToFront()
+        ' the answer comes back through Host's handle, also when Host isn't shown yet
+        If Not Host.IsHandleCreated Then Host.Handle.ToString()
         System.Threading.Tasks.Task.Run(Function() OpenAi.Send(Request, Messages)).ContinueWith(
             Sub(T) Host.BeginInvoke(Sub()
                                         Progress.Cancel()

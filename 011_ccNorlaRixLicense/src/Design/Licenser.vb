@@ -296,7 +296,7 @@ Namespace Design
                 ' The folder is remembered as soon as a file is picked, even if the file is later
                 ' rejected.
                 SaveSetting(LicApplication.Domain, "Settings", "LastDir", CType(Lic.Dir, FileId).LongName)
-                Dim FileData As Server.LicensingFileData = Server(Lic)
+                Dim FileData As Server.LicensingFileData = Server.LicensingData(Lic)
                 ' The file is accepted only when the installed data has an Id and a customer Id,
                 ' the file carries both a registration and a license, and domain plus application
                 ' id match. The two pairs are compared as one joined string.
@@ -360,7 +360,7 @@ Namespace Design
             Dim ret As Server.LicensingStates
             If LoginAsCustomer(UserId, Password) Then
                 Select Case Server.StartUp
-                    Case cc.NorlaRix.License.Server.LicensingStates.Closed
+                    Case cc.NorlaRix.License.Server.LicensingStates.Empty
                     Case cc.NorlaRix.License.Server.LicensingStates.Ended
                         If Not ShowRequestForm(LicApplication.NeedToRegister) Then
                             ret = cc.NorlaRix.License.Server.LicensingStates.Ended
@@ -369,7 +369,7 @@ Namespace Design
                     Case cc.NorlaRix.License.Server.LicensingStates.Licensed
                         ret = cc.NorlaRix.License.Server.LicensingStates.Licensed
                         Return ret
-                    Case cc.NorlaRix.License.Server.LicensingStates.NotLicensed
+                    Case cc.NorlaRix.License.Server.LicensingStates.Ended
                         If Not ShowRequestForm(True) Then
                             ret = cc.NorlaRix.License.Server.LicensingStates.Ended
                             Return ret
@@ -411,7 +411,7 @@ Namespace Design
                     End With
                 End If
                 Select Case State
-                    Case cc.NorlaRix.License.Server.LicensingStates.Ended, cc.NorlaRix.License.Server.LicensingStates.NotLicensed
+                    Case cc.NorlaRix.License.Server.LicensingStates.Ended
                         Dim RegistrationRequestForm As New cc.NorlaRix.License.Client.FormRequestRegistration
                         RegistrationRequestForm.Fill()
                         RegistrationRequestForm.ShowDialog()

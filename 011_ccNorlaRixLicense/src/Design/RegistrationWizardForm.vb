@@ -13,7 +13,7 @@ Public Class RegistrationWizardForm
         Me.RegistrationWizard1.Fill()
     End Sub
 
-    Private Sub RegistrationWizard1_AfterCloseRequest(ByVal sender As System.Object, ByVal e As License.LicenseDialogResultEventArgs) Handles RegistrationWizard1.AfterCloseRequest
+    Private Sub RegistrationWizard1_AfterCloseRequest(ByVal sender As System.Object, ByVal e As Design.LicenseDialogResultEventArgs) Handles RegistrationWizard1.AfterCloseRequest
         Me.DialogResult = e.Result
         If e.Result = Windows.Forms.DialogResult.Cancel Then
             Me.Close()

@@ -43,7 +43,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:1595/NorlaRix.LicenseService/NorlaRix.LicenseService.asmx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8012/NorlaRix.LicenseService.asmx")>  _
         Public ReadOnly Property NorlaRix_License_LicService_NorlaRix_Licenser() As String
             Get
                 Return CType(Me("NorlaRix_License_LicService_NorlaRix_Licenser"),String)

@@ -85,9 +85,9 @@ Public Class SimpleWordControl
         If IsAIEnabled Then
             Dim Args As New SimpleWordControlAIArgs
             Dim e As New InfoBeforeEventArgs("GetAIEditor", Args)
-            My.SystemMaster.Events.DoBeforeInfo(e)
+            cc.My.SystemMaster.Events.DoBeforeInfo(e)
             If Not e.Cancel Then
-                My.SystemMaster.Events.DoAfterInfo(e)
+                cc.My.SystemMaster.Events.DoAfterInfo(e)
             End If
             Args = TryCast(e.Value, SimpleWordControlAIArgs)
             If Args IsNot Nothing Then
@@ -146,7 +146,7 @@ Public Class SimpleWordControl
 
 #Region "Control WordEditor et Changed control"
 
-    Public Sub SetSaved()
+    Public Sub SetSaved() Implements IChangeableControl.SetSaved
         If mSimpleWordEditor IsNot Nothing Then
             mSimpleWordEditor.SetSaved()
         End If

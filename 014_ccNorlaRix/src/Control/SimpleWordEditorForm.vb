@@ -26,10 +26,10 @@ Public Class SimpleWordEditorForm
         LayoutName = Context.Name & "Form"
     End Sub
 
-    Public Sub SetData(WordData As Text.WordData)
+    Public Sub SetData(WordData As cc.NorlaRix.Text.WordData)
         SimpleWordEditor.SetData(WordData)
     End Sub
-    Public Sub GetData(WordData As Text.WordData)
+    Public Sub GetData(WordData As cc.NorlaRix.Text.WordData)
         SimpleWordEditor.GetData(WordData)
     End Sub
 

@@ -109,7 +109,7 @@ Namespace Control
 				' buttons are bound.
 				SetButtons()
 				Dim vTmp As String
-				vTmp = My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarH"))
+				vTmp = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarH"))
 				' If nothing is stored yet, the editor's current setting is kept. Stored text that
 				' Val reads as 0 means hidden.
 				If vTmp = String.Empty Then
@@ -117,13 +117,13 @@ Namespace Control
 				Else
 					SetRulerBarH(Val(vTmp) <> 0)
 				End If
-				vTmp = My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarV"))
+				vTmp = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarV"))
 				If vTmp = String.Empty Then
 					SetRulerBarV(WordEditor.IsRulerBarV)
 				Else
 					SetRulerBarV(Val(vTmp) <> 0)
 				End If
-				vTmp = My.LayoutMaster.TextValue(LayoutKeyOf("IsStatusBar"))
+				vTmp = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsStatusBar"))
 				If vTmp = String.Empty Then
 					SetStatusBar(WordEditor.IsStatusBar)
 				Else
@@ -132,9 +132,9 @@ Namespace Control
 			Else
 				' CInt(True) is -1, so visible is stored as "-1" and hidden as "0". The reader
 				' above treats any nonzero value as visible.
-				My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarH")) = CStr(CInt(WordEditor.IsRulerBarH))
-				My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarV")) = CStr(CInt(WordEditor.IsRulerBarV))
-				My.LayoutMaster.TextValue(LayoutKeyOf("IsStatusBar")) = CStr(CInt(WordEditor.IsStatusBar))
+				cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarH")) = CStr(CInt(WordEditor.IsRulerBarH))
+				cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarV")) = CStr(CInt(WordEditor.IsRulerBarV))
+				cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsStatusBar")) = CStr(CInt(WordEditor.IsStatusBar))
 			End If
 		End Sub
 		'Lokale Buttons:

@@ -29,11 +29,11 @@ Public Class WordEditorForm
 
     Dim WithEvents TextControl As TXTextControl.TextControl
 
-    Public Sub SetData(WordData As Text.WordData)
+    Public Sub SetData(WordData As cc.NorlaRix.Text.WordData)
         WordEditor.SetData(WordData)
     End Sub
 
-    Public Sub GetData(WordData As Text.WordData)
+    Public Sub GetData(WordData As cc.NorlaRix.Text.WordData)
         WordEditor.GetData(WordData)
     End Sub
 
@@ -42,7 +42,7 @@ Public Class WordEditorForm
     End Sub
 
     Public Function GetData(File As Data.File, StreamFormat As TXTextControl.StreamType) As Boolean
-        WordEditor.GetData(File, StreamFormat)
+        Return WordEditor.GetData(File, StreamFormat)
     End Function
 
     ''' <summary>

@@ -71,16 +71,16 @@ Namespace Control
 		'---
 		Public Property DefaultDir As Dir
 			Get
-				Return My.LayoutMaster.DefaultDirValue(Context.LayoutKeyOf("Dir"))
+				Return cc.My.LayoutMaster.DefaultDirValue(Context.LayoutKeyOf("Dir"))
 			End Get
 			Set(value As Dir)
 				' Nothing is ignored, so the stored folder is kept.
-				If value IsNot Nothing Then My.LayoutMaster.DefaultDirValue(Context.LayoutKeyOf("Dir")) = value
+				If value IsNot Nothing Then cc.My.LayoutMaster.DefaultDirValue(Context.LayoutKeyOf("Dir")) = value
 			End Set
 		End Property
 		Public Property DefaultFileName As String
 			Get
-				Dim vTmp As String = My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileName"))
+				Dim vTmp As String = cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileName"))
 				If vTmp = String.Empty Then
 					' With no stored name, the print job text is offered instead.
 					vTmp = Context.PrintJobText
@@ -91,12 +91,12 @@ Namespace Control
 			Set(value As String)
 				' VB string comparison treats Nothing as empty, so neither Nothing nor ""
 				' overwrites the stored name.
-				If value > String.Empty Then My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileName")) = value
+				If value > String.Empty Then cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileName")) = value
 			End Set
 		End Property
 		Public Property DefaultFileExt As String
 			Get
-				Dim vTmp As String = My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt"))
+				Dim vTmp As String = cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt"))
 				If vTmp = String.Empty Then
 					' With no stored extension, all files are offered.
 					vTmp = "*.*"
@@ -105,7 +105,7 @@ Namespace Control
 				Return vTmp
 			End Get
 			Set(value As String)
-				If value > String.Empty Then My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt")) = value
+				If value > String.Empty Then cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt")) = value
 			End Set
 		End Property
 		'---

@@ -2,6 +2,7 @@ Imports System.ComponentModel
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
+Imports cc.NorlaRix.Remoting.JALMETO.Update
 
 Namespace JALMETO.Backup
     

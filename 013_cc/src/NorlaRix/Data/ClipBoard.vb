@@ -377,6 +377,12 @@ Namespace NorlaRix.Data
       End Function
 
       Private Sub New()
+        ' Outside Windows there is no viewer chain (user32): a timer looks at the clipboard once a
+        ' second and reports a change of its formats or text, as WM_DRAWCLIPBOARD does.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then
+          Poll = New System.Windows.Forms.Timer With {.Interval = 1000, .Enabled = True}
+          Exit Sub
+        End If
         MyBase.CreateHandle(New CreateParams())
         ' _hview holds the window that was next in the viewer chain before this one.
         _hview = SetClipboardViewer(Handle)
@@ -392,10 +398,22 @@ Namespace NorlaRix.Data
 
       Private _hview As IntPtr
       Private disposedValue As Boolean = False
+      Private WithEvents Poll As System.Windows.Forms.Timer
+      Private PollContent As String
+
+      Private Sub Poll_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Poll.Tick
+        Dim Data As IDataObject = My.Computer.Clipboard.GetDataObject
+        Dim Content As String = If(Data Is Nothing, "", String.Join("|", Data.GetFormats(False)) & My.Computer.Clipboard.GetText)
+        If Content = PollContent Then Exit Sub
+        PollContent = Content
+        RaiseEvent Changed(Me, EventArgs.Empty)
+      End Sub
 
       'IDisposable
       Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
-        If Not Me.disposedValue Then
+        If Not Me.disposedValue AndAlso Poll IsNot Nothing Then
+          Poll.Dispose()
+        ElseIf Not Me.disposedValue Then
 
           MyBase.DestroyHandle()
           SetClipboardViewer(_hview)

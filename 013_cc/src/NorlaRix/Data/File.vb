@@ -1836,7 +1836,8 @@ Namespace NorlaRix.Data
                         Copy(TempCopy)
                         ' Image.FromFile keeps its source file locked while the image lives.
                         ' Loading from a temporary copy leaves the original file free.
-                        Image = Drawing.Image.FromFile(TempCopy.LongName)
+                        ' GDI+ opens the file itself, so it gets the system's form of the path.
+                        Image = Drawing.Image.FromFile(TempCopy.FileInfo.FullName)
                         ' If the copy is still locked, Delete leaves a ".$Delete" marker so a
                         ' later call can remove it.
                         TempCopy.Delete()

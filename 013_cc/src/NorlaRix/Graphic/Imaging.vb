@@ -338,7 +338,7 @@ Public Class Imaging
     ''' Round-trips through a temporary JPEG, so the returned bitmap carries the chosen compression.
     ''' </summary>
     Public Shared Function GetJpg(ByVal Image As Image, ByVal CompressionLevel As Integer) As Image
-        Return New Bitmap(GetJpgFile(Image, CompressionLevel).LongName)
+        Return New Bitmap(GetJpgFile(Image, CompressionLevel).FileInfo.FullName)
     End Function
 
     Public Shared Function GetJpgFile(ByVal Image As Image, ByVal CompressionLevel As Integer) As File
@@ -364,7 +364,8 @@ Public Class Imaging
             ' larger file.
             myEncoderParameters.Param(0) = myEncoderParameter
             Dim Result As New TempFile("jpg")
-            Image.Save(Result.LongName, myImageCodecInfo, myEncoderParameters)
+            ' GDI+ writes the file itself, so it gets the system's form of the path.
+            Image.Save(Result.FileInfo.FullName, myImageCodecInfo, myEncoderParameters)
             Return Result
         End Using
 

@@ -20,7 +20,7 @@ Public Class MailDefaultTextEditor
 
     Public Sub Fill()
         lbText.Text = [To].Language("Name des Email Textes", "Nome del Testo Email", "Name of the Email text")
-        txText.LabelText = My.Texts.Name
+        txText.LabelText = cc.My.Texts.Name
         lbInfo.Text = [To].Language("Email Betreff und Text", "Mail oggetto e testo", "Mail subject and text")
         MailTextsEditor.Fill()
     End Sub

@@ -32,7 +32,7 @@ Public Class MailDefaultTextsEditor
         ' Because this is a WithEvents field, assigning it unhooks the handlers from the previous
         ' collection. The tree then follows only this one.
         MailDefaultTextEvents = Value.Events
-        RootImage = New cc.NorlaRix.Build.ImageItem("MailDefaultText", My.Resources.document24_Mail)
+        RootImage = New cc.NorlaRix.Build.ImageItem("MailDefaultText", Global.cc.NorlaRix.My.Resources.document24_Mail)
         MyBase.SetData(Value.TreeItem)
     End Sub
 

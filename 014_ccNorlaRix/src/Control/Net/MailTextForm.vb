@@ -4,7 +4,7 @@ Public Class MailTextForm
 
     Public Sub Fill()
         Text = [To].Language("Email Text", "Testo Email", "Default Email text")
-        bCancel.Text = My.Texts.Cancel
+        bCancel.Text = cc.My.Texts.Cancel
         Icon = Global.cc.NorlaRix.My.Resources.Resources.PreferencesIcon
         MailDefaultTextEditor1.Fill()
         LayoutName = MailDefaultTextEditor1.Context.Name

@@ -67,7 +67,7 @@ Namespace Win.WinService.Scheduler
 
     Public Sub OnStart(ByVal args() As String) Implements IServiceClass.OnStart
       [Do].ExcludeMessages = True
-      Dim s As New Threading.Thread(AddressOf Fill)
+      Dim s As New System.Threading.Thread(AddressOf Fill)
       s.Start()
     End Sub
 
@@ -97,12 +97,14 @@ Namespace Win.WinService.Scheduler
       Try
         License.Licenser(Of Data.Licenser).LicenseKey = "JALMETO.Data.Developer"
         [Do].ExcludeMessages = True
-        LogFile = New Data.LogFile(Application.Directories.ExecutingDirectory.FileDir & "NorlaRix.Scheduler.Log", Data.LogFile.LogFileTypes.English)
+        LogFile = New Data.LogFile(Application.Directories.ExecutingDirectory.FileDir & "NorlaRix.Scheduler.Log", Data.LogFile.LogFileTypes.LogText)
         If LogFile.Length > 1024 * 1024 Then LogFile.Delete()
         Application.LogFile = LogFile
         Log("Scheduler Service started")
         L("before master")
         Me.Master = New SchedulingMaster
+        ' Names the application as the task editor does (the backup's temp folder is named after it)
+        Master.SecurityMaster.Login()
         L("before license")
         IsLicensed = Master.LicensingMaster.IsActive("Customer", "K-K-C-C-k-k-c-c")
         If Not IsLicensed Then
@@ -149,7 +151,7 @@ Namespace Win.WinService.Scheduler
         If Tasks.Count Then
           For Each Task As SchedulerTask In Tasks
             CheckForClose(Task)
-            If Task(t) Then
+            If Task.IsMature(t) Then
               ExecuteTask(Task)
             End If
           Next
@@ -184,13 +186,13 @@ Namespace Win.WinService.Scheduler
       If Task.InExecution Then Exit Sub
 
       If Task.Type = TaskTypes.Backup Then
-        Dim thr As New Threading.Thread(AddressOf DoBackup)
-        thr.Priority = Threading.ThreadPriority.BelowNormal
+        Dim thr As New System.Threading.Thread(AddressOf DoBackup)
+        thr.Priority = System.Threading.ThreadPriority.BelowNormal
         thr.Start(Task)
         Exit Sub
       Else
-        Dim thr As New Threading.Thread(AddressOf DoExecutable)
-        thr.Priority = Threading.ThreadPriority.BelowNormal
+        Dim thr As New System.Threading.Thread(AddressOf DoExecutable)
+        thr.Priority = System.Threading.ThreadPriority.BelowNormal
         thr.Start(Task)
       End If
     End Sub
@@ -225,7 +227,7 @@ Namespace Win.WinService.Scheduler
           End If
           m.Body = subject
           Try
-            m.From = New Net.Mail.MailAddress(Master.Settings.SenderAddress)
+            m.From = New System.Net.Mail.MailAddress(Master.Settings.SenderAddress)
           Catch ex As Exception
             Log("Unable to send Mail", "The FromAddress is false")
             Exit Sub
@@ -236,7 +238,7 @@ Namespace Win.WinService.Scheduler
           For Each a As String In MailAddresses
             If a.Trim > "" Then
               Try
-                m.To.Add(New Net.Mail.MailAddress(a.Trim))
+                m.To.Add(New System.Net.Mail.MailAddress(a.Trim))
               Catch ex As Exception
               End Try
             End If
@@ -309,7 +311,7 @@ Namespace Win.WinService.Scheduler
             End If
             Dim T As New Time.Minute(Now)
             Dim UserId As String = Task.Box.Value("UserId")
-            Dim Password As Security.SecureString = Task.Box.SecureValue("Password", CryptKey)
+            Dim Password As System.Security.SecureString = Task.Box.SecureValue("Password", CryptKey)
             Dim Domain As String = Task.Box.Value("Domain")
             Dim c As Integer = Task.Box.IntegerValue("AppClose")
             If c > 0 Then
@@ -418,24 +420,24 @@ Namespace Info
       Dim [Step] As Integer
       Try
         [Step] = 1
-        Dim Domain As AppDomain = Threading.Thread.GetDomain()
-        Domain.SetPrincipalPolicy(Security.Principal.PrincipalPolicy.WindowsPrincipal)
-        Dim myPrincipal As Security.Principal.WindowsPrincipal = CType(Threading.Thread.CurrentPrincipal, Security.Principal.WindowsPrincipal)
+        Dim Domain As AppDomain = System.Threading.Thread.GetDomain()
+        Domain.SetPrincipalPolicy(System.Security.Principal.PrincipalPolicy.WindowsPrincipal)
+        Dim myPrincipal As System.Security.Principal.WindowsPrincipal = CType(System.Threading.Thread.CurrentPrincipal, System.Security.Principal.WindowsPrincipal)
         Log("Principal", myPrincipal.Identity.Name)
 
         [Step] = 2
-        Dim myDS As Security.AccessControl.DirectorySecurity = System.IO.Directory.GetAccessControl(Dir.LongName)
+        Dim myDS As System.Security.AccessControl.DirectorySecurity = System.IO.Directory.GetAccessControl(Dir.LongName)
         [Step] = 3
         Log("Folder", "")
-        For Each ar As Security.AccessControl.FileSystemAccessRule In myDS.GetAccessRules(True, True, GetType(Security.Principal.SecurityIdentifier))
+        For Each ar As System.Security.AccessControl.FileSystemAccessRule In myDS.GetAccessRules(True, True, GetType(System.Security.Principal.SecurityIdentifier))
           [Step] = 4
           Log("Rule", ar.ToString)
-          Dim sid As Security.Principal.SecurityIdentifier = ar.IdentityReference
+          Dim sid As System.Security.Principal.SecurityIdentifier = ar.IdentityReference
           [Step] = 5
           If myPrincipal.IsInRole(sid) Then
             Log("IsInRole", "True")
             [Step] = 6
-            Dir.AddDirectorySecurity(sid, Security.AccessControl.FileSystemRights.FullControl, Security.AccessControl.AccessControlType.Allow)
+            Dir.AddDirectorySecurity(sid, System.Security.AccessControl.FileSystemRights.FullControl, System.Security.AccessControl.AccessControlType.Allow)
             GrantDirectoryPermission = True
           Else
             Log("IsInRole", "no")

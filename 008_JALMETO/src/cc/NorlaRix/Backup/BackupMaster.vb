@@ -201,17 +201,17 @@ Work:
 		Me.AppId = AppId
 		Me.FirmId = FirmId
 		Me.UserId = UserId
-		Return WebClient.IsAuthenticated()
+		Return WebClient.Authenticate(New JALMETO.Backup.NorlaRixJALMETOBackup With {.Url = Url})
 	End Function
 
 	Public Function SendToWeb() As Boolean
 		' The archive is closed, and encrypted if required, before it is sent.
 		Close()
-		Return WebClient.SendFile(ZipFile)
+		Return WebClient.SendFile(FirmId, ZipFile)
 	End Function
 
 	Public Sub CloseWeb()
-		WebClient.Close()
+		WebClient.LogOff()
 	End Sub
 
 #End Region 'Backup to Web
@@ -245,7 +245,7 @@ Work:
 			Case DateParts.semester
 				Result = "Semester" & MyDay.Semester.Value.ToString()
 			Case DateParts.year
-				Return MyDay.Year.ToString()
+				Return MyDay.Year.Value.ToString()
 			Case Else
 				Return String.Empty
 		End Select
@@ -261,7 +261,7 @@ Work:
 		End Select
 		' Without rotation the year is appended, e.g. Quarter2 followed by an underscore and the
 		' four-digit year, so names differ between years.
-		If Not Rotate Then Result &= "_" & MyDay.Year.ToString
+		If Not Rotate Then Result &= "_" & MyDay.Year.Value.ToString
 		Return Result
 	End Function
 
@@ -306,18 +306,21 @@ Work:
 
 #Region "Web"
 
-	Private WithEvents mWebService As WebClient(Of JALMETO.Backup.WebFileId, JALMETO.Backup.WebFile)
-	Private Function WebClient() As WebClient(Of JALMETO.Backup.WebFileId, JALMETO.Backup.WebFile)
+	Private WithEvents mWebService As WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile)
+	Private Function WebClient() As WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile)
 		If mWebService Is Nothing Then
 			' Created once with the settings current at first use; later OpenWeb calls do not
 			' rebuild the client.
-			mWebService = New WebClient(Of JALMETO.Backup.WebFileId, JALMETO.Backup.WebFile)(AppId, Url, FirmId, UserId)
+			mWebService = New WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile)(Url, AppId, UserId)
 		End If
 		Return mWebService
 	End Function
 
 	Public Function GetWebListing() As Remoting.Web.WebFileId()
-		Return WebClient.GetListing
+		' The backup files of the firm's folder on the server.
+		Dim Ids As Remoting.JALMETO.Update.WebFileId() = WebClient.GetContent(FirmId, "*.*")
+		If Ids Is Nothing Then Return Nothing
+		Return Array.ConvertAll(Ids, Function(Id) New Remoting.Web.WebFileId(Id.Id, Id.Length, Id.Time))
 	End Function
 
 	''' <summary>
@@ -328,7 +331,7 @@ Work:
 	''' <returns></returns>
 	''' <remarks></remarks>
 	Public Function GetWebFile(ByVal WebFileId As Remoting.Web.WebFileId, ByVal TargetDir As Dir) As ZipFile
-		Dim AnonymousFile As File = WebClient.GetFile(WebFileId, TargetDir)
+		Dim AnonymousFile As Data.File = WebClient.GetFile(FirmId, WebClient.WebFileIdOf(WebFileId.Id, WebFileId.Time, WebFileId.Length), TargetDir)
 		Dim BackupFile As ZipFile
 		If Not AnonymousFile Is Nothing Then
 			BackupFile = New ZipFile(AnonymousFile)
@@ -432,7 +435,7 @@ Work:
 	Private JobId As String
 	Public Function Fill(ByVal Licenser As License.Design.Licenser, ByVal TaskBox As Data.DataBox, ByVal JobId As String) As Boolean
 		Me.JobId = JobId
-		Me.LogFile = New LogFile(Application.Directories.ExecutingDirectory.FileDir & "NorlaRix.Backup.Log", LogFile.LogFileTypes.Daily)
+		Me.LogFile = New LogFile(Application.Directories.ExecutingDirectory.FileDir & "NorlaRix.Backup.Log", LogFile.LogFileTypes.LogText)
 		' Checked once per job: a log above 5 × 1024 × 1024 = 5,242,880 bytes is deleted before
 		' writing.
 		If Me.LogFile.Length > 5 * 1024 * 1024 Then Me.LogFile.Delete() '5MB
@@ -561,7 +564,7 @@ Work:
 				' Stage values 67 to 69 identify the failing step in the log.
 				Stage = 67
 				Temp.Create()
-				For Each File As File In Temp.Files
+				For Each File As Data.File In Temp.Files
 					' Leftovers from earlier runs older than one day are removed from the temp
 					' folder.
 					If File.LastTime.AddDays(1) < Now Then File.Delete()
@@ -718,7 +721,7 @@ Work:
 			Log("Copy to TargedDir", TargetDir.LongName)
 			' The archive is moved, not copied, so the web upload above must run first while the
 			' file is still in the temp folder.
-			Dim LastResult As File.Result = mZipFile.Move(TargetDir)
+			Dim LastResult As Data.File.Result = mZipFile.Move(TargetDir)
 			If LastResult.Done Then
 				Log("Copy to TargedDir", "Done")
 			Else
@@ -804,7 +807,7 @@ Work:
 										Dim Timout As Date = Now.AddSeconds(20)
 										'Wait max 20 sec for written file
 										While LastWachedName <> File.Name AndAlso Now <= Timout
-											Threading.Thread.Sleep(100)
+											System.Threading.Thread.Sleep(100)
 											cc.[Do].Events()
 										End While
 									End If
@@ -901,7 +904,7 @@ Work:
 								End If
 								Log(Text)
 							End If
-							Dim LastResult As File.Result = File.Copy(TargetDir)
+							Dim LastResult As Data.File.Result = File.Copy(TargetDir)
 							If LastResult.Done Then
 								If IsUSB Then 'Memory Leak in USB Streaming
 									' If the copy outran the deadline set before it, memory is
@@ -912,13 +915,13 @@ Work:
 										GC.WaitForPendingFinalizers()
 										LastGCCollect = Now.AddSeconds(DoGCCollect)
 										While Now <= LastGCCollect
-											Threading.Thread.Sleep(100)
+											System.Threading.Thread.Sleep(100)
 											cc.[Do].Events()
 										End While
 									Else
 										'Wait until data are written
 										While Now <= LastGCCollect
-											Threading.Thread.Sleep(100)
+											System.Threading.Thread.Sleep(100)
 											cc.[Do].Events()
 										End While
 									End If
@@ -1133,7 +1136,7 @@ Work:
 		RaiseEvent DirTransfer(Me, e)
 	End Sub
 
-	Private Sub mWebService_FileTransfer(ByVal sender As Object, ByVal e As FileTransferEventArgs) Handles mWebService.FileTransfer
+	Private Sub mWebService_FileTransfer(ByVal sender As Object, ByVal e As FileTransferEventArgs) Handles mWebService.BeforeFileTransfer, mWebService.AfterFileTransfer
 		RaiseEvent FileTransfer(Me, e)
 	End Sub
 #End Region 'WebClientEvents

@@ -230,7 +230,7 @@ Public Class ImageControl
         Dim Orig As Image = ImageField.OrigImage
         If Orig Is Nothing Then Exit Sub
         Dim Jpg As File = Graphic.Imaging.GetJpgFile(New Bitmap(Orig), Math.Max(SizingEditor.CompressionFactor, 1))
-        Dim Sized As Image = New Bitmap(Jpg.LongName)
+        Dim Sized As Image = New Bitmap(Jpg.FileInfo.FullName)
         SizingEditor.SetResizingText(Sized.Size, Jpg.LengthText)
         ImageField.SetSizingImage(Sized)
         If FileItemsList.SelectedItem IsNot Nothing Then FileItemsList.SelectedItem.SetSizingImage(Sized)

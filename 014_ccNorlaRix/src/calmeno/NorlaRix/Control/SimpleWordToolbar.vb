@@ -7,7 +7,7 @@ Imports TXTextControl
 Imports DevComponents.DotNetBar
 
 
-Namespace Global.calmeno.NorlaRix.Control
+Namespace Global.cc.NorlaRix.Control
 Public Class SimpleWordToolbar
 
 	Public Sub New()
@@ -49,7 +49,7 @@ Public Class SimpleWordToolbar
 		If Me.Clipboard IsNot Nothing Then Me.bPastePlain.Enabled = Clipboard.CanPasteText
 	End Sub
 
-	Private Sub ButtonBar1_Resize(sender As Object, e As EventArgs) 
+	Private Sub ButtonBar1_Resize(sender As Object, e As EventArgs) Handles ButtonBar.Resize
 		Me.Height = ButtonBar.Height
 	End Sub
 #End Region
@@ -75,7 +75,7 @@ Public Class SimpleWordToolbar
 		EditForm.WordEditor.TXTextValue = WordEditor.TXTextValue
 		EditForm.WordEditor.TextInputPosition = WordEditor.TextInputPosition
 
-		If EditForm.ShowDialog(WordEditor.ParentForm) = Windows.Forms.DialogResult.OK Then
+		If EditForm.ShowDialog(WordEditor.ParentForm) = System.Windows.Forms.DialogResult.OK Then
 			WordEditor.TXTextValue = EditForm.WordEditor.TXTextValue
 			WordEditor.TextInputPosition = EditForm.WordEditor.TextInputPosition
 			' Raises AfterValueChange so the clear and language buttons follow the new text.
@@ -100,7 +100,7 @@ Public Class SimpleWordToolbar
 			Dim Text As String = WordEditor.TextControl.Selection.Text
 			' With no selection, the whole plain text is copied.
 			If Text = String.Empty Then Text = WordEditor.TxtValue
-			My.Computer.Clipboard.SetText(Text)
+			Global.cc.NorlaRix.My.Computer.Clipboard.SetText(Text)
 			EnableButtons()
 		Catch ex As Exception
 			[Do].Msg("Clipboard", ex)
@@ -148,8 +148,8 @@ Public Class SimpleWordToolbar
 			Me.bPastePlain.Visible = value
 			Me.bClear.Visible = value
 			If value Then
-				Me.bCopyPlain.Tooltip = My.Texts.Copy & " (" & "unformatiert)".Language("non formattato)", "unformatted)")
-				Me.bPastePlain.Tooltip = My.Texts.Paste & " (" & "unformatiert)".Language("non formattato)", "unformatted)")
+				Me.bCopyPlain.Tooltip = cc.My.Texts.Copy & " (" & "unformatiert)".Language("non formattato)", "unformatted)")
+				Me.bPastePlain.Tooltip = cc.My.Texts.Paste & " (" & "unformatiert)".Language("non formattato)", "unformatted)")
 				' Assigning the WithEvents field hooks AfterClipboardChange. Setting it to Nothing
 				' unhooks it.
 				Clipboard = New NorlaRix.Data.ClipBoard()
@@ -197,12 +197,12 @@ Public Class CopyLanguageButton
 		If Text.Contains(": ") Then
 			SubItems.Clear()
 			Dim Value As String
-			Dim DE As String = AddLanguage(Text, "Deutsch", "Tedesco", "German", My.Resources.flag_germany24)
-			Dim IT As String = AddLanguage(Text, "Italienisch", "Italiano", "Italian", My.Resources.flag_italy24)
-			Dim FR As String = AddLanguage(Text, "Französisch", "Francese", "French", My.Resources.flag_france24)
-			Dim EN As String = AddLanguage(Text, "Englisch", "Inglese", "English", My.Resources.flag_united_kingdom24)
-			AddLanguage(Text, "Spanisch", "Spagnolo", "Spanish", My.Resources.flag_spain24)
-			AddLanguage(Text, "Portugiesisch", "Portoghese", "Portuguese", My.Resources.flag_portugal24)
+			Dim DE As String = AddLanguage(Text, "Deutsch", "Tedesco", "German", Global.cc.NorlaRix.My.Resources.flag_germany24)
+			Dim IT As String = AddLanguage(Text, "Italienisch", "Italiano", "Italian", Global.cc.NorlaRix.My.Resources.flag_italy24)
+			Dim FR As String = AddLanguage(Text, "Französisch", "Francese", "French", Global.cc.NorlaRix.My.Resources.flag_france24)
+			Dim EN As String = AddLanguage(Text, "Englisch", "Inglese", "English", Global.cc.NorlaRix.My.Resources.flag_united_kingdom24)
+			AddLanguage(Text, "Spanisch", "Spagnolo", "Spanish", Global.cc.NorlaRix.My.Resources.flag_spain24)
+			AddLanguage(Text, "Portugiesisch", "Portoghese", "Portuguese", Global.cc.NorlaRix.My.Resources.flag_portugal24)
 			' In the developer environment an extra entry collects German, Italian and English,
 			' each quoted with trailing periods trimmed. French and the others are left out.
 			If NorlaRix.Application.IsDeveloperEnvironment Then
@@ -216,7 +216,7 @@ Public Class CopyLanguageButton
 					Me.SubItems.Add(Btn3)
 					Btn3.BeginGroup = True
 					Btn3.Tag = Value
-					Btn3.Image = My.Resources.Translate24is
+					Btn3.Image = Global.cc.NorlaRix.My.Resources.Translate24is
 					AddHandler Btn3.Click, AddressOf bCopyLanguages_Click
 
 				End If
@@ -268,14 +268,14 @@ Public Class CopyLanguageButton
 
 			' Ctrl+click on the combined entry copies its list wrapped in a call expression. Every
 			' other case copies the tag text unchanged.
-			If My.Computer.Keyboard.CtrlKeyDown Then
+			If Global.cc.NorlaRix.My.Computer.Keyboard.CtrlKeyDown Then
 				If Btn.Name = "MA" Then
-					My.Computer.Clipboard.SetText("calmeno.To.Language(" & Btn.Tag & ")")
+					Global.cc.NorlaRix.My.Computer.Clipboard.SetText("calmeno.To.Language(" & Btn.Tag & ")")
 				Else
-					My.Computer.Clipboard.SetText(Btn.Tag)
+					Global.cc.NorlaRix.My.Computer.Clipboard.SetText(Btn.Tag)
 				End If
 			Else
-				My.Computer.Clipboard.SetText(Btn.Tag)
+				Global.cc.NorlaRix.My.Computer.Clipboard.SetText(Btn.Tag)
 			End If
 		Catch ex As Exception
 			[Do].Msg("CopyLanguage", ex)

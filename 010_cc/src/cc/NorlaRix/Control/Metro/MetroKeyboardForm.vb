@@ -129,7 +129,7 @@ Class MetroKeyboardForm
 
         End If
     End Sub
-    Private Sub MetroKeyboardForm_ControlAdded(sender As Object, e As ControlEventArgs) Handles Me.ControlAdded
+    Private Sub MetroKeyboardForm_ControlAdded(sender As Object, e As System.Windows.Forms.ControlEventArgs) Handles Me.ControlAdded
         Size = e.Control.Size
         Me.Control = e.Control
         TextBox.SendToBack()

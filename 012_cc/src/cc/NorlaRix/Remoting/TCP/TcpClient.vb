@@ -172,6 +172,10 @@ Public Class TcpClient
 #End Region
 
 
+    Public Sub New(ByVal TcpInfo As ITcpClientInfo)
+        Me.New(TcpInfo, String.Empty)
+    End Sub
+
     Public Sub New(ByVal TcpInfo As ITcpClientInfo, ByVal Text As String)
         Me.TcpInfo = TcpInfo
         ' Seconds. Used for the connection timeout and for the maximum wait in Stop and Quit.

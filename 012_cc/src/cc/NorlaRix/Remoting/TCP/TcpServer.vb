@@ -41,6 +41,17 @@ Namespace cc.NorlaRix.Remoting.TCP
       End Set
     End Property
 
+    ''' <summary>
+    ''' The application (domain and id) whose clients the server serves, as a client tells it.
+    ''' </summary>
+    Public Domain As String
+    Public AppId As String
+
+    Public Overridable Sub SetAppId(ByVal Domain As String, ByVal AppId As String) Implements ITcpServer.SetAppId
+      Me.Domain = Domain
+      Me.AppId = AppId
+    End Sub
+
     Public Sub Log(ByVal Text As String, ByVal Value As String)
       If IsLogging Then LogFile.Log(Text, Value)
     End Sub

@@ -80,6 +80,7 @@ Namespace cc.NorlaRix.Remoting.TCP
     Public Interface ITcpServer
         Property IsConnected As Boolean
         Property IsLogging As Boolean
+        Sub SetAppId(ByVal Domain As String, ByVal AppId As String)
     End Interface
 
     Public Interface ITcpServiceInfo

@@ -1,5 +1,5 @@
 Imports System.CodeDom.Compiler
-Namespace NORLARIX.Exchanger
+Namespace JALMETO.Backup
 
     ''' <summary>
     ''' Completion delegates for the asynchronous exchanger calls; each takes the matching
@@ -35,7 +35,7 @@ Namespace NORLARIX.Exchanger
 End Namespace
 
 
-Namespace NORLARIX.Exchanger
+Namespace JALMETO.Backup
     ''' <summary>
     ''' These delegates take the argument classes declared in this same namespace. Their Result
     ''' getters throw on error or cancel, so handlers should test Error and Cancelled before reading

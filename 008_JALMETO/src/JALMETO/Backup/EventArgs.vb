@@ -1,8 +1,8 @@
-Imports NORLARIX.Exchanger
+Imports cc.NorlaRix.Remoting.JALMETO.Update
 Imports System.CodeDom.Compiler
 Imports System.ComponentModel
 
-Namespace NORLARIX.Exchanger
+Namespace JALMETO.Backup
     <GeneratedCodeAttribute("System.Web.Services", "4.8.4084.0"),  _
      DebuggerStepThroughAttribute(),  _
      DesignerCategoryAttribute("code")>  _

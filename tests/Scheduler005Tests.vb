@@ -1,0 +1,299 @@
+Imports cc.NorlaRix.Data
+Imports cc.NorlaRix.Scheduler
+Imports System.Text.RegularExpressions
+Imports Minute = cc.NorlaRix.Time.Minute
+
+''' <summary>
+''' 005, the scheduler: when a task is due (SchedulerTask.IsMature) and the service (ServiceClass on
+''' 006's host) under mono-service.
+''' </summary>
+Public Class Scheduler005Tests
+
+    Public Sub New()
+        cc.NorlaRix.License.Licenser(Of cc.NorlaRix.Data.Licenser).LicenseKey = "JALMETO.Data.Developer"
+    End Sub
+
+    ''' <summary>A task's box as the task editor writes it: start time and execution rule.</summary>
+    Private Shared Function TaskBox(Execution As String, StartTime As Date) As DataBox
+        Dim Box As New DataBox("Task")
+        Box.IntegerValue("Type") = TaskTypes.Executable
+        Box.Value("Text") = "Task"
+        Box.DateValue("StartTime") = StartTime
+        Box.Value("Execution") = Execution
+        Return Box
+    End Function
+
+    Private Shared Function Due(Box As DataBox, At As Date) As Boolean
+        Return New SchedulerTask(Box).IsMature(New Minute(At))
+    End Function
+
+    <Fact>
+    Sub Daily_EveryNDaysFromTheStartDay_AtTheStartMinuteOnly()
+        Dim Box = TaskBox("Daily", #2024-03-01 10:00#)
+        Box.Box("Daily").Value("Days") = "Every"
+        Box.Box("Daily").IntegerValue("Every") = 3
+        Assert.True(Due(Box, #2024-03-01 10:00#))
+        Assert.False(Due(Box, #2024-03-02 10:00#))
+        Assert.True(Due(Box, #2024-03-04 10:00#))
+        Assert.False(Due(Box, #2024-03-04 10:01#))
+        Assert.False(Due(Box, #2024-03-04 11:00#))
+        ' Not before the day the daily rule starts
+        Box.Box("Daily").DateValue("StartDate") = #2024-03-05#
+        Assert.False(Due(Box, #2024-03-04 10:00#))
+        Assert.True(Due(Box, #2024-03-07 10:00#))
+    End Sub
+
+    <Fact>
+    Sub Daily_WorkdaysSkipTheWeekend()
+        Dim Box = TaskBox("Daily", #2024-03-01 07:30#)
+        Box.Box("Daily").Value("Days") = "Workdays"
+        ' Friday 1 March 2024, the weekend, Monday
+        Assert.True(Due(Box, #2024-03-01 07:30#))
+        Assert.False(Due(Box, #2024-03-02 07:30#))
+        Assert.False(Due(Box, #2024-03-03 07:30#))
+        Assert.True(Due(Box, #2024-03-04 07:30#))
+    End Sub
+
+    <Fact>
+    Sub Daily_RepeatEveryNMinutesFromTheStartOfToday()
+        Dim Box = TaskBox("Daily", Today.AddHours(9).AddMinutes(10))
+        Box.Box("Daily").Value("Days") = "Every"
+        Box.Box("Daily").IntegerValue("Every") = 1
+        Box.Box("Daily").IntegerValue("RepeatMins") = 15
+        Assert.True(Due(Box, Today.AddHours(9).AddMinutes(10)))
+        Assert.False(Due(Box, Today.AddHours(9)))
+        ' Repeats fall on the quarter hours after the start
+        Assert.True(Due(Box, Today.AddHours(9).AddMinutes(15)))
+        Assert.False(Due(Box, Today.AddHours(9).AddMinutes(20)))
+        Assert.True(Due(Box, Today.AddHours(13).AddMinutes(45)))
+    End Sub
+
+    <Fact>
+    Sub NotTwiceInAPeriod_TheRunsTimeIsReadWhereTheRunWritesIt()
+        Dim Box = TaskBox("Daily", #2024-03-01 10:00#)
+        Box.Box("Daily").Value("Days") = "Every"
+        Box.Box("Daily").IntegerValue("Every") = 1
+        ' ServiceClass writes the time of a run into the task's execution box
+        Dim Task As New SchedulerTask(Box)
+        Task.ExecutionBox.DateValue("LastExecutionTime") = #2024-03-04 10:00#
+        Assert.False(Due(Box, #2024-03-04 10:00#))
+        Assert.True(Due(Box, #2024-03-05 10:00#))
+        ' A run later in the day than the start time (run by hand) makes the day's run done
+        Task.ExecutionBox.DateValue("LastExecutionTime") = #2024-03-05 08:00#
+        Assert.True(Due(Box, #2024-03-05 10:00#))
+        Task.ExecutionBox.DateValue("LastExecutionTime") = #2024-03-05 10:20#
+        Assert.False(Due(Box, #2024-03-05 10:00#))
+        ' A running task is never due
+        Dim Running As New SchedulerTask(Box) With {.InExecution = True}
+        Assert.False(Running.IsMature(New Minute(#2024-03-06 10:00#)))
+    End Sub
+
+    <Fact>
+    Sub Weekly_OnTheListedWeekdays_EveryNWeeks()
+        Dim Box = TaskBox("Weekly", #2024-03-04 18:00#)
+        ' Monday and Friday (DayOfWeek 1 and 5), every second week
+        Box.Box("Weekly").Value("Days") = "15"
+        Box.Box("Weekly").IntegerValue("Every") = 2
+        Assert.True(Due(Box, #2024-03-04 18:00#))
+        Assert.False(Due(Box, #2024-03-05 18:00#))
+        Box.Box("Weekly").DateValue("LastExecutionTime") = #2024-03-04 18:00#
+        ' The week of the last run, the week after, two weeks after
+        Assert.True(Due(Box, #2024-03-08 18:00#))
+        Assert.False(Due(Box, #2024-03-11 18:00#))
+        Assert.False(Due(Box, #2024-03-15 18:00#))
+        Assert.True(Due(Box, #2024-03-18 18:00#))
+        Assert.True(Due(Box, #2024-03-22 18:00#))
+    End Sub
+
+    <Fact>
+    Sub Monthly_OnADayOfTheListedMonths()
+        Dim Box = TaskBox("Monthly", #2024-01-15 06:00#)
+        Box.Box("Monthly").Value("Months") = "01,04,07,10"
+        Box.Box("Monthly").IntegerValue("On") = 1
+        Box.Box("Monthly").IntegerValue("Every") = 15
+        Assert.True(Due(Box, #2024-04-15 06:00#))
+        Assert.False(Due(Box, #2024-05-15 06:00#))
+        Assert.False(Due(Box, #2024-04-16 06:00#))
+    End Sub
+
+    <Fact>
+    Sub Monthly_TheNthWeekday_AndTheLastOne()
+        Dim Box = TaskBox("Monthly", #2024-01-01 06:00#)
+        Box.Box("Monthly").Value("Months") = "01,02,03,04,05,06,07,08,09,10,11,12"
+        Box.Box("Monthly").IntegerValue("On") = 2
+        ' The second Tuesday (Week counts from 0)
+        Box.Box("Monthly").IntegerValue("Day") = DayOfWeek.Tuesday
+        Box.Box("Monthly").IntegerValue("Week") = 1
+        Assert.True(Due(Box, #2024-04-09 06:00#))
+        Assert.False(Due(Box, #2024-04-02 06:00#))
+        Assert.False(Due(Box, #2024-04-10 06:00#))
+        ' The fifth Monday means the last one: April 2024 has five, February four
+        Box.Box("Monthly").IntegerValue("Day") = DayOfWeek.Monday
+        Box.Box("Monthly").IntegerValue("Week") = 4
+        Assert.True(Due(Box, #2024-04-29 06:00#))
+        Assert.False(Due(Box, #2024-04-22 06:00#))
+        Assert.True(Due(Box, #2024-02-26 06:00#))
+        Assert.False(Due(Box, #2024-02-19 06:00#))
+    End Sub
+
+    <Fact>
+    Sub Monthly_TheLastDayOfTheMonth()
+        Dim Box = TaskBox("Monthly", #2024-01-31 23:00#)
+        Box.Box("Monthly").Value("Months") = "02,04,12"
+        Box.Box("Monthly").IntegerValue("On") = 3
+        Assert.True(Due(Box, #2024-02-29 23:00#))
+        Assert.False(Due(Box, #2024-02-28 23:00#))
+        Assert.True(Due(Box, #2023-02-28 23:00#))
+        Assert.True(Due(Box, #2024-04-30 23:00#))
+        Assert.True(Due(Box, #2024-12-31 23:00#))
+        Assert.False(Due(Box, #2024-03-31 23:00#))
+    End Sub
+
+    ''' <summary>The folder of the core's assembly: the service's ExecutingDirectory (settings, log).</summary>
+    Private Shared ReadOnly Bin As String = Path.GetDirectoryName(GetType(cc.NorlaRix.Application).Assembly.Location)
+
+    Private Shared Function LogFrom(Start As Long) As String
+        Dim Text = IO.File.ReadAllText(Path.Combine(Bin, "NorlaRix.Scheduler.Log"))
+        Return Text.Substring(CInt(Math.Min(Start, Text.Length)))
+    End Function
+
+    Private Shared Function LogLength() As Long
+        Dim Log = Path.Combine(Bin, "NorlaRix.Scheduler.Log")
+        Return If(IO.File.Exists(Log), IO.File.ReadAllText(Log).Length, 0)
+    End Function
+
+    Private Shared Function WaitUntil(Condition As Func(Of Boolean), Seconds As Integer) As Boolean
+        Dim Limit = Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Now > Limit Then Return False
+            Threading.Thread.Sleep(200)
+        Loop
+        Return True
+    End Function
+
+    <Fact>
+    Sub Service_UnderMonoService_StartsLogsIdlesWithoutLicence_StopsOnItsLockFile()
+        ' The service's start (WinService.Main) sets placeholder keys: the licence check refuses and the
+        ' service idles with no tasks.
+        Dim LockFile = Path.Combine(NewTempDir("scheduler005"), "scheduler.lock")
+        Dim Start = LogLength()
+        Using P = Process.Start(New ProcessStartInfo("mono-service", "-l:" & LockFile & " -d:" & Bin & " NorlaRix.Scheduler.exe") With {.UseShellExecute = False})
+            P.WaitForExit()
+        End Using
+        Assert.True(WaitUntil(Function() IO.File.Exists(LockFile) AndAlso LogFrom(Start).Contains("Scheduler Service started"), 30))
+        Dim Pid = CInt(IO.File.ReadAllText(LockFile).Trim)
+        Assert.True(Directory.Exists("/proc/" & Pid))
+        Using Kill = Process.Start(New ProcessStartInfo("kill", "-TERM " & Pid) With {.UseShellExecute = False})
+            Kill.WaitForExit()
+        End Using
+        Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 30))
+        Assert.False(IO.File.Exists(LockFile))
+        Assert.Contains("Scheduler Service stopped", LogFrom(Start))
+    End Sub
+
+    <Fact>
+    Sub Service_BehindTheCheck_RunsTheDueProgramAtItsMinute_MailsIt_ClosesItAfterAppClose()
+        Dim Root = NewTempDir("scheduler005")
+        LicensedScheduler(Root)
+        Dim User = "u" & Guid.NewGuid.ToString("N").Substring(0, 10)
+        ' Two programs that write their arguments and process id, then wait
+        For Each Name In {"program", "inactive"}
+            IO.File.WriteAllText(Path.Combine(Root, Name & ".sh"), "#!/bin/sh" & vbLf & "echo $$ ""$@"" > " & Path.Combine(Root, Name & ".txt") & vbLf & "exec sleep 600" & vbLf)
+            Process.Start(New ProcessStartInfo("chmod", "+x " & Path.Combine(Root, Name & ".sh")) With {.UseShellExecute = False}).WaitForExit()
+        Next
+        ' The settings file where the service reads it, as the editor writes it: the mail account and
+        ' two tasks due at the next minute, the second one not active
+        If Now.Second > 50 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
+        Dim StartTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute + 1)
+        Dim SettingsFile = Path.Combine(Bin, "NorlaRix.Scheduler.Settings.Xml")
+        Dim Settings As New DataBox("Settings", SettingsFile)
+        Settings.TextValue("SMTP") = "127.0.0.1"
+        Settings.TextValue("SenderAddress") = "scheduler@localhost"
+        Settings.CryptedValue("UserId", Guid.Empty.ToString) = User
+        Settings.CryptedValue("Password", Guid.Empty.ToString) = "test123"
+        For Each Name In {"program", "inactive"}
+            Dim Task = Settings.Box("Tasks").Box(Name)
+            Task.IntegerValue("Type") = TaskTypes.Executable
+            Task.Value("Text") = Name & " task"
+            Task.BooleanValue("Active") = (Name = "program")
+            Task.Value("File") = Path.Combine(Root, Name & ".sh")
+            Task.Value("Args") = "first,second"
+            Task.Value("Dir") = Root
+            Task.DateValue("StartTime") = StartTime
+            Task.Value("Execution") = "Daily"
+            Task.Box("Daily").Value("Days") = "Every"
+            Task.Box("Daily").IntegerValue("Every") = 1
+            Task.IntegerValue("AppClose") = 1
+            Task.Value("EmailsTo") = User & "@localhost"
+        Next
+        Settings.SaveToFile()
+
+        Dim Start = LogLength()
+        Dim Service As New cc.NorlaRix.Win.WinService.Scheduler.ServiceClass
+        Try
+            Service.OnStart(Nothing)
+            ' The local SMTP server's port, given to the service's mail master as Mail012Tests does
+            Dim Field = Function(Name As String) GetType(cc.NorlaRix.Win.WinService.Scheduler.ServiceClass).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Service)
+            Assert.True(WaitUntil(Function() Field("Timer") IsNot Nothing, 30))
+            CType(Field("Master"), SchedulingMaster).MailMaster.SmtpClient.Port = 2525
+
+            Dim Ran = Path.Combine(Root, "program.txt")
+            Assert.True(WaitUntil(Function() IO.File.Exists(Ran), 90), LogFrom(Start))
+            Threading.Thread.Sleep(500)
+            Dim Words = IO.File.ReadAllText(Ran).Split({" "c, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal({"first", "second"}, Words.Skip(1))
+            Assert.False(IO.File.Exists(Path.Combine(Root, "inactive.txt")))
+            Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Executable Task successfully executed"), 10), LogFrom(Start))
+            ' The run's time, where the task reads it again
+            Dim Saved As New DataBox("Settings", SettingsFile)
+            Assert.Equal(StartTime, Saved.Box("Tasks").Box("program").Box("Daily").DateValue("LastExecutionTime"))
+            ' The result, mailed through the local SMTP server
+            Dim Mail As New cc.NorlaRix.Remoting.Mail.MailMaster("127.0.0.1", User, "test123")
+            Mail.Pop3Clients.Add(New cc.NorlaRix.Remoting.Mail.Pop3Client("127.0.0.1", 1110, False, User, "test123"))
+            Dim Mails As cc.NorlaRix.Remoting.Mail.EmailCollection = Nothing
+            Assert.True(WaitUntil(Function()
+                                      Mails = Mail.GetEmails
+                                      Return Mails.Count > 0
+                                  End Function, 20), LogFrom(Start))
+            Assert.Equal("Test Firm - Task successfully executed", Mails.Single.Subject)
+            Assert.Contains("Task: program task", Mails.Single.Body)
+            Mail.Dispose()
+            ' Closed after AppClose minutes, at the service's check of a later minute
+            Dim Pid = Words(0)
+            Assert.True(Directory.Exists("/proc/" & Pid))
+            Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 150), LogFrom(Start))
+            Assert.Contains("Executable Task killed successfully", LogFrom(Start))
+            ' Not run again in the same day
+            Assert.Equal(1, Regex.Matches(LogFrom(Start), "Starting executable Task").Count)
+        Finally
+            Service.OnStop()
+            IO.File.Delete(SettingsFile)
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>
+''' The scheduler behind its licence checks, set up in the test's own code: the developer keys of the
+''' core, the backup and the licensing client, and a registration saved into a temporary licence folder
+''' the way the registration wizard saves it (a registered installation is active).
+''' </summary>
+Module SchedulerLicence
+
+    Function LicensedScheduler(BaseDir As String) As SchedulingMaster
+        cc.NorlaRix.License.Licenser(Of cc.NorlaRix.Data.Licenser).LicenseKey = "JALMETO.Data.Developer"
+        cc.NorlaRix.License.Licenser(Of cc.NorlaRix.Backup.Licenser).LicenseKey = "JALMETO.Backup.Developer"
+        Dim Master As New SchedulingMaster
+        Master.SecurityMaster.Login()
+        ' LicensingMaster sets the placeholder key of the licensing client; the test's key follows it
+        Dim Licensing = Master.LicensingMaster
+        cc.NorlaRix.License.Licenser(Of cc.NorlaRix.License.Licenser).LicenseKey = "00000000-0000-0000-0000-000000000000"
+        cc.NorlaRix.License.LicenseMaster.BaseDir = New Dir(BaseDir)
+        Dim Server = Licensing.Licenser.Server
+        Server.LicensingData = New cc.NorlaRix.License.Server.LicensingFileData With {
+            .Customer = New cc.NorlaRix.License.Server.CustomerData With {.Name = "Test Firm"}}
+        Assert.True(Licensing.IsActive("Customer", "K-K-C-C-k-k-c-c"))
+        Return Master
+    End Function
+
+End Module
