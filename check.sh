@@ -6,16 +6,24 @@ export MONO_IOMAP=all Temp="${Temp:-/tmp}"
 dotnet build NorlaRix.sln -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 bash tools/servers.sh start; trap 'bash tools/servers.sh stop' EXIT   # local SMTP, POP3, chat servers
 runner="$(dotnet nuget locals global-packages -l | sed 's/^[^/]*//')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-results=tests/bin/Debug/results.xml
-rm -f "$results"
-timeout 3000 xvfb-run -a mono "$runner" tests/bin/Debug/NorlaRix.Tests.dll -parallel none -noshadow -xml "$results"
+# Each test class runs in a process of its own (own statics, registry names and windows), with a time limit.
+results=tests/bin/Debug/results
+rm -rf "$results"; mkdir -p "$results"
+for class in $(grep -l "<Fact" tests/*.vb | xargs grep -ho "^Public Class [A-Za-z0-9_]*" | awk '{print $3}' | grep "Tests$" | sort -u); do
+    timeout 900 xvfb-run -a mono "$runner" tests/bin/Debug/NorlaRix.Tests.dll -class "Tests.$class" -parallel none -noshadow -xml "$results/$class.xml" ||
+        [ -s "$results/$class.xml" ] || echo "$class: the run ended without results"
+    [ -s "$results/$class.xml" ] || echo '<assemblies><assembly total="1" failed="1"/></assemblies>' > "$results/$class.xml"
+done
 python3 - "$results" <<'PY'
-import sys, xml.etree.ElementTree as ET
-try:
-    a = ET.parse(sys.argv[1]).getroot().find("assembly")
-    total, failed, errors, skipped = (int(a.get(k, 0)) for k in ("total", "failed", "errors", "skipped"))
-except Exception:
-    total, failed, errors, skipped = 0, 1, 0, 0
-print(f"{total - failed - skipped} passed, {failed + errors} failed" + (f", {skipped} skipped" if skipped else ""))
-sys.exit(1 if failed + errors or total == 0 else 0)
+import sys, glob, xml.etree.ElementTree as ET
+total = failed = skipped = 0
+for f in glob.glob(sys.argv[1] + "/*.xml"):
+    try:
+        a = ET.parse(f).getroot().find("assembly")
+        t, fl, e, s = (int(a.get(k, 0)) for k in ("total", "failed", "errors", "skipped"))
+    except Exception:
+        t, fl, e, s = 1, 1, 0, 0
+    total, failed, skipped = total + t, failed + fl + e, skipped + s
+print(f"{total - failed - skipped} passed, {failed} failed" + (f", {skipped} skipped" if skipped else ""))
+sys.exit(1 if failed or total == 0 else 0)
 PY

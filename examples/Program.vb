@@ -6,7 +6,7 @@ Module Program
 
     Function Main(Args As String()) As Integer
         If Args.Length = 0 Then
-            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, dccontrols, tcpserver, tcpservice, tcpclient, mailsend, mailread, mailopen, zip, ai, word, license")
+            Console.WriteLine("usage: Examples <name> [input...]; names: threading, core, controls, dccontrols, tcpserver, tcpservice, tcpclient, mailsend, mailread, mailopen, websync, zip, ai, word, license")
             Return 1
         End If
         Dim Rest = Args.Skip(1).ToArray
@@ -25,6 +25,7 @@ Module Program
             Case "mailsend" : Return RemotingMailExample.Send(Rest)
             Case "mailread" : Return RemotingMailExample.Read(Rest)
             Case "mailopen" : Return RemotingMailExample.Open(Rest)
+            Case "websync" : Return RemotingWebExample.Sync(Rest)
             Case Else
                 Console.WriteLine("unknown example: " & Args(0))
                 Return 1

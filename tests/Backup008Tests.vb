@@ -93,9 +93,8 @@ Public Class Backup008Tests
 
         Dim ZipName = Path.Combine(Root, "dest", "Backup." & Now.ToString("yyyy.MM.dd") & ".Zip")
         Assert.Equal({"a.txt.Cry", "b.doc.Cry", "d.txt.Cry"}, Entries(ZipName))
-        Using Archive = New ZipArchive(IO.File.OpenRead(ZipName))
-            Assert.ThrowsAny(Of Exception)(Sub() Archive.Entries.First.Open().ReadByte())
-        End Using
+        ' The first entry's header: bit 0 of its flags marks an encrypted entry
+        Assert.Equal(1, IO.File.ReadAllBytes(ZipName)(6) And 1)
         Dim Restore As New cc.NorlaRix.Data.ZipFile(ZipName) With {.Password = "zip-secret", .CryptKey = "content-secret"}
         Dim Restored = Restore.File("a.txt.Cry", Path.Combine(Root, "restored"))
         Assert.Equal("alpha", IO.File.ReadAllText(Restored.LongName))
@@ -130,7 +129,8 @@ Public Class Backup008Tests
         Dim State = If(Environment.GetEnvironmentVariable("NORLARIX_SERVERS"), Path.Combine(If(Environment.GetEnvironmentVariable("TMPDIR"), "/tmp"), "norlarix-servers"))
         Dim ServiceRoot = Path.Combine(State, "web", "root", AppId)
         Directory.CreateDirectory(ServiceRoot)
-        Using Turn = WebServiceTurn(State)
+        ' The service keeps one AppId's data at a time: its tests take turns (as 012's)
+        Using Turn = TakeTurn(Path.Combine(State, "web", "tests.turn"))
             Dim Crypter As New cc.NorlaRix.Security.Crypt(New cc.NorlaRix.Security.Crypt.CrypterKey("NorlaRix.License", AppId & "YOUR-CRYPTER-KEY-SALT"))
             Dim Users As New DataBox("LicensingUsers", Path.Combine(ServiceRoot, AppId & ".LicUsers"), Crypter)
             If Users.Value("AppId") <> AppId Then
@@ -170,21 +170,5 @@ Public Class Backup008Tests
             Assert.Equal("delta", IO.File.ReadAllText(Restored.File("d.txt", Path.Combine(Root, "restored", "files")).LongName))
         End Using
     End Sub
-
-    ''' <summary>
-    ''' The web service keeps one AppId's data at a time: the tests that use it take turns (as 012's).
-    ''' </summary>
-    Private Shared Function WebServiceTurn(State As String) As FileStream
-        Dim TurnFile = Path.Combine(State, "web", "tests.turn")
-        Dim Limit = Now.AddMinutes(5)
-        Do
-            Try
-                Return New FileStream(TurnFile, FileMode.CreateNew, FileAccess.Write, FileShare.None, 1, FileOptions.DeleteOnClose)
-            Catch ex As IOException When Now < Limit
-                If IO.File.GetLastWriteTime(TurnFile) < Now.AddMinutes(-5) Then IO.File.Delete(TurnFile)
-                Threading.Thread.Sleep(200)
-            End Try
-        Loop
-    End Function
 
 End Class

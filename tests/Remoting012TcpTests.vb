@@ -362,11 +362,10 @@ Public Class Remoting012TcpTests
                 Assert.True(TcpMaster.ServiceMaster(Name).IsRunning)
                 Dim ToService = Info()
                 ToService.TcpPort = ServicePort
-                Dim Client As New TcpClient(ToService, "service")
+                Dim Client As New ApplicationClient("service", ToService, True)
                 Clients.Add(Client)
-                Dim Worker As New Threading.Thread(AddressOf Client.Connect) With {.IsBackground = True}
-                Worker.Start()
-                Assert.True(WaitUntil(Function() Client.IsConnected, 20))
+                Client.Connect()
+                Assert.True(WaitUntil(Function() Client.IsConnected, 30))
 
                 Assert.Equal(ServiceStates.Stopped, Editor.StopService())
                 Assert.False(TcpMaster.ServiceMaster(Name).IsRunning)

@@ -201,73 +201,110 @@ Public Class Scheduler005Tests
             IO.File.WriteAllText(Path.Combine(Root, Name & ".sh"), "#!/bin/sh" & vbLf & "echo $$ ""$@"" > " & Path.Combine(Root, Name & ".txt") & vbLf & "exec sleep 600" & vbLf)
             Process.Start(New ProcessStartInfo("chmod", "+x " & Path.Combine(Root, Name & ".sh")) With {.UseShellExecute = False}).WaitForExit()
         Next
-        ' The settings file where the service reads it, as the editor writes it: the mail account and
-        ' two tasks due at the next minute, the second one not active
-        If Now.Second > 50 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
-        Dim StartTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute + 1)
+        ' The settings file of the service's folder, which concurrent test runs share: they take turns
         Dim SettingsFile = Path.Combine(Bin, "NorlaRix.Scheduler.Settings.Xml")
-        Dim Settings As New DataBox("Settings", SettingsFile)
-        Settings.TextValue("SMTP") = "127.0.0.1"
-        Settings.TextValue("SenderAddress") = "scheduler@localhost"
-        Settings.CryptedValue("UserId", Guid.Empty.ToString) = User
-        Settings.CryptedValue("Password", Guid.Empty.ToString) = "test123"
-        For Each Name In {"program", "inactive"}
-            Dim Task = Settings.Box("Tasks").Box(Name)
-            Task.IntegerValue("Type") = TaskTypes.Executable
-            Task.Value("Text") = Name & " task"
-            Task.BooleanValue("Active") = (Name = "program")
-            Task.Value("File") = Path.Combine(Root, Name & ".sh")
-            Task.Value("Args") = "first,second"
-            Task.Value("Dir") = Root
-            Task.DateValue("StartTime") = StartTime
-            Task.Value("Execution") = "Daily"
-            Task.Box("Daily").Value("Days") = "Every"
-            Task.Box("Daily").IntegerValue("Every") = 1
-            Task.IntegerValue("AppClose") = 1
-            Task.Value("EmailsTo") = User & "@localhost"
-        Next
-        Settings.SaveToFile()
+        Using Turn = TakeTurn(SettingsFile & ".turn")
+            ' The settings file where the service reads it, as the editor writes it: the mail account and
+            ' two tasks due at the next minute, the second one not active
+            If Now.Second > 50 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
+            Dim StartTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute + 1)
+            Dim Settings As New DataBox("Settings", SettingsFile)
+            Settings.TextValue("SMTP") = "127.0.0.1"
+            Settings.TextValue("SenderAddress") = "scheduler@localhost"
+            Settings.CryptedValue("UserId", Guid.Empty.ToString) = User
+            Settings.CryptedValue("Password", Guid.Empty.ToString) = "test123"
+            For Each Name In {"program", "inactive"}
+                Dim Task = Settings.Box("Tasks").Box(Name)
+                Task.IntegerValue("Type") = TaskTypes.Executable
+                Task.Value("Text") = Name & " task"
+                Task.BooleanValue("Active") = (Name = "program")
+                Task.Value("File") = Path.Combine(Root, Name & ".sh")
+                Task.Value("Args") = "first,second"
+                Task.Value("Dir") = Root
+                Task.DateValue("StartTime") = StartTime
+                Task.Value("Execution") = "Daily"
+                Task.Box("Daily").Value("Days") = "Every"
+                Task.Box("Daily").IntegerValue("Every") = 1
+                Task.IntegerValue("AppClose") = 1
+                Task.Value("EmailsTo") = User & "@localhost"
+            Next
+            Settings.SaveToFile()
 
+            Dim Start = LogLength()
+            Dim Service As New cc.NorlaRix.Win.WinService.Scheduler.ServiceClass
+            Try
+                Service.OnStart(Nothing)
+                ' The local SMTP server's port, given to the service's mail master as Mail012Tests does
+                Dim Field = Function(Name As String) GetType(cc.NorlaRix.Win.WinService.Scheduler.ServiceClass).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Service)
+                Assert.True(WaitUntil(Function() Field("_Timer") IsNot Nothing, 30))
+                CType(Field("Master"), SchedulingMaster).MailMaster.SmtpClient.Port = 2525
+
+                Dim Ran = Path.Combine(Root, "program.txt")
+                Assert.True(WaitUntil(Function() IO.File.Exists(Ran), 90), LogFrom(Start))
+                Threading.Thread.Sleep(500)
+                Dim Words = IO.File.ReadAllText(Ran).Split({" "c, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Assert.Equal({"first", "second"}, Words.Skip(1))
+                Assert.False(IO.File.Exists(Path.Combine(Root, "inactive.txt")))
+                Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Executable Task successfully executed"), 10), LogFrom(Start))
+                ' The run's time, where the task reads it again
+                Dim Saved As New DataBox("Settings", SettingsFile)
+                Assert.Equal(StartTime, Saved.Box("Tasks").Box("program").Box("Daily").DateValue("LastExecutionTime"))
+                ' The result, mailed through the local SMTP server
+                Dim Mail As New cc.NorlaRix.Remoting.Mail.MailMaster("127.0.0.1", User, "test123")
+                Mail.Pop3Clients.Add(New cc.NorlaRix.Remoting.Mail.Pop3Client("127.0.0.1", 1110, False, User, "test123"))
+                Dim Mails As cc.NorlaRix.Remoting.Mail.EmailCollection = Nothing
+                Assert.True(WaitUntil(Function()
+                                          Mails = Mail.GetEmails
+                                          Return Mails.Count > 0
+                                      End Function, 20), LogFrom(Start))
+                Assert.Equal("Test Firm - Task successfully executed", Mails.Single.Subject)
+                Assert.Contains("Task: program task", Mails.Single.Body)
+                Mail.Dispose()
+                ' Closed after AppClose minutes, at the service's check of a later minute
+                Dim Pid = Words(0)
+                Assert.True(Directory.Exists("/proc/" & Pid))
+                Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 150), LogFrom(Start))
+                Assert.Contains("Executable Task killed successfully", LogFrom(Start))
+                ' Not run again in the same day
+                Assert.Equal(1, Regex.Matches(LogFrom(Start), "Starting executable Task").Count)
+            Finally
+                Service.OnStop()
+                IO.File.Delete(SettingsFile)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ServiceEditor_ShowsTheStateAndStartsAndStopsTheServiceThroughTheStandIn()
+        ' Installed as the service's installer names it (a suffix keeps concurrent test runs apart):
+        ' its image in the registry that the service-control stand-in reads
+        Dim Name = New cc.NorlaRix.Win.WinService.Scheduler.Info().ServiceName & "-" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim Key = cc.NorlaRix.Remoting.ServiceController.ServicesKey & "\" & Name
+        Using K = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Key)
+            K.SetValue("ImagePath", Path.Combine(Bin, "NorlaRix.Scheduler.exe"))
+        End Using
         Dim Start = LogLength()
-        Dim Service As New cc.NorlaRix.Win.WinService.Scheduler.ServiceClass
         Try
-            Service.OnStart(Nothing)
-            ' The local SMTP server's port, given to the service's mail master as Mail012Tests does
-            Dim Field = Function(Name As String) GetType(cc.NorlaRix.Win.WinService.Scheduler.ServiceClass).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Service)
-            Assert.True(WaitUntil(Function() Field("Timer") IsNot Nothing, 30))
-            CType(Field("Master"), SchedulingMaster).MailMaster.SmtpClient.Port = 2525
+            Using F As New Form
+                Dim Editor As New cc.NorlaRix.Win.WinService.ServiceEditor
+                F.Controls.Add(Editor)
+                F.Show()
+                Editor.LanguageId = "EN"
+                Editor.Fill(Name)
+                Dim Label = Editor.Controls.Find("Label1", True).Single
+                Assert.Equal(cc.NorlaRix.Win.WinService.ServiceStates.Stopped, Editor.ServiceStatus)
+                Assert.EndsWith("stopped", Label.Text)
 
-            Dim Ran = Path.Combine(Root, "program.txt")
-            Assert.True(WaitUntil(Function() IO.File.Exists(Ran), 90), LogFrom(Start))
-            Threading.Thread.Sleep(500)
-            Dim Words = IO.File.ReadAllText(Ran).Split({" "c, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            Assert.Equal({"first", "second"}, Words.Skip(1))
-            Assert.False(IO.File.Exists(Path.Combine(Root, "inactive.txt")))
-            Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Executable Task successfully executed"), 10), LogFrom(Start))
-            ' The run's time, where the task reads it again
-            Dim Saved As New DataBox("Settings", SettingsFile)
-            Assert.Equal(StartTime, Saved.Box("Tasks").Box("program").Box("Daily").DateValue("LastExecutionTime"))
-            ' The result, mailed through the local SMTP server
-            Dim Mail As New cc.NorlaRix.Remoting.Mail.MailMaster("127.0.0.1", User, "test123")
-            Mail.Pop3Clients.Add(New cc.NorlaRix.Remoting.Mail.Pop3Client("127.0.0.1", 1110, False, User, "test123"))
-            Dim Mails As cc.NorlaRix.Remoting.Mail.EmailCollection = Nothing
-            Assert.True(WaitUntil(Function()
-                                      Mails = Mail.GetEmails
-                                      Return Mails.Count > 0
-                                  End Function, 20), LogFrom(Start))
-            Assert.Equal("Test Firm - Task successfully executed", Mails.Single.Subject)
-            Assert.Contains("Task: program task", Mails.Single.Body)
-            Mail.Dispose()
-            ' Closed after AppClose minutes, at the service's check of a later minute
-            Dim Pid = Words(0)
-            Assert.True(Directory.Exists("/proc/" & Pid))
-            Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 150), LogFrom(Start))
-            Assert.Contains("Executable Task killed successfully", LogFrom(Start))
-            ' Not run again in the same day
-            Assert.Equal(1, Regex.Matches(LogFrom(Start), "Starting executable Task").Count)
+                Assert.Equal(cc.NorlaRix.Win.WinService.ServiceStates.Running, Editor.StartService())
+                Assert.EndsWith("running", Label.Text)
+                Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Scheduler Service started"), 20))
+
+                Assert.Equal(cc.NorlaRix.Win.WinService.ServiceStates.Stopped, Editor.StopService())
+                Assert.EndsWith("stopped", Label.Text)
+                Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Scheduler Service stopped"), 20))
+            End Using
         Finally
-            Service.OnStop()
-            IO.File.Delete(SettingsFile)
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(Key, False)
         End Try
     End Sub
 
@@ -294,6 +331,19 @@ Module SchedulerLicence
             .Customer = New cc.NorlaRix.License.Server.CustomerData With {.Name = "Test Firm"}}
         Assert.True(Licensing.IsActive("Customer", "K-K-C-C-k-k-c-c"))
         Return Master
+    End Function
+
+    ''' <summary>A file held open while a test uses something that concurrent test runs share.</summary>
+    Function TakeTurn(TurnFile As String) As FileStream
+        Dim Limit = Now.AddMinutes(5)
+        Do
+            Try
+                Return New FileStream(TurnFile, FileMode.CreateNew, FileAccess.Write, FileShare.None, 1, FileOptions.DeleteOnClose)
+            Catch ex As IOException When Now < Limit
+                If IO.File.GetLastWriteTime(TurnFile) < Now.AddMinutes(-5) Then IO.File.Delete(TurnFile)
+                Threading.Thread.Sleep(200)
+            End Try
+        Loop
     End Function
 
 End Module

@@ -29,6 +29,9 @@ web_fresh() {
         cmp -s tests/bin/Debug/NorlaRix.Tests.dll "$STATE/web/root/bin/NorlaRix.Tests.dll"
 }
 start_web() {
+    # Takes the web tests' turn (tests/Web012Tests.vb) for the restart, so that no test of a running caller meets it.
+    mkdir -p "$STATE/web"
+    for i in $(seq 300); do ( set -C; : >"$STATE/web/tests.turn" ) 2>/dev/null && break; sleep 0.2; done
     [ -f "$STATE/web.pid" ] && kill "$(cat "$STATE/web.pid")" 2>/dev/null; rm -f "$STATE/web.pid"
     for i in $(seq 50); do up $WEB_PORT || break; sleep 0.1; done
     # The service's page and Web.config, with the tests' licence module (tests/WebServiceLicence.vb) added
@@ -41,6 +44,8 @@ start_web() {
     cp stubs/BackupService/NorlaRix.JALMETO.Backup.asmx "$STATE/web/root/" && cp stubs/BackupService/bin/Debug/NorlaRix.BackupService.dll "$STATE/web/root/bin/"   # 008's backup service stand-in
     MONO_IOMAP=all mono "$STATE/web/root/bin/WebServiceHost.exe" "$STATE/web/root" $WEB_PORT </dev/null >"$STATE/web.log" 2>&1 9>&- &
     echo $! >"$STATE/web.pid"
+    for i in $(seq 100); do up $WEB_PORT && break; sleep 0.2; done
+    rm -f "$STATE/web/tests.turn"
 }
 case "$1" in
 start)

@@ -126,9 +126,9 @@ Public Class ServiceEditor
     ''' Reading Status throws when no service of that name exists. The read is only a probe. Every
     ''' call builds a new controller.
     ''' </summary>
-    Private Function MyService() As System.ServiceProcess.ServiceController
-        Dim Service As ServiceProcess.ServiceController = Nothing
-        Service = New System.ServiceProcess.ServiceController(ServiceId)
+    Private Function MyService() As cc.NorlaRix.Remoting.ServiceController
+        Dim Service As cc.NorlaRix.Remoting.ServiceController = Nothing
+        Service = New cc.NorlaRix.Remoting.ServiceController(ServiceId)
         Try
             Dim Dummy As Object = Service.Status
         Catch Ex As Exception
@@ -236,7 +236,7 @@ Public Class ServiceEditor
         ' refreshed.
         If OnSet Then Return Nothing
         Try
-            Dim Service As New ServiceProcess.ServiceController(ServiceId)
+            Dim Service As New cc.NorlaRix.Remoting.ServiceController(ServiceId)
             Dim State As ServiceStates = Service.Status
             If State <> ServiceProcess.ServiceControllerStatus.Running Then
                 Dim Args As New ServiceEditorBeforeArgs(State, ServiceStates.Running, ServiceStates.Running.ToString)

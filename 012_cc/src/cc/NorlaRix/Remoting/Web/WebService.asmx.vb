@@ -170,22 +170,6 @@ Public Class WebService : Inherits System.Web.Services.WebService
         Return Salt
     End Function
 
-    ''' <summary> HelloYou
-    ''' <para> checks the password of valid User and returns the Salt ( = Authentication code)
-    ''' </para>
-    ''' <para>   when User is not known or password incorrect returns String.Empty
-    ''' </para>
-    ''' <para>Every WebService after need the PassId when the User is already authenticated
-    ''' </para>
-    ''' </summary>
-    ''' <param name="AppId">
-    ''' </param>
-    ''' <param name="UserId">
-    ''' </param>
-    ''' <param name="Password">
-    ''' </param>
-    ''' <returns></returns>
-    ''' <remarks></remarks>
     ''' <summary> Hello
     ''' <para>   creates the salt without a password, for a user whose account is Anonymus
     ''' </para>
@@ -206,6 +190,22 @@ Public Class WebService : Inherits System.Web.Services.WebService
     Public Sub Trace(ByVal PassId As String, ByVal AppId As String, ByVal DirName As String, ByVal Args As String)
         If IsAuthenticated(PassId) Then Log("WebService.Trace." & AppId & "." & DirName, Args)
     End Sub
+    ''' <summary> HelloYou
+    ''' <para> checks the password of valid User and returns the Salt ( = Authentication code)
+    ''' </para>
+    ''' <para>   when User is not known or password incorrect returns String.Empty
+    ''' </para>
+    ''' <para>Every WebService after need the PassId when the User is already authenticated
+    ''' </para>
+    ''' </summary>
+    ''' <param name="AppId">
+    ''' </param>
+    ''' <param name="UserId">
+    ''' </param>
+    ''' <param name="Password">
+    ''' </param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
     <WebMethod(Description:="Get full Authentication argument")> _
     Public Function HelloYou(ByVal AppId As String, ByVal UserId As String, ByVal Password As String) As String
         If CheckUserLogin(AppId, UserId, Password, True) Then
