@@ -178,7 +178,10 @@ Public Class Remoting012TcpTests
         Assert.Equal(TcpResultTypes.Ok, Anna.Server.Login(Ghost).Type)
         Assert.True(Anna.GetIdentities().Contains(Ghost.Name))
         ' The server's watcher cleans up every 30 seconds.
-        Assert.True(WaitUntil(Function() Not Anna.GetIdentities().Contains(Ghost.Name), 45))
+        Assert.True(WaitUntil(Function()
+                                  Dim Names = Anna.GetIdentities()
+                                  Return Names IsNot Nothing AndAlso Not Names.Contains(Ghost.Name)
+                              End Function, 45))
         Assert.True(Anna.GetIdentities().Contains(Anna.UserName))
     End Sub
 
