@@ -1,4 +1,4 @@
-Imports System.ComponentModel
+﻿Imports System.ComponentModel
 Imports System.Collections.ObjectModel
 Imports System.Windows.Forms
 Imports cc.NorlaRix.Control.Bar
@@ -66,6 +66,12 @@ Namespace Standard
         End Sub
 
         Public Event SelectedItemChanged(ByVal sender As Object, ByVal e As ListViewItemEventArgs)
+
+        ''' <summary>
+        ''' The layout store of the host (e.g. the scheduler's); Nothing uses the application's.
+        ''' </summary>
+        <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
+        Public Property LayoutMaster() As Global.cc.NorlaRix.Control.LayoutMaster
 
         Private mStates As ItemsEditorStates
         <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
@@ -650,7 +656,7 @@ Namespace Standard
         Public Sub SetLayout(ByVal LayoutName As String) Implements ILayoutControl.SetLayout
 
             Me.IsEnableLayout = True
-            SetLayout(cc.My.LayoutMaster.RegistrySettingBag(LayoutName))
+            SetLayout(If(LayoutMaster, cc.My.LayoutMaster).RegistrySettingBag(LayoutName))
             mLayoutName = LayoutName
 
         End Sub
@@ -748,7 +754,8 @@ Namespace Standard
         ''' </summary>
         Public Sub SaveLayout() Implements ILayoutControl.SaveLayout
             If mLayoutName <> "" AndAlso Application.Name <> String.Empty Then
-                cc.My.LayoutMaster.RegistrySettingBag(LayoutName) = GetLayout()
+                Dim a As Global.cc.NorlaRix.Control.LayoutMaster = If(LayoutMaster, cc.My.LayoutMaster)
+                a.RegistrySettingBag(LayoutName) = GetLayout()
             End If
         End Sub
 

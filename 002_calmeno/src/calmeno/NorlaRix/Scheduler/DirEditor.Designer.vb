@@ -1,4 +1,4 @@
-Namespace calmeno.NorlaRix.Scheduler
+Namespace cc.NorlaRix.Scheduler
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DirEditor
     Inherits System.Windows.Forms.UserControl

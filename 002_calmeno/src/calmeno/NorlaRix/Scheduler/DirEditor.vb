@@ -1,8 +1,8 @@
-Imports calmeno.NorlaRix
-Imports calmeno.NorlaRix.Data
-Imports calmeno.NorlaRix.Text.Texts
+Imports cc.NorlaRix
+Imports cc.NorlaRix.Data
+Imports cc.NorlaRix.Text.Texts
 
-Namespace calmeno.NorlaRix.Scheduler
+Namespace cc.NorlaRix.Scheduler
 ''' <summary>
 ''' Panel listing the child entries of Box by their "SourceDir" value; raises Changed after each
 ''' add, edit or delete.

@@ -133,7 +133,7 @@ Partial Class TasksEditor
         '
         Me.bStart.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.bStart.Enabled = False
-        Me.bStart.Image = My.Resources.Resources.StartTask24
+        Me.bStart.Image = Global.My.Resources.Resources.StartTask24
         Me.bStart.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.bStart.Name = "bStart"
         Me.bStart.Size = New System.Drawing.Size(28, 28)
@@ -143,7 +143,7 @@ Partial Class TasksEditor
         '
         Me.bStop.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.bStop.Enabled = False
-        Me.bStop.Image = My.Resources.Resources.StopTask24
+        Me.bStop.Image = Global.My.Resources.Resources.StopTask24
         Me.bStop.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.bStop.Name = "bStop"
         Me.bStop.Size = New System.Drawing.Size(28, 28)
