@@ -26,6 +26,39 @@ Module Ui
         Return Seen
     End Function
 
+    ''' <summary>
+    ''' Runs Action; each modal form of type T that it opens is handed once to Work, as the user's part.
+    ''' Work runs from the form's message queue, not inside the timer, so the timer still ticks for
+    ''' boxes that Work opens.
+    ''' </summary>
+    Sub WorkDialogs(Of T As Form)(Action As Action, Work As Action(Of T))
+        Dim Done As New List(Of Form)
+        Dim Failed As Exception = Nothing
+        Dim Timer As New Timer With {.Interval = 150}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F In Application.OpenForms.OfType(Of T).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not Done.Contains(x)).ToList
+                                       Done.Add(F)
+                                       Dim Form = F
+                                       F.BeginInvoke(Sub()
+                                                         Try
+                                                             Work(Form)
+                                                         Catch ex As Exception
+                                                             Failed = ex
+                                                             Form.DialogResult = DialogResult.Abort
+                                                         End Try
+                                                     End Sub)
+                                   Next
+                               End Sub
+        Timer.Start()
+        Try
+            Action()
+        Finally
+            Timer.Stop()
+            Timer.Dispose()
+            If Failed IsNot Nothing Then Throw New Exception("in the dialog: " & Failed.ToString, Failed)
+        End Try
+    End Sub
+
     ''' <summary>A new empty folder under the temp folder.</summary>
     Function NewTempDir(Name As String) As String
         Dim D = Path.Combine(Path.GetTempPath, "nrx-tests", Name & "-" & Guid.NewGuid.ToString("N").Substring(0, 8))

@@ -322,6 +322,8 @@ Namespace NorlaRix.Data
             Try
                 If Exists Then
                     Dim LongName As String = Me.LongName
+                    ' Off Windows the desktop's opener (xdg-open) shows the folder.
+                    If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & DirectoryInfo.FullName & """") : Exit Sub
                     ' Quoting passes a path containing spaces to Explorer as a single argument.
                     If Not LongName.StartsWith("""") Then LongName = """" & LongName & """"
                     Shell("Explorer.exe " & LongName, AppWinStyle.NormalFocus)

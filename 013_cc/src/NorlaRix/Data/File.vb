@@ -1977,7 +1977,12 @@ Namespace NorlaRix.Data
                         Info.Verb = "runas"
                     End If
                     cc.Do.CursorWait()
-                    Run = Process.Start(Info)
+                    Try
+                        Run = Process.Start(Info)
+                    Catch ex As Exception When Environment.OSVersion.Platform = PlatformID.Unix AndAlso Info.UseShellExecute
+                        ' Mono hands no document to the desktop's opener itself.
+                        Run = Process.Start("xdg-open", """" & FileInfo.FullName & """")
+                    End Try
                     cc.Do.CursorReset()
                     Return Run
                 End If

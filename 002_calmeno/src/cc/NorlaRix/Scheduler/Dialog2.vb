@@ -22,8 +22,8 @@ Friend Class Dialog2
         For Each Key As String In New String() {"SMTP", "SenderAddress", "UserId", "Password", "WebService"}
             Controls.Add(New Label With {.Text = Key, .Left = 12, .Top = Top + 3, .Width = 100})
             a = New TextBox With {.Name = Key, .Left = 116, .Top = Top, .Width = 260}
-            If Key = "Password" Then
-                a.UseSystemPasswordChar = True
+            a.UseSystemPasswordChar = Key = "Password"
+            If Key = "UserId" OrElse Key = "Password" Then
                 a.Text = Box.CryptedValue(Key, New Guid("{00000000-0000-0000-0000-000000000000}").ToString)
             Else
                 a.Text = Box.TextValue(Key)
@@ -40,7 +40,7 @@ Friend Class Dialog2
         Fill = ShowDialog()
         If Fill = Windows.Forms.DialogResult.OK Then
             For Each Key As String In Fields.Keys
-                If Key = "Password" Then
+                If Key = "UserId" OrElse Key = "Password" Then
                     Box.CryptedValue(Key, New Guid("{00000000-0000-0000-0000-000000000000}").ToString) = Fields(Key).Text
                 Else
                     Box.TextValue(Key) = Fields(Key).Text

@@ -1,13 +1,13 @@
 Namespace cc.NorlaRix.Scheduler
 ''' <summary>
 ''' NorlaRix.Scheduler.Editor.exe: a window with the service panel and the task list of the
-''' scheduler in the program's folder (or the folder given on the command line).
+''' scheduler in the program's folder, where the service keeps its settings.
 ''' </summary>
 Friend Class EditorForm
     Inherits System.Windows.Forms.Form
 
     <STAThread()> _
-    Shared Sub Main(ByVal Args As String())
+    Shared Sub Main()
         Dim Form As New EditorForm
         Dim Tasks As New TasksEditor
         Dim Service As New cc.NorlaRix.Win.WinService.ServiceEditor
@@ -20,7 +20,7 @@ Friend Class EditorForm
         Form.Controls.Add(Tasks)
         Form.Controls.Add(Service)
         Service.Fill("NorlaRix.WinService")
-        If Args.Length > 0 Then Tasks.Fill(New Data.Dir(Args(0))) Else Tasks.Fill()
+        Tasks.Fill()
         System.Windows.Forms.Application.Run(Form)
     End Sub
 End Class

@@ -371,7 +371,7 @@ Public Class TasksEditor
     Private WithEvents BackupMaster As cc.NorlaRix.Backup.BackupMaster
     Private OnTaskExecution As Boolean
     Private Break As Boolean
-    Private CryptKey As String = "<CONFIG_CRYPTO_KEY>"
+    Friend Shared CryptKey As String = "<CONFIG_CRYPTO_KEY>"
     ''' <summary>
     ''' The task runs on the UI thread, and this sub returns only after DoBackup or DoExecution
     ''' does. While it runs, OnTaskExecution keeps Start off and Stop on whenever the selection
