@@ -212,7 +212,7 @@ Class ExampleRichTextMenu
 End Class
 
 ''' <summary>The host's data of the list editor: a level of named entries, each with the next level in Items.</summary>
-Class ExampleEntries
+Public Class ExampleEntries
     Inherits List(Of ITreeClnItem)
     Implements ITreeCln
     Public Property ActiveItem As ITreeClnItem Implements ITreeCln.ActiveItem
@@ -261,7 +261,7 @@ Class ExampleEntries
     End Function
 End Class
 
-Class ExampleEntry
+Public Class ExampleEntry
     Implements ITreeClnItem
     Sub New(Text As String, ParamArray SubTexts As String())
         Me.Text = Text

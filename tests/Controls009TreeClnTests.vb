@@ -1,89 +1,13 @@
 Imports cc.NorlaRix.Control.TreeCln
 Imports cc.NorlaRix.Control.UnDo
 
-''' <summary>The host's data of the list editor: a level of named entries, each with the next level in Items.</summary>
-Public Class Host009Entries
-    Inherits List(Of ITreeClnItem)
-    Implements ITreeCln
-    Public Property ActiveItem As ITreeClnItem Implements ITreeCln.ActiveItem
-    Default Public ReadOnly Property ById(IdNum As Long) As ITreeClnItem Implements ITreeCln.Item
-        Get
-            Return MyBase.Item(CInt(IdNum))
-        End Get
-    End Property
-    Private ReadOnly Property CountOf As Integer Implements ITreeCln.Count
-        Get
-            Return Count
-        End Get
-    End Property
-    Public ReadOnly Property IsEmpty As Boolean Implements ITreeCln.IsEmpty
-        Get
-            Return Count = 0
-        End Get
-    End Property
-    Private Function AddNew() As ITreeClnItem Implements ITreeCln.Add
-        Dim Entry As New Host009Entry("")
-        Add(Entry)
-        Return Entry
-    End Function
-    Public Function Paste(Item As ITreeClnItem) As ITreeClnItem Implements ITreeCln.Paste
-        Add(Item)
-        Return Item
-    End Function
-    Private Sub RemoveItem(Item As ITreeClnItem) Implements ITreeCln.Remove
-        Remove(Item)
-    End Sub
-    Public Sub MoveUp(Index As Integer) Implements ITreeCln.MoveUp
-        Dim Entry = MyBase.Item(Index)
-        RemoveAt(Index)
-        Insert(Index - 1, Entry)
-    End Sub
-    Public Sub MoveDown(Index As Integer) Implements ITreeCln.MoveDown
-        Dim Entry = MyBase.Item(Index)
-        RemoveAt(Index)
-        Insert(Index + 1, Entry)
-    End Sub
-    Private Function AsArray() As ITreeClnItem() Implements ITreeCln.ToArray
-        Return ToArray()
-    End Function
-    Private Function Enumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return GetEnumerator()
-    End Function
-    Public Function Texts() As String
-        Return String.Join(",", Me.Select(Function(e) e.Text))
-    End Function
-End Class
-
-Public Class Host009Entry
-    Implements ITreeClnItem
-    Public Sub New(Text As String, ParamArray SubTexts As String())
-        Me.Text = Text
-        For Each S In SubTexts
-            Items.Add(New Host009Entry(S))
-        Next
-    End Sub
-    Public Property Text As String Implements ITreeClnItem.Text
-    Public ReadOnly Property Items As New Host009Entries
-    Private ReadOnly Property SubItems As ITreeCln Implements ITreeClnItem.Items
-        Get
-            Return Items
-        End Get
-    End Property
-    Public Function Clone() As ITreeClnItem Implements ITreeClnItem.Clone
-        Return New Host009Entry(Text, Items.Select(Function(e) e.Text).ToArray)
-    End Function
-    Public Overrides Function ToString() As String
-        Return Text
-    End Function
-End Class
-
 ''' <summary>009: the multi-level list editor and the undo service, shown under Xvfb.</summary>
 <Collection("Windows")>
 Public Class Controls009TreeClnTests
 
     Private Host As System.Windows.Forms.Form
     Private Editor As TreeClnsEditor
-    Private Data As Host009Entries
+    Private Data As Examples.ExampleEntries
 
     Private Sub Open()
         Licensed()
@@ -91,9 +15,13 @@ Public Class Controls009TreeClnTests
         Editor = New TreeClnsEditor With {.Dock = DockStyle.Fill, .NewEntryText = "<new>", .CanReorder = True}
         Host.Controls.Add(Editor)
         Host.Show()
-        Data = New Host009Entries From {New Host009Entry("Fruit", "Apple", "Pear"), New Host009Entry("Veg", "Leek")}
+        Data = New Examples.ExampleEntries From {New Examples.ExampleEntry("Fruit", "Apple", "Pear"), New Examples.ExampleEntry("Veg", "Leek")}
         Editor.Fill(Data)
     End Sub
+
+    Private Shared Function Texts(Entries As Examples.ExampleEntries) As String
+        Return String.Join(",", Entries.Select(Function(e) e.Text))
+    End Function
 
     Private Shared Function Rows(Panel As ValuePanel) As String
         Return String.Join(",", Panel.ListBox1.Items.Cast(Of Object).Select(Function(o) o.ToString))
@@ -120,15 +48,15 @@ Public Class Controls009TreeClnTests
         Assert.Equal("<new>,Fruit,Veg", Rows(Top))
 
         Enter(Top, 0, "Nuts")
-        Assert.Equal("Fruit,Veg,Nuts", Data.Texts)
+        Assert.Equal("Fruit,Veg,Nuts", Texts(Data))
         Assert.Equal("<new>,Fruit,Veg,Nuts", Rows(Top))
         Enter(Top, 2, "Vegetables")
-        Assert.Equal("Fruit,Vegetables,Nuts", Data.Texts)
+        Assert.Equal("Fruit,Vegetables,Nuts", Texts(Data))
         Assert.True(Changes > 0)
 
         Pick(Top, 3)
         Top.ButtonUp.PerformClick()
-        Assert.Equal("Fruit,Nuts,Vegetables", Data.Texts)
+        Assert.Equal("Fruit,Nuts,Vegetables", Texts(Data))
         Assert.Equal("<new>,Fruit,Nuts,Vegetables", Rows(Top))
 
         Pick(Top, 1)
@@ -136,16 +64,16 @@ Public Class Controls009TreeClnTests
         Assert.True(Top.ButtonPaste.Enabled)
         Top.Parent.Expand()
         Top.ButtonPaste.PerformClick()
-        Assert.Equal("Fruit,Nuts,Vegetables,Fruit", Data.Texts)
-        Assert.Equal("Apple,Pear", DirectCast(Data(3), Host009Entry).Items.Texts)
+        Assert.Equal("Fruit,Nuts,Vegetables,Fruit", Texts(Data))
+        Assert.Equal("Apple,Pear", Texts(DirectCast(Data(3), Examples.ExampleEntry).Items))
         Assert.NotSame(Data(0), Data(3))
 
         Pick(Top, 2)
         Assert.Empty(AnswerDialogs(Sub() Top.ButtonDelete.PerformClick()))
-        Assert.Equal("Fruit,Vegetables,Fruit", Data.Texts)
+        Assert.Equal("Fruit,Vegetables,Fruit", Texts(Data))
         Pick(Top, 1)
         Assert.Single(AnswerDialogs(Sub() Top.ButtonDelete.PerformClick(), DialogResult.Yes))
-        Assert.Equal("Vegetables,Fruit", Data.Texts)
+        Assert.Equal("Vegetables,Fruit", Texts(Data))
         Host.Close()
     End Sub
 
@@ -164,7 +92,7 @@ Public Class Controls009TreeClnTests
         Assert.Same(Level1, Editor.ExpandedEditor)
         Assert.Equal("<new>,Apple,Pear", Rows(Level1.ValuePanel1))
         Enter(Level1.ValuePanel1, 0, "Plum")
-        Assert.Equal("Apple,Pear,Plum", DirectCast(Data(0), Host009Entry).Items.Texts)
+        Assert.Equal("Apple,Pear,Plum", Texts(DirectCast(Data(0), Examples.ExampleEntry).Items))
 
         Level0.Expand()
         Assert.True(Level0.IsExpanded)
@@ -180,7 +108,7 @@ Public Class Controls009TreeClnTests
         Editor = New TreeClnsEditor With {.Dock = DockStyle.Fill, .NewEntryText = "<new>"}
         Host.Controls.Add(Editor)
         Host.Show()
-        Editor.Fill(New Host009Entries)
+        Editor.Fill(New Examples.ExampleEntries)
         Editor.TreeClnEditors(1).Expand()
         Assert.False(Editor.TreeClnEditors(1).IsExpanded)
         Assert.Same(Editor.TreeClnEditors(0), Editor.ExpandedEditor)

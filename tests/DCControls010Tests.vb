@@ -4,41 +4,6 @@ Imports cc.NorlaRix.Control
 <Collection("Windows")>
 Public Class DCControls010Tests
 
-    ''' <summary>
-    ''' Runs Action; each modal form of type T that it opens is handed once to Work, as the user's part.
-    ''' Work runs from the form's message queue, not inside the timer, so the timer still ticks for
-    ''' boxes that Work opens.
-    ''' </summary>
-    Shared Sub WorkDialogs(Of T As System.Windows.Forms.Form)(Action As Action, Work As Action(Of T))
-        Dim Done As New List(Of System.Windows.Forms.Form)
-        Dim Failed As Exception = Nothing
-        Dim Timer As New Timer With {.Interval = 150}
-        AddHandler Timer.Tick, Sub()
-                                   For Each F In Application.OpenForms.OfType(Of T).ToList
-                                       If F.Modal AndAlso F.Visible AndAlso Not Done.Contains(F) Then
-                                           Done.Add(F)
-                                           Dim Form = F
-                                           F.BeginInvoke(Sub()
-                                                             Try
-                                                                 Work(Form)
-                                                             Catch ex As Exception
-                                                                 Failed = ex
-                                                                 Form.DialogResult = DialogResult.Abort
-                                                             End Try
-                                                         End Sub)
-                                       End If
-                                   Next
-                               End Sub
-        Timer.Start()
-        Try
-            Action()
-        Finally
-            Timer.Stop()
-            Timer.Dispose()
-            If Failed IsNot Nothing Then Throw New Exception("in the dialog: " & Failed.ToString, Failed)
-        End Try
-    End Sub
-
     ''' <summary>The small button of a DotNetBar input control that shows Caption.</summary>
     Shared Function InputButton(Control As System.Windows.Forms.Control, Caption As String) As Button
         For Each C As System.Windows.Forms.Control In Control.Controls

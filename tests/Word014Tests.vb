@@ -121,7 +121,7 @@ Public Class Word014Tests
         Dim Form As New SimpleWordEditorForm
         Form.Fill()
         Form.TxtValue = "Hello"
-        DCControls010Tests.WorkDialogs(Of SimpleWordEditorForm)(
+        WorkDialogs(Of SimpleWordEditorForm)(
             Sub() Assert.Equal(DialogResult.OK, Form.ShowDialog()),
             Sub(D)
                 D.SimpleWordEditor.TextControl.Select(5, 0)
@@ -161,7 +161,7 @@ Public Class Word014Tests
     Sub ToolbarOpensTheBigEditorAndTakesTheTextBack()
         Dim Editor = NewSimpleEditor()
         Editor.RtfValue = "{\rtf1\ansi Short \b note\b0}"
-        DCControls010Tests.WorkDialogs(Of WordEditorForm)(
+        WorkDialogs(Of WordEditorForm)(
             Sub() Editor.Toolbar.bWordEditor.PerformClick(),
             Sub(D)
                 Assert.Equal("Short note", D.TxtValue)
@@ -232,7 +232,7 @@ Public Class Word014Tests
         Assert.Equal({"Reminder"}, Names())
         Dim English = cc.World.LanguageIds.English, German = cc.World.LanguageIds.German
 
-        DCControls010Tests.WorkDialogs(Of MailTextForm)(
+        WorkDialogs(Of MailTextForm)(
             Sub() Tree.ToolBar.Items("bNew").RaiseClick(),
             Sub(D)
                 Find(Of TextControl)(D, "txSubjectEnglish").TextBox.Text = "Hello"
@@ -248,7 +248,7 @@ Public Class Word014Tests
         Assert.Equal({"Reminder", "Welcome"}, Names())
 
         Tree.SelectedNode = Tree.RootNode.Nodes(1)
-        DCControls010Tests.WorkDialogs(Of MailTextForm)(
+        WorkDialogs(Of MailTextForm)(
             Sub() Tree.ToolBar.Items("bEdit").RaiseClick(),
             Sub(D)
                 Assert.Equal("Hello", Find(Of TextControl)(D, "txSubjectEnglish").Value)
