@@ -50,37 +50,6 @@ Public Class AI007Tests
         GetType(System.Windows.Forms.Control).GetMethod(Handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Control, {e})
     End Sub
 
-    ''' <summary>
-    ''' Runs Action; each modal form of type T that it opens is handed once to Work (from the form's own
-    ''' message loop), as the user's part.
-    ''' </summary>
-    Shared Sub WorkDialogs(Of T As Form)(Action As Action, Work As Action(Of T))
-        Dim Done As New List(Of Form)
-        Dim Failed As Exception = Nothing
-        Dim Timer As New Timer With {.Interval = 150}
-        AddHandler Timer.Tick, Sub()
-                                   For Each F In Application.OpenForms.OfType(Of T).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not Done.Contains(x)).ToList
-                                       Done.Add(F)
-                                       Dim Form = F
-                                       F.BeginInvoke(Sub()
-                                                         Try
-                                                             Work(Form)
-                                                         Catch ex As Exception
-                                                             Failed = ex
-                                                             Form.DialogResult = DialogResult.Abort
-                                                         End Try
-                                                     End Sub)
-                                   Next
-                               End Sub
-        Timer.Start()
-        Try
-            Action()
-        Finally
-            Timer.Dispose()
-        End Try
-        If Failed IsNot Nothing Then Throw New Exception("in the dialog: " & Failed.ToString, Failed)
-    End Sub
-
     ''' <summary>The Index-th button of a panel of templates or profiles.</summary>
     Shared Function Item(Panel As DevComponents.DotNetBar.ItemPanel, Index As Integer) As DevComponents.DotNetBar.ButtonItem
         Return DirectCast(Panel.Items(Index), DevComponents.DotNetBar.ButtonItem)
@@ -360,6 +329,18 @@ Public Class AI007Tests
         WaitFor(Function() AI.Context.ChatEntrys.Count = 1)
         Assert.Empty(Chat.Controls.OfType(Of DCCircularProgress))
         Assert.Contains("gpt-3.5-turbo-0613", Chat.lbModel.Text)
+        Close(AI)
+    End Sub
+
+    <Fact>
+    Sub LicenseCheckIsRefusedByTheLicenseServerAndShownSo()
+        Dim AI = Open(NewTempDir("ai007-license"))
+        Raise(AI.ProfileSelector.lbLicense, "OnClick", EventArgs.Empty)
+        Dim Editor = AI.ProfileSelector.AILicenseEditor
+        Editor.bCheck.PerformClick()
+        Assert.Contains(cc.To.Language("Der Lizenzserver hat die Aktivierung abgelehnt", "Il server delle licenze ha rifiutato l'attivazione", "The license server refused the activation"), Editor.lbText.Text)
+        Assert.Contains(AI.Context.AILicense.BaseCode, Editor.lbText.Text)
+        Assert.False(AI.Context.AILicense.IsBaseEnabled)
         Close(AI)
     End Sub
 

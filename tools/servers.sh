@@ -5,7 +5,8 @@
 #   chat completions 8089 (stubs/ChatServer, built with the solution)
 #   web services 8012 (stubs/WebServiceHost running 012's WebService.asmx from $STATE/web/root, bin/ taken
 #   from tests/bin/Debug; the data of an AppId lies in $STATE/web/root/<AppId>)
-#   and the refusing licence service stand-in NorlaRix.LicenseService.asmx (stubs/LicenseService) beside it
+#   and the refusing licence service stand-ins NorlaRix.LicenseService.asmx and NorlaRix.Exchanger.asmx
+#   (stubs/LicenseService) beside it
 #   and the backup service stand-in NorlaRix.JALMETO.Backup.asmx (stubs/BackupService)
 # Mail: any user name with the password test123; mail to <name>@localhost is read back as POP3 user <name>.
 # All state (mailboxes, self-signed cert.pem, logs) is under $STATE. The servers are shared: start registers
@@ -35,12 +36,12 @@ start_web() {
     [ -f "$STATE/web.pid" ] && kill "$(cat "$STATE/web.pid")" 2>/dev/null; rm -f "$STATE/web.pid"
     for i in $(seq 50); do up $WEB_PORT || break; sleep 0.1; done
     # The service's page and Web.config, with the tests' licence module (tests/WebServiceLicence.vb) added
-    rm -rf "$STATE/web/root/bin" && mkdir -p "$STATE/web/root/bin"
+    rm -rf "$STATE/web/root/bin" "$STATE/web/root/"*.asmx && mkdir -p "$STATE/web/root/bin"
     cp 012_cc/src/cc/NorlaRix/Remoting/Web/WebService.asmx "$STATE/web/root/"
     sed 's|<system.web>|&<httpModules><add name="Licence" type="Tests.WebServiceLicence, NorlaRix.Tests" /></httpModules>|' \
         012_cc/src/cc/NorlaRix/Remoting/Web/Web.config >"$STATE/web/root/Web.config"
     cp tests/bin/Debug/*.dll stubs/WebServiceHost/bin/Debug/WebServiceHost.exe "$STATE/web/root/bin/"
-    cp stubs/LicenseService/NorlaRix.LicenseService.asmx "$STATE/web/root/" && cp stubs/LicenseService/bin/Debug/NorlaRix.LicenseService.dll "$STATE/web/root/bin/"   # 011's licence service stand-in
+    cp stubs/LicenseService/*.asmx "$STATE/web/root/" && cp stubs/LicenseService/bin/Debug/NorlaRix.LicenseService.dll "$STATE/web/root/bin/"   # 011's and 007's licence stand-ins
     cp stubs/BackupService/NorlaRix.JALMETO.Backup.asmx "$STATE/web/root/" && cp stubs/BackupService/bin/Debug/NorlaRix.BackupService.dll "$STATE/web/root/bin/"   # 008's backup service stand-in
     MONO_IOMAP=all mono "$STATE/web/root/bin/WebServiceHost.exe" "$STATE/web/root" $WEB_PORT </dev/null >"$STATE/web.log" 2>&1 9>&- &
     echo $! >"$STATE/web.pid"

@@ -4,7 +4,7 @@ Namespace AI
     ''' <summary>
     ''' The licence state of an installation code as the licence server keeps it ("Lic" or "Base"
     ''' box of the code): enabled, users may be activated, valid until. Until a box is read it is
-    ''' the temporary demo licence.
+    ''' the temporary demo licence, or refused when the licence server refused the login.
     ''' </summary>
     Public Class AIBaseLic
         Protected ReadOnly Context As Control.AITextControlContext
@@ -31,6 +31,8 @@ Namespace AI
                 Return [To].Language("Lizenziert bis ", "Licenziato fino al ", "Licensed until ") & ValidTo.ToShortDateString
             ElseIf IsLoaded Then
                 Return [To].Language("Die Lizenz ist nicht freigegeben", "La licenza non è abilitata", "The license is not enabled")
+            ElseIf My.AIMaster.AIWebClient.WebClient.State.ErrState = Remoting.Web.WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile).ErrStates.AuthenticationErr Then
+                Return [To].Language("Der Lizenzserver hat die Aktivierung abgelehnt", "Il server delle licenze ha rifiutato l'attivazione", "The license server refused the activation")
             Else
                 Return [To].Language("Temporäre Demo-Lizenz (nicht aktiviert)", "Licenza demo temporanea (non attivata)", "Temporary demo license (not activated)")
             End If

@@ -21,7 +21,7 @@ Namespace AI
         Public Function CheckBaseLic() As Boolean
             Try
                 Dim StartTime As Date = Now
-                If My.AIMaster.AIWebClient.WebClient.IsAuthenticated() Then
+                If My.AIMaster.AIWebClient.WebClient.Authenticate() Then
                     'Lizenzbaustein
                     Dim LicBox As Data.DataBox = My.AIMaster.AIWebClient.GetBaseBox("Lic", BaseCode)
                     If LicBox IsNot Nothing Then
@@ -75,7 +75,7 @@ Namespace AI
         Public Function CheckBase() As Boolean
             Try
                 Dim StartTime As Date = Now
-                If My.AIMaster.AIWebClient.WebClient.IsAuthenticated() Then
+                If My.AIMaster.AIWebClient.WebClient.Authenticate() Then
                     'Baustein
                     Dim BaseBox As Data.DataBox = My.AIMaster.AIWebClient.GetBaseBox("Base", BaseCode)
                     If BaseBox IsNot Nothing Then

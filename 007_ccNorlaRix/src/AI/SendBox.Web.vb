@@ -6,22 +6,23 @@ Namespace AI
     ''' shared WebClient.
     ''' </summary>
     Public Class AIWebClient
-        Private Url As String = "http://exchanger.example/Exchanger.asmx"
+        Private Url As String = My.Settings.NorlaRix_AI_Exchanger
         Private UserId As String = "YOUR_USER_ID"
         Private AppId As String = "YOUR_APP_ID"
         Private ContextId As String = "AIMaster"
 
-        Friend ReadOnly Property WebClient As WebClient
+        Friend ReadOnly Property WebClient As Remoting.Web.WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile)
             Get
                 ' Built on first access and reused afterwards, so the address and id fields must
                 ' be set before the first call.
                 If mWebClient Is Nothing Then
-                    mWebClient = New WebClient(AppId, Url, ContextId, UserId)
+                    mWebClient = New Remoting.Web.WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile)(Url, AppId, UserId)
+                    mWebClient.AssignProxy(New Remoting.JALMETO.Update.NorlaRixJALMETOUpdate With {.Url = Url})
                 End If
                 Return mWebClient
             End Get
         End Property
-        Private mWebClient As WebClient
+        Private mWebClient As Remoting.Web.WebClient(Of Remoting.JALMETO.Update.WebFileId, Remoting.JALMETO.Update.WebFile)
 
         ''' <summary>
         ''' Example: license "L1" and user "user1" give the cleaned form of "L1+user1" followed by
@@ -48,7 +49,7 @@ Namespace AI
 
             Dim Filename As String = LicenseCode & ".Xml"
 
-            Dim VFile As NorlaRix.Remoting.Web.WebFile
+            Dim VFile As Remoting.JALMETO.Update.WebFile
 
             ' Nothing comes back only when the server returns no file.
             VFile = My.AIMaster.AIWebClient.WebClient.GetWebFile(ServerDirName, Filename)
@@ -122,10 +123,10 @@ Namespace AI
         Friend Function GetFiles(ServerDirName As String, toDir As Data.Dir, FilterText As String) As Data.Files
             Dim result As New Data.Files
 
-            Dim Files As Remoting.Web.WebFileId() = My.AIMaster.AIWebClient.WebClient.GetListing(ServerDirName, FilterText)
+            Dim Files As Remoting.JALMETO.Update.WebFileId() = My.AIMaster.AIWebClient.WebClient.GetContent(ServerDirName, FilterText)
 
             If Has.Items(Files) Then
-                For Each WebFileId As Remoting.Web.WebFileId In Files
+                For Each WebFileId As Remoting.JALMETO.Update.WebFileId In Files
 
                     Dim F As Data.File = toDir.File(WebFileId.Id)
 
@@ -148,7 +149,7 @@ Namespace AI
         Public Function IsAuthenticated() As Boolean
             Dim result As Boolean
             Try
-                result = WebClient.IsAuthenticated()
+                result = WebClient.Authenticate()
             Catch ex As Exception
                 Call [Do].Msg(ex)
                 Return False

@@ -25,14 +25,16 @@ Namespace My
         End Function
 
         ''' <summary>
-        ''' The licence server's client: AI.AIWebClient (AI/SendBox.Web.vb), which stays out of the
-        ''' build until 012's web client builds; until then there is none and the licence check fails.
+        ''' The licence server's client (AI/SendBox.Web.vb), made on first use; its address is the
+        ''' setting NorlaRix_AI_Exchanger.
         ''' </summary>
-        Public ReadOnly Property AIWebClient As Object
+        Public ReadOnly Property AIWebClient As AI.AIWebClient
             Get
-                Return Nothing
+                If mAIWebClient Is Nothing Then mAIWebClient = New AI.AIWebClient
+                Return mAIWebClient
             End Get
         End Property
+        Private mAIWebClient As AI.AIWebClient
 
         ''' <summary>
         ''' Profiles (*.aipt) or chat templates (*.aict).

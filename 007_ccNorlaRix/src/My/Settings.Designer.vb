@@ -43,6 +43,20 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        '''<summary>
+        '''The exchange web service of the licence activation (AI.AIWebClient); here the refusing
+        '''licence stand-in of tools/servers.sh.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8012/NorlaRix.Exchanger.asmx")>  _
+        Public ReadOnly Property NorlaRix_AI_Exchanger() As String
+            Get
+                Return CType(Me("NorlaRix_AI_Exchanger"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -77,7 +77,7 @@ Public Class WebClient(Of WebFileId, WebFile)
     End Property
 
 
-    Friend Function Authenticate() As Boolean
+    Public Function Authenticate() As Boolean
         If Not State.IsAuthenticated Then
             Return Authenticate(WS)
         Else
@@ -558,6 +558,19 @@ Public Class WebClient(Of WebFileId, WebFile)
             State.Ex = ex
             State.ErrState = ErrStates.GetUpdateItemsErr
             Log("GetContent", "Get directory content", "Error: " & ex.Message)
+        End Try
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The server's file FileName of DirName with its content; Nothing when not authenticated or on error.
+    ''' </summary>
+    Public Function GetWebFile(DirName As String, FileName As String) As WebFile
+        Try
+            If Authenticate() Then Return WS.GetWebFile(PassId, DirName, WebFileIdOf(FileName, Nothing, 0))
+        Catch ex As Exception
+            State.Ex = ex
+            State.ErrState = ErrStates.GetUpdateItemsErr
         End Try
         Return Nothing
     End Function
