@@ -524,20 +524,42 @@ Namespace DevComponents.DotNetBar.Controls
         End Sub
     End Class
 
+    ''' <summary>The grey WatermarkText of a text box, shown while the box is blank (IsBlank) and not focused.</summary>
+    Friend Class Watermark
+        Inherits Label
+
+        Private ReadOnly Box As TextBoxBase
+        Private ReadOnly IsBlank As Func(Of Boolean)
+
+        Public Sub New(ByVal Box As TextBoxBase, ByVal IsBlank As Func(Of Boolean))
+            Me.Box = Box
+            Me.IsBlank = IsBlank
+            ForeColor = SystemColors.GrayText
+            BackColor = Color.Transparent
+            AutoSize = False
+            Dock = DockStyle.Fill
+            Visible = False
+            AddHandler Click, Sub() Box.Focus()
+            AddHandler Box.TextChanged, Sub() ShowOrHide()
+            AddHandler Box.GotFocus, Sub() ShowOrHide()
+            AddHandler Box.LostFocus, Sub() ShowOrHide()
+            Box.Controls.Add(Me)
+        End Sub
+
+        Public Sub ShowOrHide()
+            Visible = Text <> "" AndAlso IsBlank() AndAlso Not Box.Focused
+            Font = Box.Font
+        End Sub
+    End Class
+
     ''' <summary>A text box: WatermarkText shows grey while the box is empty and not focused.</summary>
     Public Class TextBoxX
         Inherits TextBox
 
-        Private ReadOnly mWatermark As New Label()
+        Private ReadOnly mWatermark As Watermark
 
         Public Sub New()
-            mWatermark.ForeColor = SystemColors.GrayText
-            mWatermark.BackColor = Color.Transparent
-            mWatermark.AutoSize = False
-            mWatermark.Dock = DockStyle.Fill
-            mWatermark.Visible = False
-            AddHandler mWatermark.Click, Sub() Focus()
-            Controls.Add(mWatermark)
+            mWatermark = New Watermark(Me, Function() TextLength = 0)
         End Sub
 
         Public ReadOnly Property Border As New ElementStyle
@@ -550,30 +572,9 @@ Namespace DevComponents.DotNetBar.Controls
             End Get
             Set(ByVal value As String)
                 mWatermark.Text = value
-                ShowWatermark()
+                mWatermark.ShowOrHide()
             End Set
         End Property
-
-        Private Sub ShowWatermark()
-            If mWatermark Is Nothing Then Return ' not yet made while the base constructor runs
-            mWatermark.Visible = mWatermark.Text <> "" AndAlso TextLength = 0 AndAlso Not Focused
-            mWatermark.Font = Font
-        End Sub
-
-        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
-            MyBase.OnTextChanged(e)
-            ShowWatermark()
-        End Sub
-
-        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-            MyBase.OnGotFocus(e)
-            ShowWatermark()
-        End Sub
-
-        Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-            MyBase.OnLostFocus(e)
-            ShowWatermark()
-        End Sub
 
         Protected Overrides Sub OnBackColorChanged(ByVal e As EventArgs)
             MyBase.OnBackColorChanged(e)
@@ -625,15 +626,10 @@ Namespace DevComponents.DotNetBar.Controls
     Public Class MaskedTextBoxAdv
         Inherits MaskedTextBox
 
-        Private ReadOnly mWatermark As New Label()
+        Private ReadOnly mWatermark As Watermark
 
         Public Sub New()
-            mWatermark.ForeColor = SystemColors.GrayText
-            mWatermark.BackColor = Color.Transparent
-            mWatermark.Dock = DockStyle.Fill
-            mWatermark.Visible = False
-            AddHandler mWatermark.Click, Sub() Focus()
-            Controls.Add(mWatermark)
+            mWatermark = New Watermark(Me, Function() Not MaskCompleted AndAlso TextLength = 0)
         End Sub
 
         Public ReadOnly Property BackgroundStyle As New ElementStyle
@@ -645,30 +641,9 @@ Namespace DevComponents.DotNetBar.Controls
             End Get
             Set(ByVal value As String)
                 mWatermark.Text = value
-                ShowWatermark()
+                mWatermark.ShowOrHide()
             End Set
         End Property
-
-        Private Sub ShowWatermark()
-            If mWatermark Is Nothing Then Return ' not yet made while the base constructor runs
-            mWatermark.Visible = mWatermark.Text <> "" AndAlso Not MaskCompleted AndAlso TextLength = 0 AndAlso Not Focused
-            mWatermark.Font = Font
-        End Sub
-
-        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
-            MyBase.OnTextChanged(e)
-            ShowWatermark()
-        End Sub
-
-        Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-            MyBase.OnGotFocus(e)
-            ShowWatermark()
-        End Sub
-
-        Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-            MyBase.OnLostFocus(e)
-            ShowWatermark()
-        End Sub
     End Class
 
     ''' <summary>A data grid view.</summary>
