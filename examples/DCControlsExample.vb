@@ -224,7 +224,7 @@ Class ExampleWork
 End Class
 
 ''' <summary>The host's ribbon page of the menu model.</summary>
-Class ExampleRibbonTab
+Public Class ExampleRibbonTab
     Implements Bar.Ribbon.IRibbonTabItem
     ReadOnly mBars As Bar.Ribbon.RibbonBars
     Public Sub New(Name As String)

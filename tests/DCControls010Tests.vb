@@ -415,32 +415,9 @@ Public Class DCControls010Tests
         Host.Close()
     End Sub
 
-    ''' <summary>The host's tab of the menu model: a ribbon page with its bars.</summary>
-    Class RibbonTab
-        Implements Bar.Ribbon.IRibbonTabItem
-        ReadOnly mBars As Bar.Ribbon.RibbonBars
-        Public Sub New(Name As String)
-            Me.Name = Name
-            mBars = New Bar.Ribbon.RibbonBars(Me)
-        End Sub
-        Public ReadOnly Property Name As String Implements Bar.IMenu.Name
-        Public Property Checked As Boolean Implements Bar.IMenu.Checked
-        Public Property BoundItem As Object Implements Bar.IMenu.BoundItem
-        Public ReadOnly Property Bars As Bar.MenuBars Implements Bar.IMenu.Bars
-            Get
-                Return mBars
-            End Get
-        End Property
-        Public ReadOnly Property RibbonBars As Bar.Ribbon.RibbonBars Implements Bar.Ribbon.IRibbonTabItem.RibbonBars
-            Get
-                Return mBars
-            End Get
-        End Property
-    End Class
-
     <Fact>
     Sub RibbonShowsTheMenuModelAndFollowsIt()
-        Dim Tab As New RibbonTab("tabStart")
+        Dim Tab As New Examples.ExampleRibbonTab("tabStart")
         Dim Group As New Bar.Ribbon.RibbonBar("barFile") With {.Text = "File"}
         Tab.RibbonBars.Add(Group)
         Dim Open As New Bar.Ribbon.RibbonBarItem("open") With {.Text = "Open"}
