@@ -4,28 +4,6 @@ Imports cc.NorlaRix.Control
 <Collection("Windows")>
 Public Class Controls009FormTests
 
-    ''' <summary>Runs Action and clicks the accept button of each modal box it opens (as the user's OK).</summary>
-    Shared Function AcceptDialogs(Action As Action) As List(Of String)
-        Dim Seen As New List(Of String)
-        Dim Timer As New Timer With {.Interval = 150}
-        AddHandler Timer.Tick, Sub()
-                                   For Each F In Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList
-                                       If F.Modal AndAlso F.AcceptButton IsNot Nothing Then
-                                           Seen.Add(F.Text)
-                                           F.AcceptButton.PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-        Timer.Start()
-        Try
-            Action()
-        Finally
-            Timer.Stop()
-            Timer.Dispose()
-        End Try
-        Return Seen
-    End Function
-
     Shared Function NewLayoutName(Name As String) As String
         Return "Test009" & Name & Guid.NewGuid.ToString("N").Substring(0, 8)
     End Function

@@ -18,26 +18,6 @@ Public Class Core013ScreensTests
         If cc.NorlaRix.Application.Name = "" Then cc.NorlaRix.Application.Name = "NorlaRixTests"
     End Sub
 
-    ''' <summary>Runs Action; the first modal window it opens gets Work (posted into that window's own
-    ''' loop), every later one is answered OK. Returns the captions.</summary>
-    Shared Function WorkDialog(Action As Action, Work As Action(Of Form)) As List(Of String)
-        Dim Seen As New List(Of Form)
-        Dim Timer As New Timer With {.Interval = 150}
-        AddHandler Timer.Tick, Sub()
-                                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not Seen.Contains(x)).ToList
-                                       Seen.Add(F)
-                                       If Seen.Count = 1 Then F.BeginInvoke(Sub() Work(F)) Else F.DialogResult = DialogResult.OK
-                                   Next
-                               End Sub
-        Timer.Start()
-        Try
-            Action()
-        Finally
-            Timer.Dispose()
-        End Try
-        Return Seen.Select(Function(F) F.Text).ToList
-    End Function
-
     Shared Function Find(Of T As System.Windows.Forms.Control)(Parent As System.Windows.Forms.Control, Name As String) As T
         Return CType(Parent.Controls.Find(Name, True).Single, T)
     End Function

@@ -87,42 +87,7 @@ Public Class License011Tests
 
     ''' <summary>Runs Action; Work gets the first modal form it opens, later ones are answered Cancel.</summary>
     Private Shared Function WorkDialog(Action As Action, Work As Action(Of Form)) As List(Of String)
-        Dim Seen As New List(Of Form)
-        Dim Timer As New Timer With {.Interval = 150}
-        AddHandler Timer.Tick, Sub()
-                                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not Seen.Contains(x)).ToList
-                                       Seen.Add(F)
-                                       If Seen.Count = 1 Then F.BeginInvoke(Sub() Work(F)) Else F.DialogResult = DialogResult.Cancel
-                                   Next
-                               End Sub
-        Timer.Start()
-        Try
-            Action()
-        Finally
-            Timer.Dispose()
-        End Try
-        Return Seen.Select(Function(F) F.Text).ToList
-    End Function
-
-    ''' <summary>Runs Action and clicks the accept button of each modal box it opens (a file dialog's Open).</summary>
-    Private Shared Function AcceptDialogs(Action As Action) As List(Of String)
-        Dim Seen As New List(Of String)
-        Dim Timer As New Timer With {.Interval = 150}
-        AddHandler Timer.Tick, Sub()
-                                   For Each F In Application.OpenForms.Cast(Of Form).ToList
-                                       If F.Modal AndAlso F.AcceptButton IsNot Nothing Then
-                                           Seen.Add(F.Text)
-                                           F.AcceptButton.PerformClick()
-                                       End If
-                                   Next
-                               End Sub
-        Timer.Start()
-        Try
-            Action()
-        Finally
-            Timer.Dispose()
-        End Try
-        Return Seen
+        Return Ui.WorkDialog(Action, Work, DialogResult.Cancel)
     End Function
 
     Private Shared Sub NextPage(W As Design.RegistrationWizard)

@@ -59,6 +59,48 @@ Module Ui
         End Try
     End Sub
 
+    ''' <summary>Runs Action; the first modal window it opens gets Work (posted into that window's own
+    ''' loop), every later one is answered Others. Returns the captions.</summary>
+    Function WorkDialog(Action As Action, Work As Action(Of Form), Optional Others As DialogResult = DialogResult.OK) As List(Of String)
+        Dim Seen As New List(Of Form)
+        Dim Timer As New Timer With {.Interval = 150}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not Seen.Contains(x)).ToList
+                                       Seen.Add(F)
+                                       If Seen.Count = 1 Then F.BeginInvoke(Sub() Work(F)) Else F.DialogResult = Others
+                                   Next
+                               End Sub
+        Timer.Start()
+        Try
+            Action()
+        Finally
+            Timer.Dispose()
+        End Try
+        Return Seen.Select(Function(F) F.Text).ToList
+    End Function
+
+    ''' <summary>Runs Action and clicks the accept button of each modal box it opens (as the user's OK, a file dialog's Open).</summary>
+    Function AcceptDialogs(Action As Action) As List(Of String)
+        Dim Seen As New List(Of String)
+        Dim Timer As New Timer With {.Interval = 150}
+        AddHandler Timer.Tick, Sub()
+                                   For Each F In Application.OpenForms.Cast(Of Form).ToList
+                                       If F.Modal AndAlso F.AcceptButton IsNot Nothing Then
+                                           Seen.Add(F.Text)
+                                           F.AcceptButton.PerformClick()
+                                       End If
+                                   Next
+                               End Sub
+        Timer.Start()
+        Try
+            Action()
+        Finally
+            Timer.Stop()
+            Timer.Dispose()
+        End Try
+        Return Seen
+    End Function
+
     ''' <summary>A new empty folder under the temp folder.</summary>
     Function NewTempDir(Name As String) As String
         Dim D = Path.Combine(Path.GetTempPath, "nrx-tests", Name & "-" & Guid.NewGuid.ToString("N").Substring(0, 8))
