@@ -9,9 +9,14 @@ runner="$(dotnet nuget locals global-packages -l | sed 's/^[^/]*//')xunit.runner
 # Each test class runs in a process of its own (own statics, registry names and windows), with a time limit.
 results=tests/bin/Debug/results
 rm -rf "$results"; mkdir -p "$results"
+display=100   # each class gets a display number of its own: no Xvfb starts on one that the last class's Xvfb still frees
 for class in $(grep -l "<Fact" tests/*.vb | xargs grep -ho "^Public Class [A-Za-z0-9_]*" | awk '{print $3}' | grep "Tests$" | sort -u); do
-    timeout 900 xvfb-run -a mono "$runner" tests/bin/Debug/NorlaRix.Tests.dll -class "Tests.$class" -parallel none -noshadow -xml "$results/$class.xml" ||
-        [ -s "$results/$class.xml" ] || echo "$class: the run ended without results"
+    for try in 1 2; do   # once more when Xvfb gave no display or Mono died unloading the tests' domain
+        display=$((display + 1))
+        timeout 900 xvfb-run -n $display -a mono "$runner" tests/bin/Debug/NorlaRix.Tests.dll -class "Tests.$class" -parallel none -noshadow -xml "$results/$class.xml"
+        [ -s "$results/$class.xml" ] && ! grep -q "Could not open display" "$results/$class.xml" && break
+        echo "$class: the run ended without results or display"
+    done
     [ -s "$results/$class.xml" ] || echo '<assemblies><assembly total="1" failed="1"/></assemblies>' > "$results/$class.xml"
 done
 python3 - "$results" <<'PY'
