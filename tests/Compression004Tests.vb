@@ -75,6 +75,8 @@ Public Class Compression004Tests
         Dim F = Z.File(C, Out)
         Assert.Equal(Disk(Out) & C.Replace("\", "/"), Disk(F))
         Assert.Equal("charlie", F.Content)
+        Assert.Equal(3, Z.ExtractAll(Root("all")).Count)
+        Assert.Equal("charlie", IOFile.ReadAllText(Disk(Root("all")) & C.Replace("\", "/")))
 
         Using A As New System.IO.Compression.ZipArchive(IOFile.Create(Disk(Root) & "/evil.zip"), System.IO.Compression.ZipArchiveMode.Create)
             Using W As New StreamWriter(A.CreateEntry("docs/../../evil.txt").Open) : W.Write("evil") : End Using
@@ -85,6 +87,21 @@ Public Class Compression004Tests
         Assert.Null(Evil.File(Evil.FileLongNames.Single, Out))
         Assert.StartsWith("Entry path leaves the destination folder", Errors.Single)
         Assert.Empty(Directory.GetFiles(Path.GetDirectoryName(Disk(Root)), "evil.txt", SearchOption.AllDirectories))
+    End Sub
+
+    ''' <summary>An entry keeps its file's time, with and without a password, and gives it to the extracted file.</summary>
+    <Fact>
+    Sub ZipFileKeepsTheFilesTimes()
+        Dim Src = Sources("ziptime")
+        Dim Time As New Date(2021, 3, 4, 5, 6, 8)
+        IOFile.SetLastWriteTime(Disk(Src.File("a.txt")), Time)
+        For Each Password In {Nothing, "secret"}
+            Dim Z As New ZipFile(Src.Parent.FileDir & If(Password, "plain") & ".zip") With {.Password = Password}
+            Assert.True(Z.Add(Src.File("a.txt")))
+            Dim Out = Src.Parent(If(Password, "plain"))
+            Assert.Equal("alpha", New ZipFile(Z.LongName) With {.Password = Password}.File("a.txt", Out).Content)
+            Assert.Equal(Time, IOFile.GetLastWriteTime(Disk(Out) & "/a.txt"))
+        Next
     End Sub
 
     <Fact>

@@ -50,6 +50,13 @@ Namespace Xceed.FileSystem
         Friend MustOverride ReadOnly Property Size As Long
         Friend MustOverride Sub WriteTo(ByVal Output As Stream)
 
+        ''' <summary>The time the file was last written; a file in memory is written now.</summary>
+        Friend Overridable ReadOnly Property LastWriteTime As Date
+            Get
+                Return Date.Now
+            End Get
+        End Property
+
         Public Function CopyTo(ByVal Events As ZipEvents, ByVal UserData As Object, ByVal DestinationFolder As AbstractFolder, ByVal ReplaceExistingFiles As Boolean) As AbstractFile
             Dim Items As New List(Of KeyValuePair(Of AbstractFile, AbstractFolder)) From {New KeyValuePair(Of AbstractFile, AbstractFolder)(Me, DestinationFolder)}
             CopyItems(Events, UserData, Items, ReplaceExistingFiles)
@@ -128,6 +135,12 @@ Namespace Xceed.FileSystem
                 Input.CopyTo(Output)
             End Using
         End Sub
+
+        Friend Overrides ReadOnly Property LastWriteTime As Date
+            Get
+                Return IO.File.GetLastWriteTime(mPath)
+            End Get
+        End Property
     End Class
 
     Public Class DiskFolder : Inherits AbstractFolder
@@ -169,6 +182,7 @@ Namespace Xceed.FileSystem
                 Using Output As Stream = IO.File.Create(Target)
                     Source.WriteTo(Output)
                 End Using
+                IO.File.SetLastWriteTime(Target, Source.LastWriteTime)
             Catch
                 ' No half-written file is left behind (e.g. after a wrong zip password).
                 IO.File.Delete(Target)

@@ -2,7 +2,7 @@
 ' not the vendor's library. The archive is listed and written with System.IO.Compression (ZipArchive
 ' in update mode); with a password, SharpZipLib writes it (ZipCrypto). Entries are read with
 ' SharpZipLib, which needs the password of an encrypted one, and their CRC is checked. Entries are named
-' "dir/x" in the zip file and "\dir\x" (FullName) to the callers. Changes made between BeginUpdate and
+' "dir/x" in the zip file and "\dir\x" (FullName) to the callers; each keeps its source file's time. Changes made between BeginUpdate and
 ' EndUpdate are kept in memory and written at the outermost EndUpdate; other changes at once.
 Imports Xceed.Compression
 Imports Xceed.FileSystem
@@ -85,7 +85,7 @@ Namespace Xceed.Zip
             If Not Replace AndAlso Target.Exists Then Throw New IOException("The entry already exists: " & Target.FullName)
             Using Output As New MemoryStream
                 Source.WriteTo(Output)
-                Archive.Put(Target.FullName, Output.ToArray)
+                Archive.Put(Target.FullName, Output.ToArray, Source.LastWriteTime)
             End Using
             Return Target
         End Function
@@ -134,9 +134,10 @@ Namespace Xceed.Zip
                 Dim NewName As String = ZipArchive.Join(mFullName.Substring(0, mFullName.LastIndexOf("\"c) + 1), value)
                 Using Content As New MemoryStream
                     WriteTo(Content)
+                    Dim Time As Date = LastWriteTime
                     Archive.BeginUpdate()
                     Archive.Put(mFullName, Nothing)
-                    Archive.Put(NewName, Content.ToArray)
+                    Archive.Put(NewName, Content.ToArray, Time)
                     Archive.EndUpdate()
                 End Using
                 mFullName = NewName
@@ -157,6 +158,12 @@ Namespace Xceed.Zip
         Friend Overrides Sub WriteTo(ByVal Output As Stream)
             Archive.Extract(mFullName, Output)
         End Sub
+
+        Friend Overrides ReadOnly Property LastWriteTime As Date
+            Get
+                Return Archive.Time(mFullName)
+            End Get
+        End Property
     End Class
 
     Public Class ZipArchive : Inherits ZippedFolder
@@ -164,7 +171,10 @@ Namespace Xceed.Zip
         Private Updates As Integer
         ''' <summary>Entry name to new content; Nothing for a deleted entry.</summary>
         Private ReadOnly Pending As New Dictionary(Of String, Byte())(StringComparer.OrdinalIgnoreCase)
+        ''' <summary>Entry name to the time of its pending content (the source file's).</summary>
+        Private ReadOnly PendingTimes As New Dictionary(Of String, Date)(StringComparer.OrdinalIgnoreCase)
         Private Listed As Dictionary(Of String, Long)
+        Private ListedTimes As Dictionary(Of String, Date)
         Private ListedStamp As String
 
         ''' <summary>Highest and Deflated are the only ones used; both are what is written.</summary>
@@ -217,8 +227,9 @@ Namespace Xceed.Zip
             End Try
         End Sub
 
-        Friend Sub Put(ByVal FullName As String, ByVal Content As Byte())
+        Friend Sub Put(ByVal FullName As String, ByVal Content As Byte(), Optional ByVal Time As Date = Nothing)
             Pending(Key(FullName)) = Content
+            PendingTimes(Key(FullName)) = If(Time = Nothing, Date.Now, Time)
             If Updates = 0 Then Commit()
         End Sub
 
@@ -232,7 +243,9 @@ Namespace Xceed.Zip
                                 Old.Delete()
                             Next
                             If Change.Value IsNot Nothing Then
-                                Using Output As Stream = Zip.CreateEntry(Change.Key, System.IO.Compression.CompressionLevel.Optimal).Open()
+                                Dim Entry = Zip.CreateEntry(Change.Key, System.IO.Compression.CompressionLevel.Optimal)
+                                Entry.LastWriteTime = PendingTimes(Change.Key)
+                                Using Output As Stream = Entry.Open()
                                     Output.Write(Change.Value, 0, Change.Value.Length)
                                 End Using
                             End If
@@ -246,13 +259,19 @@ Namespace Xceed.Zip
                         For Each Change In Pending
                             Dim Index As Integer = Zip.FindEntry(Change.Key, True)
                             If Index >= 0 Then Zip.Delete(Zip(Index))
-                            If Change.Value IsNot Nothing Then Zip.Add(New BytesSource(Change.Value), Change.Key, SZL.CompressionMethod.Deflated)
+                            If Change.Value IsNot Nothing Then
+                                Dim Entry As SZL.ZipEntry = Zip.EntryFactory.MakeFileEntry(Change.Key, False)
+                                Entry.CompressionMethod = SZL.CompressionMethod.Deflated
+                                Entry.DateTime = PendingTimes(Change.Key)
+                                Zip.Add(New BytesSource(Change.Value), Entry)
+                            End If
                         Next
                         Zip.CommitUpdate()
                     End Using
                 End If
             Finally
                 Pending.Clear()
+                PendingTimes.Clear()
                 ListedStamp = Nothing
             End Try
         End Sub
@@ -287,14 +306,24 @@ Namespace Xceed.Zip
             Dim Stamp As String = Info.LastWriteTimeUtc.Ticks & ":" & Info.Length
             If Stamp <> ListedStamp Then
                 Listed = New Dictionary(Of String, Long)(StringComparer.OrdinalIgnoreCase)
+                ListedTimes = New Dictionary(Of String, Date)(StringComparer.OrdinalIgnoreCase)
                 Using Zip As System.IO.Compression.ZipArchive = System.IO.Compression.ZipFile.OpenRead(mPath)
                     For Each Entry In Zip.Entries
                         If Not Entry.FullName.EndsWith("/") Then Listed(Entry.FullName) = Entry.Length
+                        ListedTimes(Entry.FullName) = Entry.LastWriteTime.DateTime
                     Next
                 End Using
                 ListedStamp = Stamp
             End If
             Return Listed
+        End Function
+
+        ''' <summary>The time stored with an entry, or that of its pending content.</summary>
+        Friend Function Time(ByVal FullName As String) As Date
+            Dim Name As String = Key(FullName)
+            If Pending.ContainsKey(Name) Then Return PendingTimes(Name)
+            Listing()
+            Return ListedTimes(Name)
         End Function
 
         Friend Sub Extract(ByVal FullName As String, ByVal Output As Stream)

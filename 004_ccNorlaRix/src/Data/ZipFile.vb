@@ -567,7 +567,7 @@ Namespace Data
                 ' VB Like pattern, compared case-insensitively against the name only. The "*.*"
                 ' from ExtractAll matches only names that contain a dot.
                 If OnPattern Then CanAdd = FileId.Name.ToLower Like Pattern.ToLower
-                If CanAdd Then Files.Add(File(FileId.Name, DestinationDir))
+                If CanAdd Then Files.Add(File(FileId.LongName, DestinationDir))
             Next
         End Function
 
