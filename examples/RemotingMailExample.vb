@@ -32,11 +32,17 @@ Module RemotingMailExample
         End If
         Dim Master As New MailMaster(Args(0), Args(2), Args(3))
         Master.Pop3Clients.Add(New Pop3Client(Args(0), CInt(Args(1)), False, Args(2), Args(3)))
-        For Each Mail As Email In Master.GetEmails
-            Console.WriteLine(Mail.From.ToString & " | " & Mail.Subject & " | " & Mail.Body.Trim &
-                              String.Concat(Mail.Attachments.Select(Function(a) " | attachment " & a.Name)))
-        Next
-        Master.Dispose()
+        Try
+            For Each Mail As Email In Master.GetEmails
+                Console.WriteLine(Mail.From.ToString & " | " & Mail.Subject & " | " & Mail.Body.Trim &
+                                  String.Concat(Mail.Attachments.Select(Function(a) " | attachment " & a.Name)))
+            Next
+        Catch ex As Pop3Exception
+            Console.WriteLine("refused: " & ex.Message)
+            Return 1
+        Finally
+            Master.Dispose()
+        End Try
         Return 0
     End Function
 

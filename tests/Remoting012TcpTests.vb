@@ -145,7 +145,7 @@ Public Class Remoting012TcpTests
     End Sub
 
     <Fact>
-    Sub Sessions_LoginListedLogoutGone_AndNoLoginWhileShutDown()
+    Sub Sessions_LoginListedLogoutOrQuitGone_AndNoLoginWhileShutDown()
         Dim Anna = NewClient("Anna")
         Dim Ben = NewClient("Ben")
         Assert.True(Anna.IsLoggedIn)
@@ -156,6 +156,9 @@ Public Class Remoting012TcpTests
 
         Assert.Equal(TcpResultTypes.Ok, Anna.Logout().Type)
         Assert.False(Ben.GetIdentities().Contains(Anna.UserName))
+        Dim Dora = NewClient("Dora")
+        Dora.Quit()
+        Assert.False(Ben.GetIdentities().Contains(Dora.UserName))
 
         Ben.Server.ShutDown(New Message(Ben.Identity, MessageTypes.ShutDown, "Wartung"))
         Dim Carl = NewClient("Carl", False)

@@ -151,9 +151,9 @@ Public Class ApplicationClient
     ''' unless a new StateChanged event supplies one.
     ''' </summary>
     Public Overloads Sub Quit()
+        Logout()
         MyBase.Quit()
         BackgroundMaster.Clear()
-        Logout()
         mServer = Nothing
     End Sub
     ''' <summary>
