@@ -13,7 +13,8 @@ display=100   # each class gets a display number of its own: no Xvfb starts on o
 for class in $(grep -l "<Fact" tests/*.vb | xargs grep -ho "^Public Class [A-Za-z0-9_]*" | awk '{print $3}' | grep "Tests$" | sort -u); do
     for try in 1 2; do   # once more when Xvfb gave no display or Mono died unloading the tests' domain
         display=$((display + 1))
-        timeout 900 xvfb-run -n $display -a mono "$runner" tests/bin/Debug/NorlaRix.Tests.dll -class "Tests.$class" -parallel none -noshadow -xml "$results/$class.xml"
+        x="xvfb-run -n $display -a"; [[ $class == *NoDisplayTests ]] && x="env -u DISPLAY"   # a service's tests: no display
+        timeout 900 $x mono "$runner" tests/bin/Debug/NorlaRix.Tests.dll -class "Tests.$class" -parallel none -noshadow -xml "$results/$class.xml"
         [ -s "$results/$class.xml" ] && ! grep -q "Could not open display" "$results/$class.xml" && break
         echo "$class: the run ended without results or display"
     done

@@ -386,8 +386,9 @@ End Namespace"
         End Using
     End Sub
 
-    <Fact>
-    Sub UpdateStartsTheInstallerWhichCopiesAndRestarts()
+    ''' <summary>The installer of the update folder, or without one there BinDir's own, which stays whole.</summary>
+    <Theory, InlineData(True), InlineData(False)>
+    Sub UpdateStartsTheInstallerWhichCopiesAndRestarts(InstallerInUpdateFolder As Boolean)
         Dim Bin = NewTempDir("update")
         Dim Upd = Path.Combine(Bin, "Update")
         Directory.CreateDirectory(Upd)
@@ -396,7 +397,7 @@ End Namespace"
         Dim Info As New cc.NorlaRix.Data.DataBox("Update", Path.Combine(Upd, "Update Info.Xml"))
         Info.Value("DownloadState") = "Complete"
         Info.SaveToFile()
-        System.IO.File.Copy(Path.Combine(BinDir, "NorlaRix.Installer.exe"), Path.Combine(Upd, "NorlaRix.Installer.exe"))
+        System.IO.File.Copy(Path.Combine(BinDir, "NorlaRix.Installer.exe"), Path.Combine(If(InstallerInUpdateFolder, Upd, Bin), "NorlaRix.Installer.exe"))
         ' The program that is started again writes down that it ran.
         Dim Program = Path.Combine(Bin, "Prog.exe")
         System.IO.File.WriteAllText(Program, "#!/bin/sh" & vbLf & "echo started > """ & Path.Combine(Bin, "started.txt") & """" & vbLf)
@@ -410,7 +411,7 @@ End Namespace"
             Loop
             Assert.True(System.IO.File.Exists(Path.Combine(Bin, "started.txt")))
             Assert.Equal("new version", System.IO.File.ReadAllText(Path.Combine(Bin, "Data.txt")))
-            Assert.True(System.IO.File.Exists(Path.Combine(Bin, "NorlaRix.Installer.exe")))
+            Assert.Equal(New FileInfo(Path.Combine(BinDir, "NorlaRix.Installer.exe")).Length, New FileInfo(Path.Combine(Bin, "NorlaRix.Installer.exe")).Length)
             Assert.Contains(System.IO.File.ReadAllLines(Path.Combine(Bin, "NorlaRix.Installer.Log")), Function(L) L.StartsWith("Installed") AndAlso L.EndsWith("Data.txt"))
             ' Now the folders are the same: nothing more to install.
             Assert.False(cc.NorlaRix.Update.Installer.CheckForUpdate(cc.NorlaRix.Update.InstallMode.PrivateUpdateDir, Nothing, "Prog.exe", "", Bin))

@@ -149,131 +149,6 @@ Public Class Scheduler005Tests
         Assert.False(Due(Box, #2024-03-31 23:00#))
     End Sub
 
-    ''' <summary>The folder of the core's assembly: the service's ExecutingDirectory (settings, log).</summary>
-    Private Shared ReadOnly Bin As String = Path.GetDirectoryName(GetType(cc.NorlaRix.Application).Assembly.Location)
-
-    Private Shared Function LogFrom(Start As Long) As String
-        Dim Text = IO.File.ReadAllText(Path.Combine(Bin, "NorlaRix.Scheduler.Log"))
-        Return Text.Substring(CInt(Math.Min(Start, Text.Length)))
-    End Function
-
-    Private Shared Function LogLength() As Long
-        Dim Log = Path.Combine(Bin, "NorlaRix.Scheduler.Log")
-        Return If(IO.File.Exists(Log), IO.File.ReadAllText(Log).Length, 0)
-    End Function
-
-    Private Shared Function WaitUntil(Condition As Func(Of Boolean), Seconds As Integer) As Boolean
-        Dim Limit = Now.AddSeconds(Seconds)
-        Do Until Condition()
-            If Now > Limit Then Return False
-            Threading.Thread.Sleep(200)
-        Loop
-        Return True
-    End Function
-
-    <Fact>
-    Sub Service_UnderMonoService_StartsLogsIdlesWithoutLicence_StopsOnItsLockFile()
-        ' The service's start (WinService.Main) sets placeholder keys: the licence check refuses and the
-        ' service idles with no tasks.
-        Dim LockFile = Path.Combine(NewTempDir("scheduler005"), "scheduler.lock")
-        Dim Start = LogLength()
-        Using P = Process.Start(New ProcessStartInfo("mono-service", "-l:" & LockFile & " -d:" & Bin & " NorlaRix.Scheduler.exe") With {.UseShellExecute = False})
-            P.WaitForExit()
-        End Using
-        Assert.True(WaitUntil(Function() IO.File.Exists(LockFile) AndAlso LogFrom(Start).Contains("Scheduler Service started"), 30))
-        Dim Pid = CInt(IO.File.ReadAllText(LockFile).Trim)
-        Assert.True(Directory.Exists("/proc/" & Pid))
-        Using Kill = Process.Start(New ProcessStartInfo("kill", "-TERM " & Pid) With {.UseShellExecute = False})
-            Kill.WaitForExit()
-        End Using
-        Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 30))
-        Assert.False(IO.File.Exists(LockFile))
-        Assert.Contains("Scheduler Service stopped", LogFrom(Start))
-    End Sub
-
-    <Fact>
-    Sub Service_BehindTheCheck_RunsTheDueProgramAtItsMinute_MailsIt_ClosesItAfterAppClose()
-        Dim Root = NewTempDir("scheduler005")
-        LicensedScheduler(Root)
-        Dim User = "u" & Guid.NewGuid.ToString("N").Substring(0, 10)
-        ' Two programs that write their arguments and process id, then wait
-        For Each Name In {"program", "inactive"}
-            IO.File.WriteAllText(Path.Combine(Root, Name & ".sh"), "#!/bin/sh" & vbLf & "echo $$ ""$@"" > " & Path.Combine(Root, Name & ".txt") & vbLf & "exec sleep 600" & vbLf)
-            Process.Start(New ProcessStartInfo("chmod", "+x " & Path.Combine(Root, Name & ".sh")) With {.UseShellExecute = False}).WaitForExit()
-        Next
-        ' The settings file of the service's folder, which concurrent test runs share: they take turns
-        Dim SettingsFile = Path.Combine(Bin, "NorlaRix.Scheduler.Settings.Xml")
-        Using Turn = TakeTurn(SettingsFile & ".turn")
-            ' The settings file where the service reads it, as the editor writes it: the mail account and
-            ' two tasks due at the next minute, the second one not active
-            If Now.Second > 50 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
-            Dim StartTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute + 1)
-            Dim Settings As New DataBox("Settings", SettingsFile)
-            Settings.TextValue("SMTP") = "127.0.0.1"
-            Settings.TextValue("SenderAddress") = "scheduler@localhost"
-            Settings.CryptedValue("UserId", Guid.Empty.ToString) = User
-            Settings.CryptedValue("Password", Guid.Empty.ToString) = "test123"
-            For Each Name In {"program", "inactive"}
-                Dim Task = Settings.Box("Tasks").Box(Name)
-                Task.IntegerValue("Type") = TaskTypes.Executable
-                Task.Value("Text") = Name & " task"
-                Task.BooleanValue("Active") = (Name = "program")
-                Task.Value("File") = Path.Combine(Root, Name & ".sh")
-                Task.Value("Args") = "first,second"
-                Task.Value("Dir") = Root
-                Task.DateValue("StartTime") = StartTime
-                Task.Value("Execution") = "Daily"
-                Task.Box("Daily").Value("Days") = "Every"
-                Task.Box("Daily").IntegerValue("Every") = 1
-                Task.IntegerValue("AppClose") = 1
-                Task.Value("EmailsTo") = User & "@localhost"
-            Next
-            Settings.SaveToFile()
-
-            Dim Start = LogLength()
-            Dim Service As New cc.NorlaRix.Win.WinService.Scheduler.ServiceClass
-            Try
-                Service.OnStart(Nothing)
-                ' The local SMTP server's port, given to the service's mail master as Mail012Tests does
-                Dim Field = Function(Name As String) GetType(cc.NorlaRix.Win.WinService.Scheduler.ServiceClass).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Service)
-                Assert.True(WaitUntil(Function() Field("_Timer") IsNot Nothing, 30))
-                CType(Field("Master"), SchedulingMaster).MailMaster.SmtpClient.Port = 2525
-
-                Dim Ran = Path.Combine(Root, "program.txt")
-                Assert.True(WaitUntil(Function() IO.File.Exists(Ran), 90), LogFrom(Start))
-                Threading.Thread.Sleep(500)
-                Dim Words = IO.File.ReadAllText(Ran).Split({" "c, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Assert.Equal({"first", "second"}, Words.Skip(1))
-                Assert.False(IO.File.Exists(Path.Combine(Root, "inactive.txt")))
-                Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Executable Task successfully executed"), 10), LogFrom(Start))
-                ' The run's time, where the task reads it again
-                Dim Saved As New DataBox("Settings", SettingsFile)
-                Assert.Equal(StartTime, Saved.Box("Tasks").Box("program").Box("Daily").DateValue("LastExecutionTime"))
-                ' The result, mailed through the local SMTP server
-                Dim Mail As New cc.NorlaRix.Remoting.Mail.MailMaster("127.0.0.1", User, "test123")
-                Mail.Pop3Clients.Add(New cc.NorlaRix.Remoting.Mail.Pop3Client("127.0.0.1", 1110, False, User, "test123"))
-                Dim Mails As cc.NorlaRix.Remoting.Mail.EmailCollection = Nothing
-                Assert.True(WaitUntil(Function()
-                                          Mails = Mail.GetEmails
-                                          Return Mails.Count > 0
-                                      End Function, 20), LogFrom(Start))
-                Assert.Equal("Test Firm - Task successfully executed", Mails.Single.Subject)
-                Assert.Contains("Task: program task", Mails.Single.Body)
-                Mail.Dispose()
-                ' Closed after AppClose minutes, at the service's check of a later minute
-                Dim Pid = Words(0)
-                Assert.True(Directory.Exists("/proc/" & Pid))
-                Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 150), LogFrom(Start))
-                Assert.Contains("Executable Task killed successfully", LogFrom(Start))
-                ' Not run again in the same day
-                Assert.Equal(1, Regex.Matches(LogFrom(Start), "Starting executable Task").Count)
-            Finally
-                Service.OnStop()
-                IO.File.Delete(SettingsFile)
-            End Try
-        End Using
-    End Sub
-
     <Fact>
     Sub ServiceEditor_ShowsTheStateAndStartsAndStopsTheServiceThroughTheStandIn()
         ' Installed as the service's installer names it (a suffix keeps concurrent test runs apart):
@@ -306,6 +181,134 @@ Public Class Scheduler005Tests
         Finally
             Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(Key, False)
         End Try
+    End Sub
+
+End Class
+
+''' <summary>
+''' 005's service as it runs under mono-service, in a process with no display: check.sh runs a class named
+''' ...NoDisplayTests without Xvfb.
+''' </summary>
+Public Class Scheduler005NoDisplayTests
+
+    <Fact>
+    Sub Service_UnderMonoService_StartsLogsIdlesWithoutLicence_StopsOnItsLockFile()
+        ' The service's start (WinService.Main) sets placeholder keys: the licence check refuses and the
+        ' service idles with no tasks.
+        Dim LockFile = Path.Combine(NewTempDir("scheduler005"), "scheduler.lock")
+        Dim Start = LogLength()
+        Using P = Process.Start(New ProcessStartInfo("mono-service", "-l:" & LockFile & " -d:" & Bin & " NorlaRix.Scheduler.exe") With {.UseShellExecute = False})
+            P.WaitForExit()
+        End Using
+        Assert.True(WaitUntil(Function() IO.File.Exists(LockFile) AndAlso LogFrom(Start).Contains("Scheduler Service started"), 30))
+        Dim Pid = CInt(IO.File.ReadAllText(LockFile).Trim)
+        Assert.True(Directory.Exists("/proc/" & Pid))
+        Using Kill = Process.Start(New ProcessStartInfo("kill", "-TERM " & Pid) With {.UseShellExecute = False})
+            Kill.WaitForExit()
+        End Using
+        Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 30))
+        Assert.False(IO.File.Exists(LockFile))
+        Assert.Contains("Scheduler Service stopped", LogFrom(Start))
+    End Sub
+
+    <Fact>
+    Sub Service_BehindTheCheck_RunsTheDueProgramAndBackupAtTheirMinute_MailsThem_ClosesTheProgramAfterAppClose()
+        Dim Root = NewTempDir("scheduler005")
+        LicensedScheduler(Root)
+        Dim User = "u" & Guid.NewGuid.ToString("N").Substring(0, 10)
+        ' Two programs that write their arguments and process id, then wait
+        For Each Name In {"program", "inactive"}
+            IO.File.WriteAllText(Path.Combine(Root, Name & ".sh"), "#!/bin/sh" & vbLf & "echo $$ ""$@"" > " & Path.Combine(Root, Name & ".txt") & vbLf & "exec sleep 600" & vbLf)
+            Process.Start(New ProcessStartInfo("chmod", "+x " & Path.Combine(Root, Name & ".sh")) With {.UseShellExecute = False}).WaitForExit()
+        Next
+        Directory.CreateDirectory(Path.Combine(Root, "source"))
+        IO.File.WriteAllText(Path.Combine(Root, "source", "a.txt"), "alpha")
+        ' The settings file of the service's folder, which concurrent test runs share: they take turns
+        Dim SettingsFile = Path.Combine(Bin, "NorlaRix.Scheduler.Settings.Xml")
+        Using Turn = TakeTurn(SettingsFile & ".turn")
+            ' The settings file where the service reads it, as the editor writes it: the mail account and
+            ' three tasks due at the next minute, the second one not active, the third a backup of "source"
+            ' zipped into "dest"
+            If Now.Second > 50 Then Threading.Thread.Sleep((61 - Now.Second) * 1000)
+            Dim StartTime = Now.Date.AddHours(Now.Hour).AddMinutes(Now.Minute + 1)
+            Dim Settings As New DataBox("Settings", SettingsFile)
+            Settings.TextValue("SMTP") = "127.0.0.1"
+            Settings.TextValue("SenderAddress") = "scheduler@localhost"
+            Settings.CryptedValue("UserId", Guid.Empty.ToString) = User
+            Settings.CryptedValue("Password", Guid.Empty.ToString) = "test123"
+            For Each Name In {"program", "inactive", "backup"}
+                Dim Task = Settings.Box("Tasks").Box(Name)
+                Task.IntegerValue("Type") = If(Name = "backup", TaskTypes.Backup, TaskTypes.Executable)
+                Task.Value("Text") = Name & " task"
+                Task.BooleanValue("Active") = (Name <> "inactive")
+                Task.Value("File") = Path.Combine(Root, Name & ".sh")
+                Task.Value("Args") = "first,second"
+                Task.Value("Dir") = Root
+                Task.DateValue("StartTime") = StartTime
+                Task.Value("Execution") = "Daily"
+                Task.Box("Daily").Value("Days") = "Every"
+                Task.Box("Daily").IntegerValue("Every") = 1
+                Task.IntegerValue("AppClose") = 1
+                Task.Value("EmailsTo") = User & "@localhost"
+            Next
+            Dim Folder = Settings.Box("Tasks").Box("backup").Box("BackupDirs").Box("Dir1")
+            Folder.Value("SourceDir") = Path.Combine(Root, "source")
+            Folder.Value("DestinationDir") = Path.Combine(Root, "dest")
+            Folder.BooleanValue("ZipFiles") = True
+            Folder.BooleanValue("CopyToDir") = True
+            Folder.Value("FilePattern") = "*.*"
+            Settings.SaveToFile()
+
+            Dim Start = LogLength()
+            Dim Service As New cc.NorlaRix.Win.WinService.Scheduler.ServiceClass
+            Try
+                Service.OnStart(Nothing)
+                ' The local SMTP server's port, given to the service's mail master as Mail012Tests does
+                Dim Field = Function(Name As String) GetType(cc.NorlaRix.Win.WinService.Scheduler.ServiceClass).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Service)
+                Assert.True(WaitUntil(Function() Field("_Timer") IsNot Nothing, 30))
+                CType(Field("Master"), SchedulingMaster).MailMaster.SmtpClient.Port = 2525
+
+                Dim Ran = Path.Combine(Root, "program.txt")
+                Assert.True(WaitUntil(Function() IO.File.Exists(Ran), 90), LogFrom(Start))
+                Threading.Thread.Sleep(500)
+                Dim Words = IO.File.ReadAllText(Ran).Split({" "c, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Assert.Equal({"first", "second"}, Words.Skip(1))
+                Assert.False(IO.File.Exists(Path.Combine(Root, "inactive.txt")))
+                Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Executable Task successfully executed"), 10), LogFrom(Start))
+                ' The run's time, where the task reads it again
+                Dim Saved As New DataBox("Settings", SettingsFile)
+                Assert.Equal(StartTime, Saved.Box("Tasks").Box("program").Box("Daily").DateValue("LastExecutionTime"))
+                ' The backup: the folder zipped into the destination
+                Assert.True(WaitUntil(Function() LogFrom(Start).Contains("Backup ended"), 60), LogFrom(Start))
+                Dim Zip = Directory.GetFiles(Path.Combine(Root, "dest"), "*", SearchOption.AllDirectories).Single
+                Using Archive As New IO.Compression.ZipArchive(IO.File.OpenRead(Zip))
+                    Assert.Contains("a.txt", Archive.Entries.Select(Function(E) E.Name))
+                End Using
+                ' The results, mailed through the local SMTP server
+                Dim Mail As New cc.NorlaRix.Remoting.Mail.MailMaster("127.0.0.1", User, "test123")
+                Mail.Pop3Clients.Add(New cc.NorlaRix.Remoting.Mail.Pop3Client("127.0.0.1", 1110, False, User, "test123"))
+                Dim Mails As cc.NorlaRix.Remoting.Mail.EmailCollection = Nothing
+                Assert.True(WaitUntil(Function()
+                                          Mails = Mail.GetEmails
+                                          Return Mails.Count > 1
+                                      End Function, 20), LogFrom(Start))
+                For Each Name In {"program", "backup"}
+                    Dim Sent = Mails.Cast(Of cc.NorlaRix.Remoting.Mail.Email).Single(Function(M) M.Body.Contains("Task: " & Name & " task"))
+                    Assert.Equal("Test Firm - Task successfully executed", Sent.Subject)
+                Next
+                Mail.Dispose()
+                ' Closed after AppClose minutes, at the service's check of a later minute
+                Dim Pid = Words(0)
+                Assert.True(Directory.Exists("/proc/" & Pid))
+                Assert.True(WaitUntil(Function() Not Directory.Exists("/proc/" & Pid), 150), LogFrom(Start))
+                Assert.Contains("Executable Task killed successfully", LogFrom(Start))
+                ' Not run again in the same day
+                Assert.Equal(1, Regex.Matches(LogFrom(Start), "Starting executable Task").Count)
+            Finally
+                Service.OnStop()
+                IO.File.Delete(SettingsFile)
+            End Try
+        End Using
     End Sub
 
 End Class
@@ -344,6 +347,28 @@ Module SchedulerLicence
                 Threading.Thread.Sleep(200)
             End Try
         Loop
+    End Function
+
+    ''' <summary>The folder of the core's assembly: the service's ExecutingDirectory (settings, log).</summary>
+    Friend ReadOnly Bin As String = Path.GetDirectoryName(GetType(cc.NorlaRix.Application).Assembly.Location)
+
+    Function LogFrom(Start As Long) As String
+        Dim Text = IO.File.ReadAllText(Path.Combine(Bin, "NorlaRix.Scheduler.Log"))
+        Return Text.Substring(CInt(Math.Min(Start, Text.Length)))
+    End Function
+
+    Function LogLength() As Long
+        Dim Log = Path.Combine(Bin, "NorlaRix.Scheduler.Log")
+        Return If(IO.File.Exists(Log), IO.File.ReadAllText(Log).Length, 0)
+    End Function
+
+    Function WaitUntil(Condition As Func(Of Boolean), Seconds As Integer) As Boolean
+        Dim Limit = Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Now > Limit Then Return False
+            Threading.Thread.Sleep(200)
+        Loop
+        Return True
     End Function
 
 End Module

@@ -130,6 +130,8 @@ Public Class [Do]
    Private Shared mCursorForm As Form
 
    Shared Sub CursorWait()
+      ' A program without user interface (ExcludeMessages: a service) has no cursor, maybe no display.
+      If ExcludeMessages Then Return
       ' Claims the cursor only when no named owner holds it or the current cursor is not the wait
       ' cursor. An anonymous claim clears the owner.
       If mCallerId = String.Empty OrElse Global.System.Windows.Forms.Cursor.Current <> Cursors.WaitCursor Then
@@ -164,6 +166,7 @@ Public Class [Do]
    End Sub
 
    Shared Sub CursorReset()
+      If ExcludeMessages Then Return
       ' While a named owner holds the wait cursor, an anonymous reset does nothing.
       If mCallerId = String.Empty Then
          SetCursor(Cursors.Default)

@@ -171,7 +171,7 @@ Namespace NorlaRix.Update
                   End If
                   If IsNewer Then
                     log.Log("Before starting Installer")
-                    If InstallerExe.Dir IsNot BinDir Then
+                    If InstallerExe.Dir <> BinDir Then
                       If InstallerExe.Copy(BinDir).Done Then
                         log.Log("Copy Installer to BIN-Dir", "Done")
                         InstallerExe = BinDir.File(InstallerExe.Name)
@@ -195,7 +195,7 @@ Namespace NorlaRix.Update
                     RetVal = True
                     Return RetVal
                   Else
-                    If Mode = Update.InstallMode.Install AndAlso InstallerExe.Dir IsNot BinDir Then InstallerExe.Delete()
+                    If Mode = Update.InstallMode.Install AndAlso InstallerExe.Dir <> BinDir Then InstallerExe.Delete()
                     ' Storing the download time makes the next start skip this update folder while
                     ' the time is unchanged.
                     My.LayoutMaster.RegistrySetting("LastUpdate") = ClickOnceTimeString

@@ -106,8 +106,8 @@ Public Class BackupMaster
 	Public Function Add(ByVal File As Data.File) As AddResults
 		Dim Result As AddResults
 		' Lets event handlers and the UI run between files, so handlers may run while the backup
-		' is still in progress.
-		System.Windows.Forms.Application.DoEvents()
+		' is still in progress; a program without user interface (a service) has none.
+		If Not cc.Do.ExcludeMessages Then System.Windows.Forms.Application.DoEvents()
 		FileArgs = New BackupFileBeforeEventArgs(File)
 		RaiseEvent FileProcessing(Me, FileArgs)
 		Break = FileArgs.Break
@@ -867,7 +867,7 @@ Work:
 
 	Public Function Copy(ByVal File As Data.File, ByVal TargetDir As Dir) As AddResults
 		Dim Result As AddResults
-		System.Windows.Forms.Application.DoEvents()
+		If Not cc.Do.ExcludeMessages Then System.Windows.Forms.Application.DoEvents()
 		FileArgs = New BackupFileBeforeEventArgs(File)
 		RaiseEvent FileProcessing(Me, FileArgs)
 		Break = FileArgs.Break
