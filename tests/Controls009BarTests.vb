@@ -84,6 +84,13 @@ Public Class Controls009BarTests
         Source.Report(20, 40, 3, 8)
         Assert.Equal(3, Bar.ProgressStepBar1.Value)
         Assert.Equal("3/8", Panel.LabelStep1.Text)
+        ' The figures show: each label, drawn as on the screen, holds the dark pixels of its text
+        For Each Label In {Panel.lLabelValue, Panel.lLabelDiff1, Panel.lLabelMax2}
+            Using Image As New Drawing.Bitmap(Label.Width, Label.Height)
+                Label.DrawToBitmap(Image, New Drawing.Rectangle(Drawing.Point.Empty, Label.Size))
+                Assert.True(Enumerable.Range(0, Image.Width * Image.Height).Select(Function(i) Image.GetPixel(i Mod Image.Width, i \ Image.Width)).Any(Function(c) c.A = 255 AndAlso c.GetBrightness < 0.5), Label.Name & ": " & Label.Text)
+            End Using
+        Next
         Source.Finish()
         Assert.False(Bar.Visible)
         Assert.False(Panel.Visible)

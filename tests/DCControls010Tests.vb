@@ -422,16 +422,31 @@ Public Class DCControls010Tests
         Tab.RibbonBars.Add(Group)
         Dim Open As New Bar.Ribbon.RibbonBarItem("open") With {.Text = "Open"}
         Group.Items.Add(Open)
-        Dim Ribbon As New DCRibbonControl
+        Dim Ribbon As New DCRibbonControl With {.Dock = DockStyle.Top, .Height = 140}
         Ribbon.AddTabItem(Tab)
         Dim Shown = DirectCast(Tab.BoundItem, DevComponents.DotNetBar.RibbonTabItem)
         Assert.Contains(Shown, Ribbon.Items.Cast(Of Object))
         Dim Button = DirectCast(Open.BoundItem, DevComponents.DotNetBar.ButtonItem)
         Assert.Equal("Open", Button.Text)
+        ' One click of the mouse is one Click and one ItemClick; a double click is two clicks and a DoubleClick
+        Dim Seen As New List(Of String)
+        AddHandler Button.Click, Sub(s, e) Seen.Add("Click")
+        AddHandler Button.DoubleClick, Sub(s, e) Seen.Add("DoubleClick")
+        AddHandler DirectCast(Group.BoundItem, DevComponents.DotNetBar.RibbonBar).ItemClick, Sub(s, e) Seen.Add("ItemClick")
+        Dim Host As New System.Windows.Forms.Form
+        Host.Controls.Add(Ribbon)
+        Host.Show()
+        Dim View = DirectCast(Group.BoundItem, System.Windows.Forms.Control).Controls(0).Controls.OfType(Of System.Windows.Forms.Button).Single(Function(b) b.Text = "Open")
+        MouseClick(View)
+        Assert.Equal({"Click", "ItemClick"}, Seen)
+        Seen.Clear()
+        MouseClick(View, Clicks:=2)
+        Assert.Equal({"Click", "ItemClick", "Click", "ItemClick", "DoubleClick"}, Seen)
         Open.Enabled = False
         Assert.False(Button.Enabled)
         Ribbon.RemoveTabItem(Tab)
         Assert.DoesNotContain(Shown, Ribbon.Items.Cast(Of Object))
+        Host.Close()
     End Sub
 
     <Fact>
@@ -443,18 +458,27 @@ Public Class DCControls010Tests
         Bar.Items.Add(Paste)
         Dim Clicked As New List(Of String)
         AddHandler Copy.Click, Sub(s, e) Clicked.Add("copy")
-        Dim Box As New TextBox
+        Dim Box As New TextBox With {.Multiline = True, .Dock = DockStyle.Fill}
         Dim Host As New System.Windows.Forms.Form
         Host.Controls.Add(Box)
-        Host.Show()
         Dim Menu As New DCContextMenu(Box, Bar)
-        Menu.ShowMenu()
+        Host.Show()
+        ' A right-click on the field opens this menu (not Mono's own of the TextBox), at the pointer
+        MouseClick(Box, 3, Where:=New Drawing.Point(20, 20))
+        Assert.True(Menu.Expanded)
         Assert.Equal({"Copy", "Paste"}, Menu.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(i) i.Text).ToArray)
         Paste.Enabled = False
         Assert.False(Menu.GetItem(Paste).Enabled)
-        Menu.GetItem(Copy).RaiseClick()
+        ' A mouse click on its first entry
+        MouseClick(Box, Where:=New Drawing.Point(80, 32))
         Assert.Equal({"copy"}, Clicked)
+        Assert.False(Menu.Expanded)
         Assert.Equal(0, Menu.SubItems.Count)
+        ' and again, on the menu the last one left behind
+        MouseClick(Box, 3, Where:=New Drawing.Point(20, 20))
+        Assert.True(Menu.Expanded)
+        MouseClick(Box, Where:=New Drawing.Point(150, 150))
+        Assert.False(Menu.Expanded)
         Host.Close()
     End Sub
 

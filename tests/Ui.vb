@@ -101,6 +101,19 @@ Module Ui
         Return Seen
     End Function
 
+    ''' <summary>Clicks of the real mouse (X pointer events, xdotool) at Where in Control (its middle unless
+    ''' given), with Button (1 left, 3 right); the events they raise have run when this returns.</summary>
+    Sub MouseClick(Control As System.Windows.Forms.Control, Optional Button As Integer = 1, Optional Clicks As Integer = 1, Optional Where As Drawing.Point? = Nothing)
+        Application.DoEvents()
+        Dim P = Control.PointToScreen(If(Where, New Drawing.Point(Control.Width \ 2, Control.Height \ 2)))
+        Process.Start(New ProcessStartInfo("xdotool", $"mousemove {P.X} {P.Y} click --repeat {Clicks} --delay 80 {Button}") With {.UseShellExecute = False}).WaitForExit()
+        Dim Limit = Now.AddMilliseconds(600)   ' past the double-click time: the next click counts alone
+        Do While Now < Limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
     ''' <summary>A new empty folder under the temp folder.</summary>
     Function NewTempDir(Name As String) As String
         Dim D = Path.Combine(Path.GetTempPath, "nrx-tests", Name & "-" & Guid.NewGuid.ToString("N").Substring(0, 8))

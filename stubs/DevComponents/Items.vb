@@ -460,7 +460,7 @@ Namespace DevComponents.DotNetBar
             UseVisualStyleBackColor = False
             BackColor = Color.Transparent
             SetStyle(ControlStyles.Selectable, False)
-            SetStyle(ControlStyles.StandardClick Or ControlStyles.StandardDoubleClick, True)
+            SetStyle(ControlStyles.StandardDoubleClick, True)
         End Sub
 
         Friend Overridable Sub UpdateFrom(ByVal Item As BaseItem)
@@ -503,9 +503,11 @@ Namespace DevComponents.DotNetBar
             Item.PerformUserClick(Me)
         End Sub
 
-        Protected Overrides Sub OnDoubleClick(ByVal e As EventArgs)
-            MyBase.OnDoubleClick(e)
-            Item.RaiseDoubleClick()
+        ''' <summary>Mono's Button raises Click at each mouse-up itself (so StandardClick stays off, or a click
+        ''' counts twice); the second mouse-up of a double click also raises the item's DoubleClick.</summary>
+        Protected Overrides Sub OnMouseUp(ByVal mevent As MouseEventArgs)
+            MyBase.OnMouseUp(mevent)
+            If mevent.Button = MouseButtons.Left AndAlso mevent.Clicks = 2 Then Item.RaiseDoubleClick()
         End Sub
     End Class
 
@@ -519,6 +521,9 @@ Namespace DevComponents.DotNetBar
         Inherits ImageItem
 
         Private mPopup As ContextMenuStrip
+        ''' <summary>The menu closed last: Mono's message loop may still hold it (its keyboard capture) until
+        ''' another menu opens, so it is disposed only then.</summary>
+        Private mClosedPopup As ContextMenuStrip
 
         Friend Event PopupClose As EventHandler
 
@@ -535,6 +540,8 @@ Namespace DevComponents.DotNetBar
             AddHandler Menu.Closed, AddressOf Popup_Closed
             mPopup = Menu
             Menu.Show(Location)
+            If mClosedPopup IsNot Nothing Then mClosedPopup.Dispose()
+            mClosedPopup = Nothing
         End Sub
 
         Public Sub Popup(ByVal x As Integer, ByVal y As Integer)
@@ -565,8 +572,8 @@ Namespace DevComponents.DotNetBar
             Dim m As ContextMenuStrip = DirectCast(sender, ContextMenuStrip)
             If m Is mPopup Then mPopup = Nothing
             RaiseEvent PopupClose(Me, EventArgs.Empty)
-            ' The entries are disposed later, after any click on them has run.
-            DisposeLater(m)
+            ' Disposed once the next menu has opened, long after any click on its entries has run.
+            mClosedPopup = m
         End Sub
 
         Public Overrides Property Expanded As Boolean

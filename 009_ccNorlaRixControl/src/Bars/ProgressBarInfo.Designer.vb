@@ -47,7 +47,7 @@ Partial Class ProgressBarInfo
         Me.lLabelMax.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lLabelMax.Location = New System.Drawing.Point(108, 31)
         Me.lLabelMax.Name = "lLabelMax"
-        Me.lLabelMax.Size = New System.Drawing.Size(60, 13)
+        Me.lLabelMax.Size = New System.Drawing.Size(60, 14)
         Me.lLabelMax.TabIndex = 14
         Me.lLabelMax.Text = "54000"
         Me.lLabelMax.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -71,7 +71,7 @@ Partial Class ProgressBarInfo
         Me.lLabelDiff.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lLabelDiff.Location = New System.Drawing.Point(108, 16)
         Me.lLabelDiff.Name = "lLabelDiff"
-        Me.lLabelDiff.Size = New System.Drawing.Size(60, 13)
+        Me.lLabelDiff.Size = New System.Drawing.Size(60, 14)
         Me.lLabelDiff.TabIndex = 12
         Me.lLabelDiff.Text = "18540"
         Me.lLabelDiff.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -95,7 +95,7 @@ Partial Class ProgressBarInfo
         Me.lLabelValue.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lLabelValue.Location = New System.Drawing.Point(108, 1)
         Me.lLabelValue.Name = "lLabelValue"
-        Me.lLabelValue.Size = New System.Drawing.Size(60, 13)
+        Me.lLabelValue.Size = New System.Drawing.Size(60, 14)
         Me.lLabelValue.TabIndex = 10
         Me.lLabelValue.Text = "1220"
         Me.lLabelValue.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -119,7 +119,7 @@ Partial Class ProgressBarInfo
         Me.lLabelMax1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.lLabelMax1.Location = New System.Drawing.Point(174, 31)
         Me.lLabelMax1.Name = "lLabelMax1"
-        Me.lLabelMax1.Size = New System.Drawing.Size(50, 13)
+        Me.lLabelMax1.Size = New System.Drawing.Size(50, 14)
         Me.lLabelMax1.TabIndex = 17
         Me.lLabelMax1.Text = "10:44"
         Me.lLabelMax1.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -132,7 +132,7 @@ Partial Class ProgressBarInfo
         Me.lLabelDiff1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.lLabelDiff1.Location = New System.Drawing.Point(174, 16)
         Me.lLabelDiff1.Name = "lLabelDiff1"
-        Me.lLabelDiff1.Size = New System.Drawing.Size(50, 13)
+        Me.lLabelDiff1.Size = New System.Drawing.Size(50, 14)
         Me.lLabelDiff1.TabIndex = 16
         Me.lLabelDiff1.Text = "82%"
         Me.lLabelDiff1.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -145,7 +145,7 @@ Partial Class ProgressBarInfo
         Me.lLabelValue1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.lLabelValue1.Location = New System.Drawing.Point(174, 1)
         Me.lLabelValue1.Name = "lLabelValue1"
-        Me.lLabelValue1.Size = New System.Drawing.Size(50, 13)
+        Me.lLabelValue1.Size = New System.Drawing.Size(50, 14)
         Me.lLabelValue1.TabIndex = 15
         Me.lLabelValue1.Text = "12%"
         Me.lLabelValue1.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -158,7 +158,7 @@ Partial Class ProgressBarInfo
         Me.lLabelMax2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.lLabelMax2.Location = New System.Drawing.Point(230, 31)
         Me.lLabelMax2.Name = "lLabelMax2"
-        Me.lLabelMax2.Size = New System.Drawing.Size(50, 13)
+        Me.lLabelMax2.Size = New System.Drawing.Size(50, 14)
         Me.lLabelMax2.TabIndex = 20
         Me.lLabelMax2.Text = "20 sec"
         Me.lLabelMax2.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -171,7 +171,7 @@ Partial Class ProgressBarInfo
         Me.lLabelDiff2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.lLabelDiff2.Location = New System.Drawing.Point(230, 16)
         Me.lLabelDiff2.Name = "lLabelDiff2"
-        Me.lLabelDiff2.Size = New System.Drawing.Size(50, 13)
+        Me.lLabelDiff2.Size = New System.Drawing.Size(50, 14)
         Me.lLabelDiff2.TabIndex = 19
         Me.lLabelDiff2.Text = "15 sec"
         Me.lLabelDiff2.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -184,7 +184,7 @@ Partial Class ProgressBarInfo
         Me.lLabelValue2.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
         Me.lLabelValue2.Location = New System.Drawing.Point(230, 1)
         Me.lLabelValue2.Name = "lLabelValue2"
-        Me.lLabelValue2.Size = New System.Drawing.Size(50, 13)
+        Me.lLabelValue2.Size = New System.Drawing.Size(50, 14)
         Me.lLabelValue2.TabIndex = 18
         Me.lLabelValue2.Text = "5 sec"
         Me.lLabelValue2.TextAlign = System.Drawing.ContentAlignment.TopCenter

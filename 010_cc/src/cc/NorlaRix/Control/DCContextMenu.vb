@@ -23,6 +23,8 @@ Public Class DCContextMenu
         ' Up to three ancestor levels are watched. When the pointer enters any of them it has left
         ' the control, and the menu hides.
         If ParentControl IsNot Nothing Then
+            ' The right-click shows this menu, not the control's own (Mono's TextBox has one built in).
+            ParentControl.ContextMenu = Nothing
             Me.ParentControlParent = ParentControl.Parent
             If ParentControlParent IsNot Nothing Then
                 Me.ParentControlParentParent = ParentControlParent.Parent
