@@ -151,10 +151,11 @@ Module DCControlsExample
                 Table.Columns.Add("City")
                 Table.Rows.Add("a", "Rome")
                 Table.Rows.Add("b", "Milan")
-                Dim Editor As New MetroGridEditor With {.Dock = DockStyle.Fill}
+                Dim Editor As New MetroGridEditor With {.Dock = DockStyle.Fill, .IsEditable = True}
                 Host.Controls.Add(Editor)
                 Editor.Fill()
                 Editor.SetData(Table)
+                AddHandler Editor.AfterEditItem, Sub(s, e) Console.WriteLine("edit: " & e.DataRow("Name").ToString)
                 AddHandler Editor.AfterDeleteItem, Sub(s, e) Console.WriteLine("delete: " & e.DataRow("Name").ToString)
             Case "keyboard"
                 ' the touch keyboard looks for the program's form (009's Form)

@@ -676,6 +676,43 @@ Public Class DCControls010Tests
         Host.Close()
     End Sub
 
+    ''' <summary>Edit and Delete follow the row chosen with the mouse, whichever order the host fills and sets the grid in.</summary>
+    <Theory, InlineData(True), InlineData(False)>
+    Sub GridEditorEditsAndDeletesTheRowChosenWithTheMouse(FillFirst As Boolean)
+        Dim Table As New DataTable
+        Table.Columns.Add("Name")
+        Table.Columns.Add("City")
+        For Each Name In {"a", "b", "c"}
+            Table.Rows.Add(Name, "Rome")
+        Next
+        Dim Editor As New Metro.MetroGridEditor With {.Dock = DockStyle.Fill, .IsEditable = True}
+        Dim Host As New System.Windows.Forms.Form
+        Host.Controls.Add(Editor)
+        If FillFirst Then
+            Editor.Fill()
+            Assert.False(Editor.bEdit.Enabled Or Editor.bDelete.Enabled)
+            Editor.SetData(Table)
+        Else
+            Editor.SetData(Table)
+            Editor.Fill()
+        End If
+        Host.Show()
+        Dim Seen As New List(Of String)
+        AddHandler Editor.BeforeEditItem, Sub(s, e) Seen.Add("BeforeEdit " & e.DataRow("Name").ToString)
+        AddHandler Editor.AfterEditItem, Sub(s, e) Seen.Add("AfterEdit " & e.DataRow("Name").ToString)
+        AddHandler Editor.BeforeDeleteItem, Sub(s, e) Seen.Add("BeforeDelete " & e.DataRow("Name").ToString)
+        AddHandler Editor.AfterDeleteItem, Sub(s, e) Seen.Add("AfterDelete " & e.DataRow("Name").ToString)
+        Dim Cell = Editor.MetroGrid1.GetCellDisplayRectangle(0, 2, False)
+        MouseClick(Editor.MetroGrid1, Where:=New Drawing.Point(Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2))
+        Assert.True(Editor.bEdit.Enabled And Editor.bDelete.Enabled)
+        ' The tool bar's buttons New, Edit, Delete and Close, as Fill leaves them
+        Dim Buttons = Editor.Toobar.Controls.OfType(Of System.Windows.Forms.Button).Where(Function(b) b.Visible).OrderBy(Function(b) b.Left).ToArray
+        MouseClick(Buttons(1))
+        MouseClick(Buttons(2))
+        Assert.Equal({"BeforeEdit c", "AfterEdit c", "BeforeDelete c", "AfterDelete c"}, Seen)
+        Host.Close()
+    End Sub
+
     ''' <summary>The number pad opens on focus of its field, types into it and moves on with Enter.</summary>
     <Fact>
     Sub NumberPadTypesIntoItsFieldAndMovesOn()

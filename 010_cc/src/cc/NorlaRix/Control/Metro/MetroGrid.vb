@@ -87,6 +87,9 @@ Public Class MetroGrid
         ' This must be assigned before DataSource, because OnColumnAdded and OnRowsAdded read it
         ' while the binding creates columns and rows.
         Me.DataTable = DataTable
+        ' Bound without the new-row line that Fill takes away: Mono sizes each new column over that row,
+        ' which has no cell for it yet, when SetData comes first.
+        AllowUserToAddRows = False
         Me.DataSource = DataTable
         SetColumnWidth()
         ResumeLayout()

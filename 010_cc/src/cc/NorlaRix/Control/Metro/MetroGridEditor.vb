@@ -50,7 +50,7 @@ Public Class MetroGridEditor
         ' IsEnterKey setter corrects the button afterwards.
         bEnter.Visible = Me.IsEnterKey
         MetroGrid1.Fill()
-        ' Edit and Delete are enabled from the selection as it is at this call.
+        ' Edit and Delete are enabled from the selection as it is now; AfterSelectRow follows each later choice.
         EnableButtons()
     End Sub
 
@@ -253,6 +253,7 @@ Public Class MetroGridEditor
     End Sub
 
     Private Sub MetroGrid1_AfterSelectRow(ByVal sender As Object, ByVal e As cc.NorlaRix.Control.Metro.MetroGridRowEventArgs) Handles MetroGrid1.AfterSelectRow
+        EnableButtons()
         RaiseEvent AfterSelectRow(Me, e)
     End Sub
 
