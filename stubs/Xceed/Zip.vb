@@ -2,8 +2,9 @@
 ' not the vendor's library. The archive is listed and written with System.IO.Compression (ZipArchive
 ' in update mode); with a password, SharpZipLib writes it (ZipCrypto). Entries are read with
 ' SharpZipLib, which needs the password of an encrypted one, and their CRC is checked. Entries are named
-' "dir/x" in the zip file and "\dir\x" (FullName) to the callers; each keeps its source file's time. Changes made between BeginUpdate and
-' EndUpdate are kept in memory and written at the outermost EndUpdate; other changes at once.
+' "dir/x" in the zip file and "\dir\x" (FullName) to the callers; each keeps its source file's time. Changes
+' made between BeginUpdate and EndUpdate are kept in memory and written at the outermost EndUpdate; other
+' changes at once.
 Imports Xceed.Compression
 Imports Xceed.FileSystem
 Imports SZL = ICSharpCode.SharpZipLib.Zip
