@@ -156,7 +156,11 @@ Module DCControlsExample
                 Editor.Fill()
                 Editor.SetData(Table)
                 AddHandler Editor.AfterEditItem, Sub(s, e) Console.WriteLine("edit: " & e.DataRow("Name").ToString)
-                AddHandler Editor.AfterDeleteItem, Sub(s, e) Console.WriteLine("delete: " & e.DataRow("Name").ToString)
+                ' the host's part of Delete: the row goes from the table, and so from the grid
+                AddHandler Editor.AfterDeleteItem, Sub(s, e)
+                                                       Console.WriteLine("delete: " & e.DataRow("Name").ToString)
+                                                       e.DataRow.Delete()
+                                                   End Sub
             Case "keyboard"
                 ' the touch keyboard looks for the program's form (009's Form)
                 Host = New cc.NorlaRix.Control.Form With {.Size = New Drawing.Size(900, 500), .Text = "010 keyboard"}

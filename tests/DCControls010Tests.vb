@@ -701,15 +701,27 @@ Public Class DCControls010Tests
         AddHandler Editor.BeforeEditItem, Sub(s, e) Seen.Add("BeforeEdit " & e.DataRow("Name").ToString)
         AddHandler Editor.AfterEditItem, Sub(s, e) Seen.Add("AfterEdit " & e.DataRow("Name").ToString)
         AddHandler Editor.BeforeDeleteItem, Sub(s, e) Seen.Add("BeforeDelete " & e.DataRow("Name").ToString)
-        AddHandler Editor.AfterDeleteItem, Sub(s, e) Seen.Add("AfterDelete " & e.DataRow("Name").ToString)
-        Dim Cell = Editor.MetroGrid1.GetCellDisplayRectangle(0, 2, False)
+        ' The host's part of Delete: it deletes the row that it is handed.
+        AddHandler Editor.AfterDeleteItem, Sub(s, e)
+                                               Seen.Add("AfterDelete " & e.DataRow("Name").ToString)
+                                               e.DataRow.Delete()
+                                           End Sub
+        Dim Cell = Editor.MetroGrid1.GetCellDisplayRectangle(0, 1, False)
         MouseClick(Editor.MetroGrid1, Where:=New Drawing.Point(Cell.X + Cell.Width \ 2, Cell.Y + Cell.Height \ 2))
         Assert.True(Editor.bEdit.Enabled And Editor.bDelete.Enabled)
         ' The tool bar's buttons New, Edit, Delete and Close, as Fill leaves them
         Dim Buttons = Editor.Toobar.Controls.OfType(Of System.Windows.Forms.Button).Where(Function(b) b.Visible).OrderBy(Function(b) b.Left).ToArray
         MouseClick(Buttons(1))
-        MouseClick(Buttons(2))
-        Assert.Equal({"BeforeEdit c", "AfterEdit c", "BeforeDelete c", "AfterDelete c"}, Seen)
+        Assert.Empty(AnswerDialogs(Sub() MouseClick(Buttons(2))))
+        Assert.Equal({"BeforeEdit b", "AfterEdit b", "BeforeDelete b", "AfterDelete b"}, Seen)
+        Assert.Equal({"a", "c"}, Editor.MetroGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value.ToString))
+        ' Delete then follows the row that is current, till none is left
+        Do While Editor.MetroGrid1.Rows.Count > 0
+            Dim Current = Editor.MetroGrid1.CurrentRow.Cells(0).Value.ToString
+            MouseClick(Buttons(2))
+            Assert.Equal("AfterDelete " & Current, Seen.Last)
+        Loop
+        Assert.False(Editor.bEdit.Enabled Or Editor.bDelete.Enabled)
         Host.Close()
     End Sub
 

@@ -360,6 +360,8 @@ Public Class MetroGrid
     ''' 選取行之前
     ''' </summary>
     Protected Overrides Sub OnRowEnter(e As System.Windows.Forms.DataGridViewCellEventArgs)
+        ' While it removes a bound row, Mono enters a row whose item the list has already lost; it is not chosen.
+        If Rows(e.RowIndex).DataBoundItem Is Nothing Then Return
         Dim Args As MetroGridRowBeforeEventArgs = New MetroGridRowBeforeEventArgs(e.RowIndex, DataRow(e.RowIndex))
         DoBeforeSelectRow(Args)
         If Not Args.Cancel Then

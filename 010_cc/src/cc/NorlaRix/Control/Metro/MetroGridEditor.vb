@@ -340,6 +340,8 @@ Public Class MetroGridEditor
         Dim b As New MetroGridRowBeforeEventArgs(Me.MetroGrid1.SelectedRowIndex, Me.MetroGrid1.SelectedDataRow)
         DoBeforeDeleteItem(b)
         If Not b.Cancel Then DoAfterDeleteItem(b)
+        ' The host may have taken the row away, maybe the last one.
+        EnableButtons()
         IsDoNotHide = False
     End Sub
 
