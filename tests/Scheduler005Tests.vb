@@ -1,6 +1,5 @@
 Imports cc.NorlaRix.Data
 Imports cc.NorlaRix.Scheduler
-Imports System.Text.RegularExpressions
 Imports Minute = cc.NorlaRix.Time.Minute
 
 ''' <summary>
