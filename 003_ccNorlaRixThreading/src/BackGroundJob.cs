@@ -212,14 +212,21 @@ namespace cc.NorlaRix.Threading
 			}
 		}
 		/// <summary>
-		/// Ended is raised here for every run, with progress 0 and no Args.
+		/// Ended is raised here for every run, with progress 0; Args holds the exception thrown
+		/// by the work, or nothing when it completed normally.
 		/// </summary>
 		private void BGW_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			EndedEventHandler endedHandler = this.Ended;
 			if (endedHandler != null)
 			{
-				endedHandler(this, this.Args(ActionEnum.Ending));
+				BackGroundJobEventArgs endedArgs = this.Args(ActionEnum.Ending);
+				endedArgs.Args = e.Error;
+				endedHandler(this, endedArgs);
+			}
+			else if (e.Error != null)
+			{
+				this.Log("BGW_RunWorkerCompleted", e.Error.Message);
 			}
 		}
 		/// <summary>
