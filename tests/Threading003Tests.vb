@@ -9,11 +9,13 @@ Public Class Threading003Tests
         Implements IBackGroundWork
         Public Event DoState As IBackGroundWork.DoStateEventHandler Implements IBackGroundWork.DoState
         Public Steps As Integer
+        Public Failure As Exception
         Sub Start() Implements IBackGroundWork.Start
             For i = 1 To Steps
                 RaiseEvent DoState(Me, New BackGroundWorkEventArgs(i) With {.PercentProgress = i * 10})
                 Thread.Sleep(20)
             Next
+            If Failure IsNot Nothing Then Throw Failure
         End Sub
         Function Quit() As Boolean Implements IBackGroundWork.Quit
             Return True
@@ -47,6 +49,18 @@ Public Class Threading003Tests
         Assert.Equal({"end", "start", "state 1 10", "state 2 20", "state 3 30"}, Events.OrderBy(Function(x) x))
         Assert.Empty(Master.Jobs)
         Assert.Throws(Of Exception)(Sub() Job.Start())
+    End Sub
+
+    <Fact>
+    Sub WorkThatThrowsEndsWithItsException()
+        Dim Master As New BackGroundMaster
+        Dim Failure As New InvalidOperationException("work failed")
+        Dim Ended As BackGroundJobEventArgs = Nothing
+        AddHandler Master.Ended, Sub(s, e) Ended = e
+        Master.Add(New CountingWork With {.Steps = 1, .Failure = Failure})
+        Assert.True(WaitUntil(Function() Ended IsNot Nothing))
+        Assert.Same(Failure, Ended.Args)
+        Assert.Empty(Master.Jobs)
     End Sub
 
     <Fact>
