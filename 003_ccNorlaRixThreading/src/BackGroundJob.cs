@@ -60,16 +60,16 @@ namespace cc.NorlaRix.Threading
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
 				IBackGroundWork.DoStateEventHandler stateHandler = new IBackGroundWork.DoStateEventHandler(this.Job_DoState);
-				IBackGroundWork mWork = this._mWork;
-				if (mWork != null)
+				IBackGroundWork work = this._mWork;
+				if (work != null)
 				{
-					mWork.DoState -= stateHandler;
+					work.DoState -= stateHandler;
 				}
 				this._mWork = value;
-				mWork = this._mWork;
-				if (mWork != null)
+				work = this._mWork;
+				if (work != null)
 				{
-					mWork.DoState += stateHandler;
+					work.DoState += stateHandler;
 				}
 			}
 		}
