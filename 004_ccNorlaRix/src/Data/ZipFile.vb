@@ -210,8 +210,8 @@ Namespace Data
                 If Id.IsExt("Cry") Then
                     ' Extracting to TempDir already decrypts the entry, because IsCrypted is still
                     ' on here.
-                    Dim EFH As File = File(Id.LongName, TempDir)
-                    If Not EFH Is Nothing Then
+                    Dim PlainFile As File = File(Id.LongName, TempDir)
+                    If Not PlainFile Is Nothing Then
                         Try
                             ' The ".Cry" entry is removed first. The decrypted file is then stored
                             ' in the same folder under the name without ".Cry".
@@ -221,7 +221,7 @@ Namespace Data
                             Dim DestFolder As String = Id.Path
                             Id.Ext = ""
                             Dim SourceName As String = Id.LongName
-                            Dim DiskFile As New Xceed.FileSystem.DiskFile(EFH.LongName)
+                            Dim DiskFile As New Xceed.FileSystem.DiskFile(PlainFile.LongName)
                             ' Entry paths start with "\". The leading separator is dropped for
                             ' GetFolder; a root entry's path is empty and means the root.
                             If DestFolder.Length > 1 Then DestFolder = Id.Path.Substring(1)
@@ -230,13 +230,13 @@ Namespace Data
                         Catch ex As Exception
                             Dim Ev As New ZipFileEventArgs
                             Ev.Operation = "Decrypting"
-                            Ev.FileName = EFH.Name
+                            Ev.FileName = PlainFile.Name
                             Ev.Exeption = ex
                             RaiseEvent ItemError(Me, Ev)
                         End Try
                         ' The temporary plain copy is removed whether or not re-adding it
                         ' succeeded.
-                        EFH.Delete()
+                        PlainFile.Delete()
                     End If
                 End If
             Next

@@ -17,9 +17,9 @@ Namespace Text21
 
         Public Shared Function Decompress(ByVal Text As String) As String
             Xceed.Zip.Licenser.LicenseKey = "YOUR-XCEED-ZIP-LICENSE-KEY"
-            Dim Original() As Byte = NorlaRix.Text.Encoding.TextToBytes(Text)
+            Dim Compressed() As Byte = NorlaRix.Text.Encoding.TextToBytes(Text)
 
-            Dim Decompressed() As Byte = QuickCompression.Decompress(Original)
+            Dim Decompressed() As Byte = QuickCompression.Decompress(Compressed)
 
             Return NorlaRix.Text.Encoding.BytesToText(Decompressed)
         End Function
