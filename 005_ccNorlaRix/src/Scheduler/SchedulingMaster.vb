@@ -484,7 +484,7 @@ Public Class SchedulerTask
                         [Step] = 5
                         Return False
                     Case "Workdays"
-                        Select Case CType(DoTime.Date, Date).DayOfWeek
+                        Select Case DoTime.Date.DayOfWeek
                             Case DayOfWeek.Saturday, DayOfWeek.Sunday
                                 Return False
                             Case DayOfWeek.Monday, DayOfWeek.Tuesday, DayOfWeek.Wednesday, DayOfWeek.Thursday, DayOfWeek.Friday
