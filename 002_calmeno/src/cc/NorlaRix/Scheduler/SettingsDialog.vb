@@ -5,7 +5,7 @@ Namespace cc.NorlaRix.Scheduler
 ''' The scheduler's settings (mail server, sender, login, web service), kept in the main box that
 ''' SchedulingMaster.Settings reads. OK saves the box.
 ''' </summary>
-Friend Class Dialog2
+Friend Class SettingsDialog
     Inherits System.Windows.Forms.Form
 
     Private Box As DataBox

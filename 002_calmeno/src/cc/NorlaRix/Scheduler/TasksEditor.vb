@@ -155,8 +155,8 @@ Public Class TasksEditor
 #Region " Listview "
     ''' <summary>
     ''' The order matches the column order in the designer: Text, Execution, Time, State, Type.
-    ''' Count is 5, which is the number of cells per row. AssignItem uses the literal indices 1 to 4
-    ''' for the same columns.
+    ''' Count is 5, which is the number of cells per row. AssignItem uses these values as the cell
+    ''' indices.
     ''' </summary>
     Private Enum Cols
         Text
@@ -194,10 +194,10 @@ Public Class TasksEditor
             Next
         End If
         ' Execution holds a key that is translated through the "TimeEditor" texts.
-        Item.SubItems.Item(1).Text = SchedulingMaster.Texts.Language("TimeEditor").Get(Box.Value("Execution"))
-        Item.SubItems(2).Text = Box.DateValue("StartTime").ToShortTimeString
+        Item.SubItems.Item(Cols.Execution).Text = SchedulingMaster.Texts.Language("TimeEditor").Get(Box.Value("Execution"))
+        Item.SubItems(Cols.Time).Text = Box.DateValue("StartTime").ToShortTimeString
 
-        SubItem = Item.SubItems(3)
+        SubItem = Item.SubItems(Cols.State)
         ' A task counts as active only when the value is exactly "1". Any other value, empty
         ' included, shows as disabled.
         If Box.Value("Active") = "1" Then
@@ -212,10 +212,10 @@ Public Class TasksEditor
         ' data_gear and gear_run entries in ImageList1.
         a = CType(Box.IntegerValue("Type"), TaskTypes)
         If a = TaskTypes.Backup Then
-            Item.SubItems(4).Text = Texts.Get("Backup")
+            Item.SubItems(Cols.Type).Text = Texts.Get("Backup")
             Item.ImageIndex = 1
         Else
-            Item.SubItems(4).Text = Texts.Get("ExeTask")
+            Item.SubItems(Cols.Type).Text = Texts.Get("ExeTask")
             Item.ImageIndex = 0
         End If
         DoItemGroup(Item)
@@ -575,9 +575,9 @@ Public Class TasksEditor
 
 #Region " Settings "
     Private Sub bSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bSettings.Click
-        Dim d As Dialog2
+        Dim d As SettingsDialog
 
-        d = New Dialog2
+        d = New SettingsDialog
         d.Fill(Master, MainBox)
 
     End Sub
