@@ -879,14 +879,14 @@ Work:
 				Break = FileArgs.Break
 				If Break Then GoTo Work
 				If Not FileArgs.Cancel Then
-					Dim LastGCCollect As Date 'Memory Leak in USB Streaming
-					Dim DoGCCollect As Double
+					Dim PauseUntil As Date 'Memory Leak in USB Streaming
+					Dim PauseSeconds As Double
 					If IsUSB Then
 						' Pacing in seconds is the file length divided by 300,000; a 30,000,000
 						' byte file gives 100 seconds. Each USB copy therefore lasts at least that
 						' long.
-						DoGCCollect = File.Length / 300000
-						LastGCCollect = Now.AddSeconds(DoGCCollect)
+						PauseSeconds = File.Length / 300000
+						PauseUntil = Now.AddSeconds(PauseSeconds)
 					End If
 					Dim TargetFile As Data.File = TargetDir.File(File.Name)
 					Try
@@ -910,17 +910,17 @@ Work:
 									' If the copy outran the deadline set before it, memory is
 									' collected and a further full pause follows; otherwise the
 									' remaining time to the deadline is waited out.
-									If Now > LastGCCollect Then
+									If Now > PauseUntil Then
 										GC.Collect() 'Dispose file or something consomnes a lot of memory
 										GC.WaitForPendingFinalizers()
-										LastGCCollect = Now.AddSeconds(DoGCCollect)
-										While Now <= LastGCCollect
+										PauseUntil = Now.AddSeconds(PauseSeconds)
+										While Now <= PauseUntil
 											System.Threading.Thread.Sleep(100)
 											cc.[Do].Events()
 										End While
 									Else
 										'Wait until data are written
-										While Now <= LastGCCollect
+										While Now <= PauseUntil
 											System.Threading.Thread.Sleep(100)
 											cc.[Do].Events()
 										End While
