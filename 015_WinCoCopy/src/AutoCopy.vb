@@ -133,11 +133,11 @@ Public Class AutoCopy
           Application.DoEvents()
           Dim Result As cc.NorlaRix.Data.File.Result = SourceFile.Copy(TargetDir)
           If Not Result.Done Then
-            Dim Test As String = SourceFile.Name & vbCrLf & vbCrLf & SourceFile.LastErr
+            Dim Details As String = SourceFile.Name & vbCrLf & vbCrLf & SourceFile.LastErr
             Message("Die Datei konnte nicht kopiert werden",
             "La copia del file ha dato errore",
             "The copy of the file raises an exception",
-            Test, MsgBoxStyle.Exclamation)
+            Details, MsgBoxStyle.Exclamation)
           Else
             If LVI IsNot Nothing Then
               Form1.Label7.Text = BytesText(MoreBytes) & " / " & BytesText(Bytes)
