@@ -25,11 +25,11 @@ Class IndexFiles
             line = line.Replace(vbLf, String.Empty).Replace(vbCr, String.Empty)
             ' Lines that are blank, have no slash, or start with one are skipped.
             If line > String.Empty AndAlso line.IndexOf("/") > 0 Then
-                Dim lines() As String = line.Split("/")
+                Dim fields() As String = line.Split("/")
 
                 ' Fields are Name/Length/OADate as written by IndexCreator; Val gives 0 for a
                 ' non-numeric field instead of throwing.
-                Dim File As New IndexFile(lines(0), Val(lines(1)), DateTime.FromOADate(Val(lines(2))))
+                Dim File As New IndexFile(fields(0), Val(fields(1)), DateTime.FromOADate(Val(fields(2))))
                 Add(File)
             End If
         Next

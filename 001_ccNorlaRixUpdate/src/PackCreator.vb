@@ -17,42 +17,42 @@ Friend Class PackCreator
         ' Every resource becomes one file: tool, library, document or prerequisite.
         Dim resSet As Resources.ResourceSet = My.Resources.ResourceManager.GetResourceSet(Globalization.CultureInfo.CurrentCulture, True, True)
         For Each entry As DictionaryEntry In resSet
-            Dim FileId As String = entry.Key.ToString
+            Dim FileName As String = entry.Key.ToString
             Dim cont As Object = entry.Value
             ' FilesIndex is the index itself, and bitmaps are not installed files.
-            If FileId = "FilesIndex" Then Continue For
+            If FileName = "FilesIndex" Then Continue For
             If TypeOf cont Is Bitmap Then Continue For
             Dim TargetDir As Dir = SoftDir
             ' Resource names carry no extension. This adds it and picks the folder; anything
             ' unlisted goes to Software as a DLL.
-            Select Case FileId
+            Select Case FileName
                 Case "AI_Master"
-                    FileId &= ".exe"
+                    FileName &= ".exe"
                 Case "vcredist_x86"
-                    FileId &= ".exe"
+                    FileName &= ".exe"
                     TargetDir = SysReq
                 Case "Systemvoraussetzungen"
-                    FileId &= ".txt"
+                    FileName &= ".txt"
                     TargetDir = SysReq
                 Case "EULA_AGB", "Anleitung"
-                    FileId &= ".pdf"
+                    FileName &= ".pdf"
                     TargetDir = DocuDir
                 Case "Markdig_License"
-                    FileId &= ".txt"
+                    FileName &= ".txt"
                     TargetDir = DocuDir
                 Case Else
-                    FileId &= ".dll"
+                    FileName &= ".dll"
             End Select
-            Dim indexEntry As IndexFile = Indexes.GetIndexFile(FileId)
+            Dim indexEntry As IndexFile = Indexes.GetIndexFile(FileName)
             If indexEntry Is Nothing Then
                 ' Resource names cannot hold dots, so the index is tried again with underscores as
                 ' dots. "Foo_Bar.dll" becomes "Foo.Bar.dll".
-                FileId = FileId.Replace("_", ".")
-                indexEntry = Indexes.GetIndexFile(FileId)
+                FileName = FileName.Replace("_", ".")
+                indexEntry = Indexes.GetIndexFile(FileName)
             End If
             ' Resources missing from the index are not written at all.
             If indexEntry IsNot Nothing Then
-                Dim F As File = TargetDir.File(FileId)
+                Dim F As File = TargetDir.File(FileName)
                 If TypeOf cont Is String Then
                     F.Content = CStr(cont)
                 Else
@@ -76,7 +76,7 @@ Friend Class PackCreator
                 End Select
             Else
                 If cc.NorlaRix.Application.IsDeveloperEnvironment Then
-                    MsgBox("Missing " & FileId)
+                    MsgBox("Missing " & FileName)
                 End If
             End If
         Next
