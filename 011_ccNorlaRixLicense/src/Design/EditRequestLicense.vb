@@ -87,7 +87,7 @@ Friend Class EditRequestLicense
     ''' <summary>
     ''' Registrate the Product on the Server
     ''' </summary>
-    Private Sub bRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bDownLoad.Click
+    Private Sub bDownLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bDownLoad.Click
         If NeedLicense = False Then 'Weiter Demo-Modus
             RaiseEvent AfterCloseRequest(Me, New LicenseDialogResultEventArgs(Windows.Forms.DialogResult.Cancel))
         Else
@@ -103,10 +103,10 @@ Friend Class EditRequestLicense
             Else
                 Dim load As Server.LicensingFileData = Server.LicensingData
                 Dim Seller As Server.SellerData = load.Seller
-                Dim trnr As String = [To].Language("Es wurde keine Online-Lizenz bereit gestellt" + ChrW(13) + ChrW(10) + ChrW(13) + ChrW(10) + "Bitte kontaktieren Sie uns", _
+                Dim NoLicenseText As String = [To].Language("Es wurde keine Online-Lizenz bereit gestellt" + ChrW(13) + ChrW(10) + ChrW(13) + ChrW(10) + "Bitte kontaktieren Sie uns", _
                                         "Non è presente nessuna licenza in Internet" + ChrW(13) + ChrW(10) + ChrW(13) + ChrW(10) + "Per favore contattateci", _
                                         "There is not license present on the Internet" + ChrW(13) + ChrW(10) + ChrW(13) + ChrW(10) + "Please contact us")
-                [Do].Msg(trnr, MsgBoxStyle.Information, Me.ParentForm.Text)
+                [Do].Msg(NoLicenseText, MsgBoxStyle.Information, Me.ParentForm.Text)
 
             End If
         End If
