@@ -111,7 +111,7 @@ Public Class AIChatEditor
     ''' control, at least 220: 900 gives 300, 600 gives 200, raised to 220. Resetting HadFocus keeps
     ''' txPrompt_GotFocus from closing it at once.
     ''' </summary>
-    Private Sub bCompose_CheckedChanged(sender As Object, e As EventArgs) Handles AIChatEntrysEditor.AfterComposeClick
+    Private Sub AIChatEntrysEditor_AfterComposeClick(sender As Object, e As EventArgs) Handles AIChatEntrysEditor.AfterComposeClick
         Me.SuspendLayout()
 
         Me.AIProposeEditor.HadFocus = False
@@ -135,7 +135,7 @@ Public Class AIChatEditor
     ''' GetIsIncludeHistory strips the /h flag from Prompt by reference before the text is copied.
     ''' Double line breaks collapse to single ones. Only a non-empty prompt is sent.
     ''' </summary>
-    Private Sub mAIComposeEditor_AfterExecuteClick(sender As Object, e As EventArgs) Handles mAIProposeEditor.AfterExecuteClick
+    Private Sub mAIProposeEditor_AfterExecuteClick(sender As Object, e As EventArgs) Handles mAIProposeEditor.AfterExecuteClick
 
         Dim Prompt As String = Me.AIProposeEditor.SelectedPrompt
         Dim IsIncludeHistory As Boolean = GetIsIncludeHistory(Prompt)
@@ -157,21 +157,21 @@ Public Class AIChatEditor
     ''' break, four characters.
     ''' </summary>
     Private Function GetIsIncludeHistory(ByRef Prompt As String) As Boolean
-        Dim iCompleteHistory As Boolean
+        Dim IsIncludeHistory As Boolean
         If Prompt.EndsWith(vbCrLf) Then
             Prompt = Prompt.TrimEnd({CChar(vbCr), CChar(vbLf)})
         End If
         If Prompt.IndexOf(" /h" & vbCrLf) >= 0 Then
             Prompt = Prompt.Replace(" /h" & vbCrLf, String.Empty)
-            iCompleteHistory = True
+            IsIncludeHistory = True
         ElseIf Prompt.EndsWith(" /h") Then
             Prompt = Prompt.Substring(0, Prompt.Length - 3)
-            iCompleteHistory = True
+            IsIncludeHistory = True
         ElseIf Prompt.EndsWith(vbCrLf & "/h") Then
             Prompt = Prompt.Substring(0, Prompt.Length - 4)
-            iCompleteHistory = True
+            IsIncludeHistory = True
         End If
-        Return iCompleteHistory
+        Return IsIncludeHistory
     End Function
 
     Dim WithEvents mAIProposeEditor As AIProposeEditor
@@ -215,7 +215,7 @@ Public Class AIChatEditor
         bCompose.Checked = False
     End Sub
 
-    Private Sub AIChatEntrysEditor_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
+    Private Sub AIChatEditor_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
         AIChatEntrysEditor.Visible = True
 
         AIChatEntrysEditor.Invalidate()
@@ -233,11 +233,11 @@ Public Class AIChatEditor
 
     End Sub
 
-    Private Sub AIChatEntrysEditor1_Load(sender As Object, e As EventArgs) Handles AIChatEntrysEditor.Load
+    Private Sub AIChatEntrysEditor_Load(sender As Object, e As EventArgs) Handles AIChatEntrysEditor.Load
 
     End Sub
 
-    Private Sub AIChatEntrysEditor1_BackColorChanged(sender As Object, e As EventArgs) Handles AIChatEntrysEditor.BackColorChanged
+    Private Sub AIChatEntrysEditor_BackColorChanged(sender As Object, e As EventArgs) Handles AIChatEntrysEditor.BackColorChanged
         Me.BackColor = Me.AIChatEntrysEditor.BackColor
     End Sub
 

@@ -16,11 +16,11 @@ Public Class AIComposeEditor
         AiTemplatesControl.Fill(Context)
         SetData(Context.ComposeTemplates)
 
-        Dim Str1 As String = "Wähle links die Parameter aus und vervollständige sie im Textfeld, um der KI möglichst präzise Informationen zu übermitteln."
-        Dim Str2 As String = "Seleziona i parametri sulla sinistra e completali nel campo di testo per fornire all'AI le informazioni più accurate possibile."
-        Dim Str3 As String = "Select parameters on the left and complete them in the text field to provide the AI with the most accurate information."
+        Dim German As String = "Wähle links die Parameter aus und vervollständige sie im Textfeld, um der KI möglichst präzise Informationen zu übermitteln."
+        Dim Italian As String = "Seleziona i parametri sulla sinistra e completali nel campo di testo per fornire all'AI le informazioni più accurate possibile."
+        Dim English As String = "Select parameters on the left and complete them in the text field to provide the AI with the most accurate information."
 
-        lbInfo.Text = cc.To.Language(Str1, Str2, Str3)
+        lbInfo.Text = cc.To.Language(German, Italian, English)
         bClear.Tooltip = cc.To.Language("Textfeld löschen", "Svuota il campo di testo", "Clear text field")
         bCopy.Tooltip = cc.My.Texts.Copy
         bPastePaste.Tooltip = cc.My.Texts.Paste
@@ -103,7 +103,7 @@ Public Class AIComposeEditor
 
 #End Region
 
-    Private Sub bDelete_Click(sender As Object, e As EventArgs) Handles bClear.Click
+    Private Sub bClear_Click(sender As Object, e As EventArgs) Handles bClear.Click
         txPrompt.Clear()
         txPrompt.Focus()
     End Sub

@@ -89,7 +89,7 @@ Public Class AIProfileForm
         EnableButtons()
     End Sub
 
-    Private Sub bDonw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bDown.Click
+    Private Sub bDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bDown.Click
         WasMoved = True
         Dim i As Integer = Me.cloneProfiles.IndexOf(AIProfile)
         Me.cloneProfiles.Remove(AIProfile)

@@ -44,7 +44,7 @@ Public Class AIProfilesControl
     ''' <summary>
     ''' Raised again with this control as sender, not the inner editor.
     ''' </summary>
-    Private Sub AiProfilesEditor_AfterProfileSelect(sender As Object, e As AIProfileEventArgs) Handles AiProfileElementsEditor.AfterProfileSelect
+    Private Sub AiProfileElementsEditor_AfterProfileSelect(sender As Object, e As AIProfileEventArgs) Handles AiProfileElementsEditor.AfterProfileSelect
         RaiseEvent AfterProfileSelect(Me, e)
     End Sub
 

@@ -174,7 +174,7 @@ Public Class AIProposeEditor
         Refresh()
     End Sub
 
-    Private Sub bDelete_Click(sender As Object, e As EventArgs) Handles bClear.Click
+    Private Sub bClear_Click(sender As Object, e As EventArgs) Handles bClear.Click
         txPrompt.Clear()
         txPrompt.Focus()
     End Sub

@@ -110,7 +110,7 @@ Public Class AITemplateForm
         hMoveText()
         EnableButtons()
     End Sub
-    Private Sub bDonw_Click(sender As Object, e As EventArgs) Handles bDown.Click
+    Private Sub bDown_Click(sender As Object, e As EventArgs) Handles bDown.Click
         WasMoved = True
         Dim i = cloneTemplates.IndexOf(AITemplate)
         cloneTemplates.Remove(AITemplate)

@@ -40,7 +40,7 @@ Public Class AITemplatesControl
         MyBase.Dispose()
     End Sub
 
-    Private Sub Context_AfterEditA(sender As Object, e As AIProfileEventArgs) Handles Context.AfterEditAIProfile
+    Private Sub Context_AfterEditAIProfile(sender As Object, e As AIProfileEventArgs) Handles Context.AfterEditAIProfile
         ' Reloads only when the edited profile is the very object that owns the shown set, and
         ' never when no set is shown.
         If AITemplates IsNot Nothing AndAlso e.AIProfile Is AITemplates.ParentAIProfile Then
