@@ -154,7 +154,7 @@ Public Class SimpleWordControl
 
 #Region "changed Control"
 
-    Private Sub TextControl_Changed(sender As Object, e As EventArgs) Handles mSimpleWordEditor.AfterValueChange
+    Private Sub mSimpleWordEditor_AfterValueChange(sender As Object, e As EventArgs) Handles mSimpleWordEditor.AfterValueChange
         RaiseEvent AfterValueChange(Me, e)
     End Sub
 

@@ -108,26 +108,26 @@ Namespace Control
 				' Must come first, because the Set methods below do nothing until the toggle
 				' buttons are bound.
 				SetButtons()
-				Dim vTmp As String
-				vTmp = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarH"))
+				Dim StoredValue As String
+				StoredValue = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarH"))
 				' If nothing is stored yet, the editor's current setting is kept. Stored text that
 				' Val reads as 0 means hidden.
-				If vTmp = String.Empty Then
+				If StoredValue = String.Empty Then
 					SetRulerBarH(WordEditor.IsRulerBarH)
 				Else
-					SetRulerBarH(Val(vTmp) <> 0)
+					SetRulerBarH(Val(StoredValue) <> 0)
 				End If
-				vTmp = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarV"))
-				If vTmp = String.Empty Then
+				StoredValue = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsRulerBarV"))
+				If StoredValue = String.Empty Then
 					SetRulerBarV(WordEditor.IsRulerBarV)
 				Else
-					SetRulerBarV(Val(vTmp) <> 0)
+					SetRulerBarV(Val(StoredValue) <> 0)
 				End If
-				vTmp = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsStatusBar"))
-				If vTmp = String.Empty Then
+				StoredValue = cc.My.LayoutMaster.TextValue(LayoutKeyOf("IsStatusBar"))
+				If StoredValue = String.Empty Then
 					SetStatusBar(WordEditor.IsStatusBar)
 				Else
-					SetStatusBar(Val(vTmp) <> 0)
+					SetStatusBar(Val(StoredValue) <> 0)
 				End If
 			Else
 				' CInt(True) is -1, so visible is stored as "-1" and hidden as "0". The reader
@@ -139,9 +139,8 @@ Namespace Control
 		End Sub
 		'Lokale Buttons:
 		Private Sub SetButtons()
-			' Throws InvalidCastException if tabView is not a RibbonTab. Only the toolbars group
-			' is searched, matching the item names below.
-			For Each oGroup As RibbonGroup In CType(WordEditor.tabView, RibbonTab).RibbonGroups
+			' Only the toolbars group is searched, matching the item names below.
+			For Each oGroup As RibbonGroup In WordEditor.tabView.RibbonGroups
 				Select Case oGroup.Name
 					Case "TXITEM_ToolbarsGroup"
 						For Each oButton As System.Windows.Forms.Control In oGroup.RibbonItems

@@ -80,13 +80,13 @@ Namespace Control
 		End Property
 		Public Property DefaultFileName As String
 			Get
-				Dim vTmp As String = cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileName"))
-				If vTmp = String.Empty Then
+				Dim FileName As String = cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileName"))
+				If FileName = String.Empty Then
 					' With no stored name, the print job text is offered instead.
-					vTmp = Context.PrintJobText
+					FileName = Context.PrintJobText
 				Else
 				End If
-				Return vTmp
+				Return FileName
 			End Get
 			Set(value As String)
 				' VB string comparison treats Nothing as empty, so neither Nothing nor ""
@@ -96,13 +96,13 @@ Namespace Control
 		End Property
 		Public Property DefaultFileExt As String
 			Get
-				Dim vTmp As String = cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt"))
-				If vTmp = String.Empty Then
+				Dim FileExt As String = cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt"))
+				If FileExt = String.Empty Then
 					' With no stored extension, all files are offered.
-					vTmp = "*.*"
+					FileExt = "*.*"
 				Else
 				End If
-				Return vTmp
+				Return FileExt
 			End Get
 			Set(value As String)
 				If value > String.Empty Then cc.My.LayoutMaster.TextValue(Context.LayoutKeyOf("FileExt")) = value

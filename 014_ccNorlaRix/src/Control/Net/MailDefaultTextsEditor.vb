@@ -67,7 +67,7 @@ Public Class MailDefaultTextsEditor
         End If
     End Sub
 
-    Private Sub MailDefaultTextEditor_AfterDeleteTreeItem(sender As Object, e As cc.NorlaRix.Build.TreeItemEventArgs) Handles Me.AfterDeleteTreeItem
+    Private Sub MailDefaultTextsEditor_AfterDeleteTreeItem(sender As Object, e As cc.NorlaRix.Build.TreeItemEventArgs) Handles Me.AfterDeleteTreeItem
 
     End Sub
 

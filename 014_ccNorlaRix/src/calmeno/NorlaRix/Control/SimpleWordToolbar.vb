@@ -49,7 +49,7 @@ Public Class SimpleWordToolbar
 		If Me.Clipboard IsNot Nothing Then Me.bPastePlain.Enabled = Clipboard.CanPasteText
 	End Sub
 
-	Private Sub ButtonBar1_Resize(sender As Object, e As EventArgs) Handles ButtonBar.Resize
+	Private Sub ButtonBar_Resize(sender As Object, e As EventArgs) Handles ButtonBar.Resize
 		Me.Height = ButtonBar.Height
 	End Sub
 #End Region
@@ -212,12 +212,12 @@ Public Class CopyLanguageButton
 				If IT > String.Empty Then Add.CommaValue(Value, p & [Do].TrimEnd(IT, "."c) & p)
 				If EN > String.Empty Then Add.CommaValue(Value, p & [Do].TrimEnd(EN, "."c) & p)
 				If Value > String.Empty Then
-					Dim Btn3 As New ButtonItem("MA", "toLanguage")
-					Me.SubItems.Add(Btn3)
-					Btn3.BeginGroup = True
-					Btn3.Tag = Value
-					Btn3.Image = Global.cc.NorlaRix.My.Resources.Translate24is
-					AddHandler Btn3.Click, AddressOf bCopyLanguages_Click
+					Dim AllLanguagesButton As New ButtonItem("MA", "toLanguage")
+					Me.SubItems.Add(AllLanguagesButton)
+					AllLanguagesButton.BeginGroup = True
+					AllLanguagesButton.Tag = Value
+					AllLanguagesButton.Image = Global.cc.NorlaRix.My.Resources.Translate24is
+					AddHandler AllLanguagesButton.Click, AddressOf bCopyLanguages_Click
 
 				End If
 			End If
@@ -251,7 +251,7 @@ Public Class CopyLanguageButton
 		' Only lines split on line feed are searched, and the first line whose start is one of the
 		' three labels plus ": " wins. The result skips the label and the two characters of ": ",
 		' so "Deutsch: Haus" yields "Haus".
-		Dim s As String() = Text.Split(ChrW(10))
+		Dim s As String() = Text.Split(ControlChars.Lf)
 		For Each Value As String In s
 			If Value.StartsWith(DE & ": ") Then Return Value.Substring(DE.Length + 2)
 			If Value.StartsWith(IT & ": ") Then Return Value.Substring(IT.Length + 2)
