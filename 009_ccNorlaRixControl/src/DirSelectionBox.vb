@@ -211,11 +211,11 @@ Partial Public Class DirSelectionBox
         If e.KeyCode = Keys.Enter Then Me.SelectDir()
     End Sub
 
-    Private Sub ImageLabel1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbSelect.Click
+    Private Sub lbSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbSelect.Click
         Me.SelectDir()
     End Sub
 
-    Private Sub obOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbOpen.Click
+    Private Sub lbOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbOpen.Click
         If Not Me.IsEmpty Then Me.Value.Show()
     End Sub
 
@@ -339,14 +339,14 @@ Partial Public Class DirSelectionBox
     End Property
 
 
-    Private Sub TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub DirSelectionBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         If Not HasUnDo Then
             If Not Me.UnDoMaster Is Nothing Then Me.UnDoMaster.SetBefore(Me, Me.TextBox1.Text)
         End If
 
     End Sub
 
-    Private Sub TextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+    Private Sub DirSelectionBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         If Not HasUnDo Then
             If Not Me.UnDoMaster Is Nothing Then Me.UnDoMaster.SetAfter(Me, Me.TextBox1.Text)
         End If

@@ -44,9 +44,9 @@ Public Class Form
         ' The stored bag is the starting point, so entries not written below keep their last
         ' values.
         Dim b As Data.Bag = cc.My.LayoutMaster.RegistrySettingBag(Me.LayoutName)
-        Dim lbea As New LayoutBeforeEventArgs(b, True)
-        RaiseEvent BeforeLayout(Me, lbea)
-        If Not lbea.Cancel Then
+        Dim Args As New LayoutBeforeEventArgs(b, True)
+        RaiseEvent BeforeLayout(Me, Args)
+        If Not Args.Cancel Then
             Dim r As Rectangle = Me.Bounds()
             Select Case Me.WindowState
                 ' While minimized or maximized, the bounds are not stored. The last normal-state
@@ -68,7 +68,7 @@ Public Class Form
             ' Child layouts are written straight to the store under their own names, not into the
             ' returned bag.
             Me.GetChildLayoutOf(Me)
-            RaiseEvent AfterLayout(Me, lbea)
+            RaiseEvent AfterLayout(Me, Args)
         End If
         Return b
     End Function
@@ -98,9 +98,9 @@ Public Class Form
         ' SetLayout, so the second call from SetLayout(String) does nothing.
         If Me.LayoutNameDone <= String.Empty OrElse Me.LayoutNameDone <> LayoutName Then
             Me.LayoutNameDone = LayoutName
-            Dim lbea As New LayoutBeforeEventArgs(Value, False)
-            RaiseEvent BeforeLayout(Me, lbea)
-            If Not lbea.Cancel Then
+            Dim Args As New LayoutBeforeEventArgs(Value, False)
+            RaiseEvent BeforeLayout(Me, Args)
+            If Not Args.Cancel Then
                 If Value IsNot Nothing AndAlso Not Value.IsEmpty Then
                     With Value
                         ' All four values at zero means no stored position, and the default
@@ -140,7 +140,7 @@ Public Class Form
                         End If
                     End With
                 End If
-                RaiseEvent AfterLayout(Me, lbea)
+                RaiseEvent AfterLayout(Me, Args)
             End If
         End If
     End Sub

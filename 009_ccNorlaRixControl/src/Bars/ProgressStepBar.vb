@@ -57,7 +57,7 @@ Public Class ProgressStepBar
             LastChange = Now
         End If
     End Sub
-    Private Sub ProgressStepBarList_ProgressChanged(ByVal sender As Object, ByVal e As cc.NorlaRix.Control.Bars.ProgressStepBarListEventArgs) Handles mProgressStepBarList.ProgressStepChanged
+    Private Sub mProgressStepBarList_ProgressStepChanged(ByVal sender As Object, ByVal e As cc.NorlaRix.Control.Bars.ProgressStepBarListEventArgs) Handles mProgressStepBarList.ProgressStepChanged
         ' Showing happens before the throttle check, so a hidden bar reappears even when this
         ' update is skipped.
         If Not Visible AndAlso AutoHide Then Visible = True
@@ -72,7 +72,7 @@ Public Class ProgressStepBar
             LastFire = Now
         End If
     End Sub
-    Private Sub mProgressStepBarList_ProgressEnded(ByVal sender As Object, ByVal e As ProgressStepBarListEventArgs) Handles mProgressStepBarList.ProgressStepEnded
+    Private Sub mProgressStepBarList_ProgressStepEnded(ByVal sender As Object, ByVal e As ProgressStepBarListEventArgs) Handles mProgressStepBarList.ProgressStepEnded
         If AutoHide Then Hide()
     End Sub
     Protected Overrides Sub OnSizeChanged(e As EventArgs)

@@ -50,14 +50,14 @@ Public Class Splitter
     ''' </summary>
     Public Function GetLayout() As Bag Implements ILayoutControl.GetLayout
         Dim Value As New Bag
-        Dim ale As LayoutBeforeEventArgs = New LayoutBeforeEventArgs(Value, True)
+        Dim Args As LayoutBeforeEventArgs = New LayoutBeforeEventArgs(Value, True)
 
-        RaiseEvent BeforeLayout(Me, ale)
-        If Not ale.Cancel Then
+        RaiseEvent BeforeLayout(Me, Args)
+        If Not Args.Cancel Then
 
             Value.IntegerValue("Width") = SplitPosition
 
-            RaiseEvent AfterLayout(Me, ale)
+            RaiseEvent AfterLayout(Me, Args)
 
         End If
         Return Value
@@ -68,16 +68,16 @@ Public Class Splitter
     ''' BeforeLayout cancelled.
     ''' </summary>
     Public Sub SetLayout(Value As Bag) Implements ILayoutControl.SetLayout
-        Dim ale As LayoutBeforeEventArgs = New LayoutBeforeEventArgs(Value, False)
+        Dim Args As LayoutBeforeEventArgs = New LayoutBeforeEventArgs(Value, False)
 
-        RaiseEvent BeforeLayout(Me, ale)
-        If Not ale.Cancel Then
+        RaiseEvent BeforeLayout(Me, Args)
+        If Not Args.Cancel Then
 
             If Not Value Is Nothing AndAlso Not Value.IsEmpty Then
                 SplitPosition = Value.IntegerValue("Width")
             End If
 
-            RaiseEvent AfterLayout(Me, ale)
+            RaiseEvent AfterLayout(Me, Args)
 
         End If
     End Sub

@@ -63,9 +63,9 @@ Public Class TextBox
     Public WriteOnly Property AutoCompleteList() As System.Collections.ArrayList
         Set(ByVal Value As System.Collections.ArrayList)
             If Not Value Is Nothing AndAlso Value.Count <> 0 Then
-                Dim txtal As New AutoCompleteStringCollection
-                txtal.AddRange(Value.ToArray(GetType(String)))
-                AutoCompleteCustomSource = txtal
+                Dim Suggestions As New AutoCompleteStringCollection
+                Suggestions.AddRange(Value.ToArray(GetType(String)))
+                AutoCompleteCustomSource = Suggestions
                 AutoCompleteMode = AutoCompleteMode.SuggestAppend
             Else
                 AutoCompleteCustomSource = Nothing

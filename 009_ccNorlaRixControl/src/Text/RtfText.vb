@@ -175,13 +175,13 @@ Partial Public Class RtfText
     ''' -1 never matches a real line or index, so the first call always reports.
     ''' </summary>
     Private mLine As Integer = -1
-    Private mPosistion As Integer = -1
+    Private mPosition As Integer = -1
     Private Sub DoPositionInfo(ByVal Reset As Boolean)
         Dim Zeile As Integer = RichTextBox1.GetLineFromCharIndex(RichTextBox1.SelectionStart) + 1
         If Reset OrElse Zeile <> mLine Then
             Dim i As Integer = RichTextBox1.SelectionStart
-            If Reset OrElse i <> mPosistion Then
-                mPosistion = i
+            If Reset OrElse i <> mPosition Then
+                mPosition = i
                 mLine = Zeile
                 Dim ea As New RichTextPositionEventArgs(Me, Zeile, i)
                 RaiseEvent AfterRtfPositionChanged(Me, ea)

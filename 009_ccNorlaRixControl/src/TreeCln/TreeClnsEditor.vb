@@ -9,7 +9,7 @@ Partial Public Class TreeClnsEditor
     Implements ITreeClnsEditor
 #Region "NHP Members"
     Private OnSave As Boolean
-    Private Foküse As Integer
+    Private FocusCount As Integer
     Private LastY As Integer
     Private mTopPanelH As Integer
     Private mValuePanelH As Integer
@@ -62,23 +62,23 @@ Partial Public Class TreeClnsEditor
             Exit Sub
         End If
         SuspendLayout()
-        Dim Fold As TreeClnEditor = ExpandedEditor
-        If Fold IsNot Nothing Then
+        Dim OldEditor As TreeClnEditor = ExpandedEditor
+        If OldEditor IsNot Nothing Then
             OnSave = True
             ' On a successful save the two levels trade heights. The old level takes the new
             ' level's height, and the new level gets the old height plus 12. For example, heights
             ' 24 and 168 become 168 and 36. If the save fails, the switch is cancelled and focus
             ' returns to the level that still holds unsaved input.
-            If Fold.Save() = True Then
-                Dim h As Integer = Fold.Height
+            If OldEditor.Save() = True Then
+                Dim h As Integer = OldEditor.Height
                 Dim x As Integer = e.Editor.Control.Height
-                Fold.Height = x
+                OldEditor.Height = x
                 e.Editor.Control.Height = h + 12
-                Fold.Collapse()
+                OldEditor.Collapse()
                 SetMinimumSize()
             Else
                 e.Cancel = True
-                Fold.Focus()
+                OldEditor.Focus()
             End If
             OnSave = False
         End If
@@ -159,7 +159,7 @@ Partial Public Class TreeClnsEditor
     Private Sub TreeClnEditor_GotFocus(sender As Object, e As EventArgs)
         Dim Edit As TreeClnEditor
         ' Counts focus entries minus exits across all levels.
-        Foküse += 1
+        FocusCount += 1
         Edit = DirectCast(sender, TreeClnEditor)
         ' An empty FocusBackColor means no highlight. The colour restored on lost focus is the
         ' BackColor captured when FocusBackColor was set.
@@ -167,7 +167,7 @@ Partial Public Class TreeClnsEditor
         RaiseEvent GotFocus(Me, New EventArgs)
     End Sub
     Private Sub TreeClnEditor_LostFocus(sender As Object, e As EventArgs)
-        Foküse -= 1
+        FocusCount -= 1
         If Not FocusBackColor.IsEmpty Then
             DirectCast(sender, TreeClnEditor).ValuePanel1.BackColor = mBackColor
             Refresh()
@@ -343,7 +343,7 @@ Partial Public Class TreeClnsEditor
     Private Sub UpdateUndo(IsGot As Boolean)
         If HasUnDo Then
             Dim Info = New UnDoInfo
-            Info.ExtendedInd = ExtendedEditorIndex()
+            Info.ExtendedInd = ExpandedEditorIndex()
             Dim ActDescr As String = cc.To.Language( _
                 "Bereichswechsel",
                 "Cambio sezione",
@@ -358,7 +358,7 @@ Partial Public Class TreeClnsEditor
     ''' <summary>
     ''' Returns 0 when no level is expanded, the default value of an Integer function.
     ''' </summary>
-    Private Function ExtendedEditorIndex() As Integer
+    Private Function ExpandedEditorIndex() As Integer
         Dim Edit As TreeClnEditor
         Dim Ind As Integer
         For Each Edit In TreeClnEditors

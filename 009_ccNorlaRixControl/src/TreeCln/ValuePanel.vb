@@ -728,15 +728,15 @@ Public Class ValuePanel
 
 
     'UserControl events
-    Private Sub TreeClnEditor_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub ValuePanel_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         RaiseEvent GotFocus(Me, New EventArgs)
     End Sub
 
-    Private Sub TreeClnEditor_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub ValuePanel_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         RaiseEvent LostFocus(Me, New EventArgs)
     End Sub
 
-    Private Sub TreeClnEditor_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub ValuePanel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         If IsExpanded Then
             Dim Hgt As Int32 = Me.Height - 22
             ' The list shrinks one pixel at a time, and its MinimumSize is lowered each step,
@@ -1043,7 +1043,7 @@ Public Class ValuePanel
 
 #Region " Context Menu"
 
-    Private Sub ContextMenuStrip1_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenu.Opening
+    Private Sub ContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenu.Opening
         InitMenu()
     End Sub
 
@@ -1158,11 +1158,11 @@ Public Class ValuePanel
 #Region " UnDoInfo"
 
 
-    Private Sub TreeClnEditor_Enter1(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub ValuePanel_EnterUnDo(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         UpDateUndo(True)
     End Sub
 
-    Private Sub TreeClnEditor_Leave1(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub ValuePanel_LeaveUnDo(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         UpDateUndo(False)
     End Sub
 
@@ -1172,13 +1172,13 @@ Public Class ValuePanel
     ''' </summary>
     Private Sub UpDateUndo(ByVal IsGot As Boolean)
         If HasUnDo Then
-            Dim UnDo As New UnDoInfo
-            UnDo.IsExpanded = IsExpanded
-            Dim UnDoText As String = cc.To.Language("Bereich auf/zu", "apri/chiudi sezione", "open/close section")
+            Dim Info As New UnDoInfo
+            Info.IsExpanded = IsExpanded
+            Dim ActionText As String = cc.To.Language("Bereich auf/zu", "apri/chiudi sezione", "open/close section")
             If IsGot Then
-                UnDoMaster.SetBefore(Me, UnDo, UnDo, UnDoText)
+                UnDoMaster.SetBefore(Me, Info, Info, ActionText)
             Else
-                UnDoMaster.SetAfter(Me, UnDo, UnDo, UnDoText)
+                UnDoMaster.SetAfter(Me, Info, Info, ActionText)
             End If
         End If
     End Sub

@@ -232,7 +232,7 @@ Public Property IsReadOnly As Boolean
     End Function
     Private Sub TextBox1_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles TextBox1.PreviewKeyDown
         If e.KeyCode = Keys.Enter Then
-            If e.Modifiers = 0 Then
+            If e.Modifiers = Keys.None Then
             End If
         End If
     End Sub
@@ -301,7 +301,7 @@ Public Property IsReadOnly As Boolean
         End Set
     End Property
 
-    Private Sub TextBox_GotFocus(sender As Object, e As EventArgs) Handles MyBase.GotFocus
+    Private Sub FileSelectionBox_GotFocus(sender As Object, e As EventArgs) Handles MyBase.GotFocus
         If Not HasUnDo AndAlso UnDoMaster IsNot Nothing Then
             UnDoMaster.SetBefore(Me, TextBox1.Text)
         End If
@@ -309,12 +309,12 @@ Public Property IsReadOnly As Boolean
 
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         ' Enter with no modifier opens the file dialog. Shift+Enter or Ctrl+Enter does not.
-        If e.KeyCode = Keys.Enter AndAlso e.Modifiers = 0 Then
+        If e.KeyCode = Keys.Enter AndAlso e.Modifiers = Keys.None Then
             SelectFile()
         End If
     End Sub
 
-    Private Sub TextBox_LostFocus(sender As Object, e As EventArgs) Handles MyBase.LostFocus
+    Private Sub FileSelectionBox_LostFocus(sender As Object, e As EventArgs) Handles MyBase.LostFocus
         If Not HasUnDo AndAlso UnDoMaster IsNot Nothing Then
             UnDoMaster.SetAfter(Me, TextBox1.Text)
         End If

@@ -236,7 +236,7 @@ Public Class ListBox
         MyBase.OnDrawItem(e)
         If TypeOf OItem Is ListBoxItem Then
             ' An item gets its owner reference only once it has been painted.
-            CType(OItem, ListBoxItem).mListBox = CType(Me, ListBox)
+            CType(OItem, ListBoxItem).mListBox = Me
         End If
     End Sub
 
