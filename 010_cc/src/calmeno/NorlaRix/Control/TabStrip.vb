@@ -277,7 +277,6 @@ Namespace cc.NorlaRix.Control
 
         Private Sub Tab_SelectedTabChanged(ByVal sender As Object, ByVal e As SuperTabStripSelectedTabChangedEventArgs) Handles Me.SelectedTabChanged
 
-            Dim NewTabItem As SuperTabItem = e.NewValue
             Dim Args As New TabChangeEventArgs(e.OldValue, e.NewValue)
             DoAfterTabChange(Args)
         End Sub

@@ -327,11 +327,11 @@ Public Class DCContextMenu
         Me.ParentControlParent = Me.ParentControl.Parent
     End Sub
 
-    Private Sub ParentControlParentParent_ParentChanged(sender As Object, e As EventArgs) Handles ParentControlParent.ParentChanged
+    Private Sub ParentControlParent_ParentChanged(sender As Object, e As EventArgs) Handles ParentControlParent.ParentChanged
         Me.ParentControlParentParent = Me.ParentControlParent.Parent
     End Sub
 
-    Private Sub ParentControlParentParentParent_ParentChanged(sender As Object, e As EventArgs) Handles ParentControlParentParent.ParentChanged
+    Private Sub ParentControlParentParent_ParentChanged(sender As Object, e As EventArgs) Handles ParentControlParentParent.ParentChanged
         Me.ParentControlParentParentParent = Me.ParentControlParentParent.Parent
     End Sub
 

@@ -237,8 +237,8 @@ Public Class DirectoryField
   (System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
   Public Property LayoutName As String
     Get
-      ' With no layout name set, the control's Name is used, so saving at 260 happens whenever
-      ' Name is set.
+      ' With no layout name set, the control's Name is used, so SelectDir stores the chosen
+      ' folder under Name whenever Name is set.
       If Me.mLayoutName = "" Then
         Return Me.Name
       Else

@@ -255,7 +255,7 @@ Public Class FileDirSelector : Inherits DevComponents.DotNetBar.CrumbBar
             OfItem.SubItems.Add(Item)
         Next
     End Sub
-    Private Sub DirSelector1_SelectedItemChanging(ByVal sender As Object, ByVal e As CrumbBarSelectionEventArgs) Handles Me.SelectedItemChanging
+    Private Sub FileDirSelector_SelectedItemChanging(ByVal sender As Object, ByVal e As CrumbBarSelectionEventArgs) Handles Me.SelectedItemChanging
         Dim Item As FileDirSelector.DirItem = e.NewSelectedItem
         ' Subfolders are loaded the first time an item with none loaded is selected. This happens
         ' before listeners are asked, so they stay loaded even if the change is cancelled.

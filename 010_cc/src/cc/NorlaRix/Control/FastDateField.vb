@@ -235,13 +235,13 @@ Namespace cc.NorlaRix.Control
 
         ' Predicts the text after this key: the selection is replaced by the key and the rest is
         ' trimmed. Enter leaves the text as it is.
-        If e.KeyChar <> Chr(13) Then 'No Enter press yet
+        If e.KeyChar <> ControlChars.Cr Then 'No Enter press yet
             DateStr = DateStr.Substring(0, Index) & CStr(e.KeyChar) _
              & DateStr.Substring(Index + TextBox1.SelectionLength).Trim()
         Else : DateStr = DateStr
         End If
-        DateStr = DateStr.Replace(Chr(13), "")
-        Dim args As New DateInputBeforeEventArgs(DateStr, e.KeyChar = Chr(13))
+        DateStr = DateStr.Replace(ControlChars.Cr, "")
+        Dim args As New DateInputBeforeEventArgs(DateStr, e.KeyChar = ControlChars.Cr)
         RaiseEvent BeforeDateInput(Me, args)
         ' A handler may replace the text (Handled) or stop processing (Cancel). Cancel without
         ' Handled restores Me.Text.
@@ -344,8 +344,8 @@ Namespace cc.NorlaRix.Control
                      & DateStr.Substring(Index + TextBox1.SelectionLength)
                     e.Handled = GetTimeSeparatorCount(DateStr) > 2
 
-                Case Chr(8)
-                Case Chr(13)
+                Case ControlChars.Back
+                Case ControlChars.Cr
                     e.Handled = True
                     Dim Parts As String() = DateStr.Replace(TimeSeparator, mTimeSeparator).Split(mTimeSeparator)
                     Select Case Parts.Length
@@ -408,8 +408,8 @@ Namespace cc.NorlaRix.Control
                     DateStr = DateStr.Substring(0, Index) & CStr(e.KeyChar) _
                      & DateStr.Substring(Index + TextBox1.SelectionLength)
                     e.Handled = GetDateSeparatorCount(DateStr) > 2
-                Case Chr(8)
-                Case Chr(13)
+                Case ControlChars.Back
+                Case ControlChars.Cr
                     e.Handled = True
                     Dim Parts As String() = DateStr.Split(DateSeparator)
                     Select Case Parts.Length
@@ -437,7 +437,7 @@ Namespace cc.NorlaRix.Control
                                     End If
                                     TextBox1.Text = DateStr
                                     RaiseEvent KeyPress(sender, e)
-                                    If e.KeyChar = Chr(13) Then
+                                    If e.KeyChar = ControlChars.Cr Then
                                         If args.IsShiftEnter Then TextBox1.SelectionStart = TextBox1.Text.Length
                                         RaiseEvent AfterEnterPress(Me, New System.EventArgs)
                                     End If
@@ -451,7 +451,7 @@ Namespace cc.NorlaRix.Control
                                     ' century. With a year of 2024, "35" becomes 1935 and "34"
                                     ' becomes 2034, "7" becomes 2027 and "123" becomes 1123.
                                     If Val(Parts(2)) > Val(NowDate.Year.ToString.Substring(2, 2)) + 10 Then _
-                                     Parts(2) = CStr(NowDate.Year - 100).ToString.Substring(0, 4 - Parts(2).Length) & Parts(2) _
+                                     Parts(2) = CStr(NowDate.Year - 100).Substring(0, 4 - Parts(2).Length) & Parts(2) _
                                      Else : Parts(2) = NowDate.Year.ToString.Substring(0, 4 - Parts(2).Length) & Parts(2)
                                 End If
                             End If
@@ -490,7 +490,7 @@ Namespace cc.NorlaRix.Control
         args.Text = TextBox1.Text : RaiseEvent AfterDateInput(Me, args)
         RaiseEvent KeyPress(sender, e)
         ' Enter always ends handled, so the TextBox never inserts it.
-        If e.KeyChar = Chr(13) Then RaiseEvent AfterEnterPress(Me, New System.EventArgs) : e.Handled = True
+        If e.KeyChar = ControlChars.Cr Then RaiseEvent AfterEnterPress(Me, New System.EventArgs) : e.Handled = True
     End Sub
     Event BeforeDateInput(ByVal sender As Object, ByVal e As DateInputBeforeEventArgs)
     Event AfterDateInput(ByVal sender As Object, ByVal e As DateInputEventArgs)
@@ -617,7 +617,7 @@ Namespace cc.NorlaRix.Control
         If IsDate(TextBox1.Text) Then
             FormatValue()
         ElseIf TextBox1.Text <> "" Then
-            TextBox1_KeyPress(TextBox1, New System.Windows.Forms.KeyPressEventArgs(Chr(13)))
+            TextBox1_KeyPress(TextBox1, New System.Windows.Forms.KeyPressEventArgs(ControlChars.Cr))
             If IsDate(TextBox1.Text) Then FormatValue()
             TextBox1.BackColor = Color.Gold 'value is out of bounds range
         End If
@@ -679,7 +679,7 @@ Namespace cc.NorlaRix.Control
 
     Private Sub FastDateField_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
         ' Leaving the box with nonblank text completes it as if Enter were pressed.
-        If TextBox1.Text.Trim() > "" Then TextBox1_KeyPress(sender, New System.Windows.Forms.KeyPressEventArgs(Chr(13)))
+        If TextBox1.Text.Trim() > "" Then TextBox1_KeyPress(sender, New System.Windows.Forms.KeyPressEventArgs(ControlChars.Cr))
     End Sub
 
     Private Sub FastDateField_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
@@ -696,10 +696,10 @@ Namespace cc.NorlaRix.Control
         ' Draws a small "e" at the bottom left while unfocused, when valIsPaintErr and valHasErr
         ' are both set.
         If valIsPaintErr AndAlso Not OnFocus AndAlso valHasErr Then
-            Dim Y As New Point
-            Y.X = 0
-            Y.Y = Height - 12
-            e.Graphics.DrawString("e", New System.Drawing.Font(Font.Name, 7), New SolidBrush(Color.OrangeRed), CType(Y, PointF))
+            Dim TextLocation As New Point
+            TextLocation.X = 0
+            TextLocation.Y = Height - 12
+            e.Graphics.DrawString("e", New System.Drawing.Font(Font.Name, 7), New SolidBrush(Color.OrangeRed), CType(TextLocation, PointF))
         End If
 
     End Sub

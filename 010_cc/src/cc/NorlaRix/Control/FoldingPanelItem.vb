@@ -156,7 +156,7 @@ Public Class FoldingPanelItem
             mHasEditorDataColor = value
         End Set
     End Property
-    Private Sub FoldingPanelItem_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lbText.Paint
+    Private Sub lbText_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lbText.Paint
         ' Drawn in the label's Paint, so IsHasEditorData invalidates lbText to show or hide the
         ' dot.
         If IsHasEditorData Then
@@ -178,21 +178,21 @@ Public Class FoldingPanelItem
         IsExpanded = False
     End Sub
 
-    Private mExpended As Boolean
+    Private mShownExpanded As Boolean
     Private onExpand As Boolean
     Private Sub SetExpanded()
         ' Returns when the visual state already matches, so the setter, the toggle handler and
         ' ManagedControl can all call this without repeating the work.
-        If mExpended = IsExpanded Then Return
+        If mShownExpanded = IsExpanded Then Return
         If onExpand Then Return
-        mExpended = IsExpanded
-        Dim CurrentValue As Boolean = mExpended
+        mShownExpanded = IsExpanded
+        Dim CurrentValue As Boolean = mShownExpanded
         Dim E As New FoldingPanelItemBeforeEventArgs(Me)
         ' Raised before any visual change, so a handler setting Cancel leaves the image, toggle
         ' and editor untouched. A handler that throws is only reported and does not cancel.
         DoBeforeExpandChange(E)
-        If E.Cancel Then Me.mExpended = CurrentValue : Return
-        ' While set, the bExpand.Checked change below re-enters Button_CheckedChanged, and that
+        If E.Cancel Then Me.mShownExpanded = CurrentValue : Return
+        ' While set, the bExpand.Checked change below re-enters bExpand_CheckedChanged, and that
         ' call returns here at once.
         onExpand = True
         If IsExpanded Then
@@ -211,7 +211,7 @@ Public Class FoldingPanelItem
         onExpand = False
     End Sub
 
-    Private Sub Button_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bExpand.CheckedChanged
+    Private Sub bExpand_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bExpand.CheckedChanged
         ' Ignores Checked changes made before Fill, when Context is still Nothing.
         If Not IsFilled Then Return
         ' The only item that has an editor cannot be collapsed through the toggle.

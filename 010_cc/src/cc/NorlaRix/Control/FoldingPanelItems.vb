@@ -199,8 +199,8 @@ Public Class FoldingPanelItems
         End If
         AddHandler Panel.BeforeExpandChange, AddressOf manPanel_BeforeExpandChange
         AddHandler Panel.AfterExpandChange, AddressOf manPanel_AfterExpandChange
-        AddHandler Panel.AfterGotFocus, AddressOf FolerPanelItem_AfterGotFocus
-        AddHandler Panel.AfterLostFocus, AddressOf FolerPanelItem_AfterLostFocus
+        AddHandler Panel.AfterGotFocus, AddressOf PanelItem_AfterGotFocus
+        AddHandler Panel.AfterLostFocus, AddressOf PanelItem_AfterLostFocus
 
         ' Width is applied only when the panel is not already a child of ParentControl.
         ' PreferedWidht wins when above 0. Otherwise a PanelWidth of 0 or less stretches and
@@ -354,12 +354,12 @@ Public Class FoldingPanelItems
     ''' The event is raised before mFocusedPanelItem is updated, so handlers still see the previous
     ''' item in FocusedPanelItem. A lost focus never clears it.
     ''' </summary>
-    Private Sub FolerPanelItem_AfterGotFocus(sender As Object, e As FoldingPanelItemEventArgs)
+    Private Sub PanelItem_AfterGotFocus(sender As Object, e As FoldingPanelItemEventArgs)
         DoAfterPanelGotFocus(e)
         mFocusedPanelItem = e.FoldingPanelItem
     End Sub
 
-    Private Sub FolerPanelItem_AfterLostFocus(sender As Object, e As FoldingPanelItemEventArgs)
+    Private Sub PanelItem_AfterLostFocus(sender As Object, e As FoldingPanelItemEventArgs)
         DoAfterPanelLostFocus(e)
     End Sub
 

@@ -27,16 +27,15 @@ Public Class InfoHolderControl
         ' Splitting on CR alone leaves any LF at the start of the next line.
         Text = Text.Replace("<", "[")
         Text = Text.Replace(">", "]")
-        InfoText = Text.Split(Chr(13))
+        InfoText = Text.Split(ControlChars.Cr)
     End Sub
 
     Public Function GetText() As String
         Dim temp As String = ToText(InfoText)
         If Me.Text.IndexOf("<b>") < 0 Then
             Dim NewLine As String = "<br/>"
-            Dim BillEnt As Char = Chr(34)
             Dim Result As String = String.Empty
-            Dim Lines As String() = temp.Split(Chr(13))
+            Dim Lines As String() = temp.Split(ControlChars.Cr)
             For Each Line As String In Lines
                 Dim isH4 As Boolean = False
                 ' One past the colon, or 0 when there is none. "Name: abc" gives 5 and becomes
@@ -71,7 +70,7 @@ Public Class InfoHolderControl
             temp.Replace("<", "[")
             temp.Replace(">", "]")
             temp.Append(s)
-            temp.Append(Chr(13) & Chr(10))
+            temp.Append(ControlChars.CrLf)
         Next
         Return temp.ToString
     End Function
@@ -110,18 +109,18 @@ Public Class InfoHolderControl
         Dim InfoForm As New InfoHolderForm
         InfoForm.Fill()
         Dim Titel As String = Nothing
-        Dim psytvpnl As IPanelControl = TryCast(AttachedControl, IPanelControl)
-        If psytvpnl IsNot Nothing Then
-            Titel = psytvpnl.Text
+        Dim PanelControl As IPanelControl = TryCast(AttachedControl, IPanelControl)
+        If PanelControl IsNot Nothing Then
+            Titel = PanelControl.Text
             ' VB compares Nothing as an empty string, so both skip the cleanup.
             If Titel > "" Then
-                Titel = Titel.Replace("<font color=" & Chr(34) & "#474e70" & Chr(34) & ">", "")
+                Titel = Titel.Replace("<font color=" & ControlChars.Quote & "#474e70" & ControlChars.Quote & ">", "")
                 Titel = Titel.Replace("</font>", "")
             End If
         End If
         Dim Text As String = GetText()
         If Tooltip.Trim > String.Empty Then
-            Text = "<font color=" & Chr(34) & "#0072BC" & Chr(34) & " ><h5>" & Tooltip.Trim & "</h5></font><br/><br/>" & Text
+            Text = "<font color=" & ControlChars.Quote & "#0072BC" & ControlChars.Quote & " ><h5>" & Tooltip.Trim & "</h5></font><br/><br/>" & Text
         End If
 
         InfoForm.SetData(Titel, Text)

@@ -394,9 +394,9 @@ Public Class MetroTreeItemsEditor
         ' through [Do].Msg and not rethrown, so AfterSelectItem and EnableButtons still run.
         If TextBox IsNot Nothing Then
             Try
-                Dim After As New MetroTreeItemsEditorItemBeforeEventArgs(e.Item)
-                RaiseEvent BeforeSetKeyboardText(Me, After)
-                If After.Cancel Then Exit Try
+                Dim Args As New MetroTreeItemsEditorItemBeforeEventArgs(e.Item)
+                RaiseEvent BeforeSetKeyboardText(Me, Args)
+                If Args.Cancel Then Exit Try
                 If e.Item Is Nothing Then
                     TextBox.Clear()
                 Else
@@ -406,7 +406,7 @@ Public Class MetroTreeItemsEditor
                 If TextBox.Text > String.Empty Then
                     TextBox.SelectionStart = TextBox.Text.Length
                 End If
-                RaiseEvent AfterSetKeyboardText(Me, After)
+                RaiseEvent AfterSetKeyboardText(Me, Args)
 
             Catch ex As Exception
                 [Do].Msg("MetroTreeItemsEditor.SetKEyboardText", ex)

@@ -425,7 +425,7 @@ Public Class MetroGridEditor
         TileColor = MetroTileColors.GetTileColorOf(Color)
     End Sub
 
-    Private Sub MetroTreeItemsEditor_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+    Private Sub MetroGridEditor_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         ' Setting Visible inside its own VisibleChanged handler raises the event again. The second
         ' pass finds Visible already True and stops.
         If Me.IsDoNotHide Then Me.Visible = True

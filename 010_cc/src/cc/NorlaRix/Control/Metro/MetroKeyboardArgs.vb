@@ -134,12 +134,12 @@ Namespace cc.NorlaRix.Control.Metro
             If TextBox IsNot Nothing Then
                 ' The cursor is over the text box only for the Focus call and is then put back
                 ' where it was.
-                Dim onP As Point = Cursor.Position
+                Dim OldCursorPosition As Point = Cursor.Position
                 Cursor.Position = TextBox.PointToScreen(TextBox.Location)
 
                 NextFocusControl.Focus()
 
-                Cursor.Position = onP
+                Cursor.Position = OldCursorPosition
                 If TypeOf NextFocusControl Is MultiLineControl Then
                     ' When focus selects the whole text of a multi-line field, the caret moves to
                     ' the end, so typing appends instead of replacing.
@@ -270,22 +270,22 @@ Namespace cc.NorlaRix.Control.Metro
                     Keyboard.Control.Parent = Form
 
                     ' Gap in pixels between the field and the keyboard.
-                    Dim Warand As Integer = 6
+                    Dim Gap As Integer = 6
                     Dim p As New Point
                     Select Case Alignment
 
                         Case MetroKeyboardAlignments.Bottom
                             p.X = Control.Left
-                            p.Y = Control.Top + Control.Height + Warand
+                            p.Y = Control.Top + Control.Height + Gap
                         Case MetroKeyboardAlignments.Right
-                            p.X = Control.Left + Control.Width + Warand
+                            p.X = Control.Left + Control.Width + Gap
                             p.Y = Control.Top
 
                         Case MetroKeyboardAlignments.Top
                             p.X = Control.Left
-                            p.Y = Control.Top - (Keyboard.Control.Height) - Warand
+                            p.Y = Control.Top - (Keyboard.Control.Height) - Gap
                         Case MetroKeyboardAlignments.Left
-                            p.X = Control.Left - Keyboard.Control.Width - Warand
+                            p.X = Control.Left - Keyboard.Control.Width - Gap
                             p.Y = Control.Top
                     End Select
                     Dim FindForm As System.Windows.Forms.Control = Me.Control.Parent
@@ -312,21 +312,21 @@ Namespace cc.NorlaRix.Control.Metro
                             KeyboardForm.BringToFront()
                             mMetroKeyboardForms.AddKeyboard(KeyboardForm)
                         Else
-                            Dim pheigh As Integer = Me.Control.Parent.Height
-                            Dim pwidth As Integer = Me.Control.Parent.Width
+                            Dim ParentHeight As Integer = Me.Control.Parent.Height
+                            Dim ParentWidth As Integer = Me.Control.Parent.Width
                             ' A Form's client size leaves out the border and title bar.
                             If TypeOf Me.Control.Parent Is System.Windows.Forms.Form Then
-                                pheigh = CType(Me.Control.Parent, System.Windows.Forms.Form).ClientSize.Height
-                                pwidth = CType(Me.Control.Parent, System.Windows.Forms.Form).ClientSize.Width
+                                ParentHeight = CType(Me.Control.Parent, System.Windows.Forms.Form).ClientSize.Height
+                                ParentWidth = CType(Me.Control.Parent, System.Windows.Forms.Form).ClientSize.Width
                             End If
 
                             ' Clamped so the keyboard stays inside the parent with 2 pixels spare.
                             ' Example: height 500, p.Y 350 and keyboard 270 give p.Y 228.
-                            If p.Y + Keyboard.Control.Height > pheigh Then
-                                p.Y = pheigh - Keyboard.Control.Height - 2
+                            If p.Y + Keyboard.Control.Height > ParentHeight Then
+                                p.Y = ParentHeight - Keyboard.Control.Height - 2
                             End If
-                            If p.X + Keyboard.Control.Width > pwidth Then
-                                p.X = pwidth - Keyboard.Control.Width - 2
+                            If p.X + Keyboard.Control.Width > ParentWidth Then
+                                p.X = ParentWidth - Keyboard.Control.Width - 2
                             End If
 
                             Keyboard.Control.Location = p

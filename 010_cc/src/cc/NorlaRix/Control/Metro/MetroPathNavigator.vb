@@ -106,30 +106,30 @@ Public Class MetroPathNavigator
 	End Sub
 
 	Private Sub MetroPathNavigator_ItemAdded(sender As Object, e As EventArgs) Handles Me.ItemAdded
-		hVisiblility()
+		UpdateVisibility()
 	End Sub
 
 	Private Sub MetroPathNavigator_ItemRemoved(sender As Object, e As ItemRemovedEventArgs) Handles Me.ItemRemoved
-		hVisiblility()
+		UpdateVisibility()
 	End Sub
 
 	Private Sub MetroPathNavigator_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-		hVisiblility()
+		UpdateVisibility()
 	End Sub
 
-	Private OnVisibibility As Boolean
+	Private OnVisibility As Boolean
 	''' <summary>
 	''' Setting Visible raises VisibleChanged, which calls back in here; the flag stops that nested
 	''' call. The trail is shown only while it holds at least one step.
 	''' </summary>
-	Private Sub hVisiblility()
+	Private Sub UpdateVisibility()
 		Dim NewValue As Object = (Items.Count > 0)
-		If Not OnVisibibility AndAlso Not (Visible = NewValue) Then
-			OnVisibibility = True
+		If Not OnVisibility AndAlso Not (Visible = NewValue) Then
+			OnVisibility = True
 			Visible = NewValue
 			MyBase.RecalcSize()
 			If Parent IsNot Nothing Then Parent.Refresh()
-			OnVisibibility = False
+			OnVisibility = False
 		End If
 	End Sub
 
@@ -286,7 +286,7 @@ Public Class MetroTreeItemsEditorItem
 		MyBase.Checked = mChecked 'Metro Bug
 	End Sub
 
-	Private Sub MetroTreeItemsContainerItem_Click(sender As Object, e As EventArgs) Handles Me.Click
+	Private Sub MetroTreeItemsEditorItem_Click(sender As Object, e As EventArgs) Handles Me.Click
 		Editor.DoItemClick(Me)
 	End Sub
 

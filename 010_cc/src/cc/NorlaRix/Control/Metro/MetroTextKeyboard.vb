@@ -73,25 +73,25 @@ Public Class MetroTextKeyboard
     ''' it is moved down to the field's bottom edge.
     ''' </summary>
     Private Sub SetPosition()
-        Dim TypyLocation As Point = Cursor.Position
+        Dim KeyboardLocation As Point = Cursor.Position
 
-        TypyLocation.Y += 20
-        TypyLocation.X -= TouchKeyboardControl.Width / 3
+        KeyboardLocation.Y += 20
+        KeyboardLocation.X -= TouchKeyboardControl.Width / 3
 
         Dim ControlRect As Rectangle
         ControlRect.Location = TextBox.PointToScreen(TextBox.Location)
         ControlRect.Size = Args.Control.Size
-        Dim keyboardRect = New Rectangle(TypyLocation, Size)
+        Dim keyboardRect = New Rectangle(KeyboardLocation, Size)
 
 
-        If ControlRect.Bottom > TypyLocation.Y AndAlso keyboardRect.Bottom >= ControlRect.Top Then
+        If ControlRect.Bottom > KeyboardLocation.Y AndAlso keyboardRect.Bottom >= ControlRect.Top Then
             keyboardRect.Y = ControlRect.Bottom
 
         End If
 
 
-        TypyLocation = My.ControlMaster.Screens.GetFormLocationOf(keyboardRect)
-        TouchKeyboard.FloatingLocation = TypyLocation
+        KeyboardLocation = My.ControlMaster.Screens.GetFormLocationOf(keyboardRect)
+        TouchKeyboard.FloatingLocation = KeyboardLocation
 
     End Sub
 
@@ -172,7 +172,7 @@ Public Class MetroTextKeyboard
 
     Private Shared ClearText As String = cc.[To].Language("Leer", "Svuota", "Clear")
 
-    Private Sub virtualKeyboard1_KeySent(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.Keyboard.KeyboardKeyEventArgs) Handles mTouchKeyboard.KeySent
+    Private Sub mTouchKeyboard_KeySent(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.Keyboard.KeyboardKeyEventArgs) Handles mTouchKeyboard.KeySent
         Select Case e.Key
             Case "{Clear}"
                 TextBox.Clear()

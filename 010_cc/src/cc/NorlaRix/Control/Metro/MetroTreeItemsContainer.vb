@@ -397,7 +397,7 @@ Public Class MetroTreeItemsContainer
                 ' The colour advances only for tiles actually added, so cancelled items leave no
                 ' gap in the cycle.
                 If IsAlternateColors Then
-                    IncreseTileColor()
+                    IncreaseTileColor()
                 End If
                 DoAfterAddItem(e1)
                 DoAfterAddTreeItem(e2)
@@ -573,7 +573,7 @@ Public Class MetroTreeItemsContainer
     ''' values it goes 0, 1, 2, 0. The count is read once and cached, and the wrap goes to the zero
     ''' value, not to DefaultTileColor.
     ''' </summary>
-    Private Sub IncreseTileColor()
+    Private Sub IncreaseTileColor()
         If MaxTileColors = 0 Then
             MaxTileColors = NorlaRix.Cln.Enum.Items(Of eMetroTileColor)().Count
         End If
@@ -965,7 +965,7 @@ Public Class MetroTreeItemsContainer
 
     Private mTopItem As MetroTreeItemsEditorItem
 
-    Private Sub MetroTreeItemsEditor_Invalidated(ByVal sender As Object, ByVal e As System.Windows.Forms.InvalidateEventArgs) Handles ItemPanel.Invalidated
+    Private Sub ItemPanel_Invalidated(ByVal sender As Object, ByVal e As System.Windows.Forms.InvalidateEventArgs) Handles ItemPanel.Invalidated
         Dim NewTopItem As MetroTreeItemsEditorItem = Me.TopItem
         ' The event is raised only when the top tile actually changes, though this runs on every
         ' invalidation.

@@ -124,13 +124,13 @@ Public Class CodiceFiscaleField
         Return temp.Length
     End Function
 
-    Private Sub TextBox1_GotFocus1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub CodiceFiscaleField_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         ' On entry the spaced display form is replaced by the bare value, so the user edits the
         ' characters without the spaces.
         Text = Value
     End Sub
 
-    Private Sub TextBox1_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+    Private Sub CodiceFiscaleField_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         ValidateCF()
     End Sub
 End Class

@@ -32,7 +32,7 @@ Partial Public Class PartitaIvaControl
     Public Property DefaultText() As String
         Get
             ' With no explicit value, the label follows the current language.
-            If mDefaultText Is Nothing Then Return (CType([To].Language("MwSt. Nummer", "Partita IVA", "Italian VAT reg. number"), String))
+            If mDefaultText Is Nothing Then Return [To].Language("MwSt. Nummer", "Partita IVA", "Italian VAT reg. number")
             Return mDefaultText
         End Get
 

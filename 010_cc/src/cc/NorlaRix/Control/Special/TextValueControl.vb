@@ -57,7 +57,7 @@ Public Overrides Property Value() As String
     End Function
 
 
-    Private Sub PartitaIvaControl_AfterChange(ByVal sender As System.Object, ByVal e As cc.NorlaRix.Control.ChangeEventArgs) Handles Me.AfterChange
+    Private Sub TextValueControl_AfterChange(ByVal sender As System.Object, ByVal e As cc.NorlaRix.Control.ChangeEventArgs) Handles Me.AfterChange
 
     End Sub
 

@@ -37,7 +37,7 @@ Public Class RTFRibbon
     ''' designer item breaks its command. A name not listed below leaves id at the enum's zero
     ''' value, and both events are still raised.
     ''' </summary>
-    Private Sub ribbonBar1_ItemClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ribbonBar2.ItemClick, ribbonBar1.ItemClick, ribbonBar4.ItemClick, ribbonBar3.ItemClick, RibbonBar0.ItemClick, RibbonBar5.ItemClick
+    Private Sub RibbonBar_ItemClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ribbonBar2.ItemClick, ribbonBar1.ItemClick, ribbonBar4.ItemClick, ribbonBar3.ItemClick, RibbonBar0.ItemClick, RibbonBar5.ItemClick
         Dim btn As BaseItem = CType(sender, BaseItem)
         ' Data defaults to the clicked item itself. Cases that set no data of their own therefore
         ' pass the sender, and handlers must check the type of Data.
