@@ -331,18 +331,18 @@ Public MustInherit Class ApplicationServer
                 End If
                 Dim VarIdentity As Identity = Identities.Item(Name)
                 If VarIdentity IsNot Nothing AndAlso VarIdentity.HasDatas Then
-                    Dim reArGetDatas As New ApplicationServerGetDatasBeforeEventArgs(VarIdentity)
-                    RaiseEvent BeforeGetDatas(Me, reArGetDatas)
-                    If Not reArGetDatas.Cancel Then
+                    Dim GetDatasArgs As New ApplicationServerGetDatasBeforeEventArgs(VarIdentity)
+                    RaiseEvent BeforeGetDatas(Me, GetDatasArgs)
+                    If Not GetDatasArgs.Cancel Then
                         r.AddRange(VarIdentity.Datas)
                         r.Text &= "HasResult"
-                        RaiseEvent AfterGetDatas(Me, reArGetDatas)
+                        RaiseEvent AfterGetDatas(Me, GetDatasArgs)
                     Else
                         r.Text &= "Event Canceled FOR Id " & VarIdentity.Name
                     End If
                     ' The queue is cleared even when BeforeGetDatas cancelled the delivery. Only a
                     ' handler that sets HoldDatas keeps the data for the next call.
-                    If Not reArGetDatas.HoldDatas Then
+                    If Not GetDatasArgs.HoldDatas Then
                         VarIdentity.ClearDatas()
                     End If
                 Else

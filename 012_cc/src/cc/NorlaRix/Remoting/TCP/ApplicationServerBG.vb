@@ -34,13 +34,13 @@ Namespace cc.NorlaRix.Remoting.TCP
                     Dim CheckingInterval As Integer = server.TimeOutUserHoldSecs
                     If CheckingInterval = 0 Then CheckingInterval = 30
 
-					Dim CheckSum As Integer
+					Dim ElapsedSeconds As Integer
 
 					Do Until IsQuit
                         Thread.Sleep(WatcherSleep * 1000)
-						CheckSum += WatcherSleep
+						ElapsedSeconds += WatcherSleep
 
-                        If CheckSum >= CheckingInterval Then
+                        If ElapsedSeconds >= CheckingInterval Then
 
                             If server.Identities.Count Then
                                 Dim BG As New ApplicationServerBG(Server) With {
@@ -53,7 +53,7 @@ Namespace cc.NorlaRix.Remoting.TCP
                                 End If
                             End If
 
-                            CheckSum = 0
+                            ElapsedSeconds = 0
 
                         End If
 

@@ -12,7 +12,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 
         Private mUrl As String
 
-        Private mex As Exception
+        Private mLastException As Exception
 
         Public Sub New(ByVal Port As Integer)
 
@@ -57,7 +57,7 @@ Namespace cc.NorlaRix.Remoting.TCP
                         End If
                     End If
                 Catch ex As Exception
-                    mex = ex
+                    mLastException = ex
                 End Try
                 Return mUrl
             End Get
@@ -77,14 +77,14 @@ Namespace cc.NorlaRix.Remoting.TCP
                 Return True
 
             Catch ex As Exception
-                mex = ex
+                mLastException = ex
                 UnRegisterChannels()
                 Try
                     ChannelServices.RegisterChannel(h, False)
                     Return True
 
                 Catch ex2 As Exception
-                    mex = ex2
+                    mLastException = ex2
                 End Try
             End Try
 
@@ -110,7 +110,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 
         Public ReadOnly Property LastException() As Exception
             Get
-                Return mex
+                Return mLastException
             End Get
         End Property
 

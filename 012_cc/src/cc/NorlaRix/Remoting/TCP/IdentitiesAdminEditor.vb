@@ -60,12 +60,10 @@ Namespace cc.NorlaRix.Remoting.TCP
 			' set before DataSource is bound again.
 			Listbox.DataSource = Nothing
 			MsgList.Clear()
-			' The loop variable mBox hides the field of the same name, so the cached root box is
-			' left untouched here.
-			For Each mBox As cc.NorlaRix.Data.DataBox In MessagesBox.Boxes
-				Dim Name As String = mBox.TextValue("Name")
-				Dim Text As String = mBox.TextValue("Text")
-				Dim Rtf As String = mBox.TextValue("Rtf")
+			For Each MessageEntry As cc.NorlaRix.Data.DataBox In MessagesBox.Boxes
+				Dim Name As String = MessageEntry.TextValue("Name")
+				Dim Text As String = MessageEntry.TextValue("Text")
+				Dim Rtf As String = MessageEntry.TextValue("Rtf")
 				Dim item As New Item(Name, Text, Rtf)
 				MsgList.Add(item)
 			Next

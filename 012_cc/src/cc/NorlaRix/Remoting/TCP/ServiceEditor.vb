@@ -237,10 +237,10 @@ Namespace cc.NorlaRix.Remoting.TCP
       End Property
     End Class
 #End Region
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bStart.CheckedChanged
+    Private Sub bStart_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bStart.CheckedChanged
       StartService()
     End Sub
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bStop.CheckedChanged
+    Private Sub bStop_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bStop.CheckedChanged
       StopService()
     End Sub
 #Region "IServiceEditor"
@@ -379,11 +379,11 @@ Namespace cc.NorlaRix.Remoting.TCP
     End Function
     Function Run(ByVal FileName As String) As Process
       Try
-        Dim myProcess As ProcessStartInfo
-        myProcess = New ProcessStartInfo(FileName)
+        Dim StartInfo As ProcessStartInfo
+        StartInfo = New ProcessStartInfo(FileName)
         ' .NET Framework uses shell execute by default, so the .lnk file is opened like a
         ' double-click.
-        Return Process.Start(myProcess)
+        Return Process.Start(StartInfo)
 
 
       Catch ex As Exception
@@ -393,7 +393,7 @@ Namespace cc.NorlaRix.Remoting.TCP
       Return Nothing
     End Function
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bServices.Click
+    Private Sub bServices_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bServices.Click
       OpenServices()
     End Sub
   End Class

@@ -232,8 +232,8 @@ Public Class TcpClient
 
             ' Polls in 0.01 s steps for at most about one second. If IsConnectedRequest has not
             ' been cleared by then, the result stays False.
-            Dim Primary As DateTime = Now.AddSeconds(1)
-            Do Until Not IsConnectedRequest OrElse Now > Primary
+            Dim Deadline As DateTime = Now.AddSeconds(1)
+            Do Until Not IsConnectedRequest OrElse Now > Deadline
                 [Do].WaitWithEvents(0.01)
             Loop
             Return IsConnectedBW

@@ -199,7 +199,7 @@ Public Class TcpEditor
 		Return Nothing
 	End Function
 
-	Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles TextServerName.TextChanged, TextPort.TextChanged
+	Private Sub ServerOrPort_TextChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles TextServerName.TextChanged, TextPort.TextChanged
 		' Until Fill has run, text changes neither enable the test button nor raise events.
 		If Not IsFilled Then Exit Sub
 		bTest.Enabled = Validate() AndAlso Not IsServerMode

@@ -133,11 +133,11 @@ Public Class UpdateEditor
         Dim Step1 As Integer
         Try
             Step1 = 1
-            Dim what As New cc.NorlaRix.Remoting.Update.UpdateBeforeEventArgs
+            Dim BeforeArgs As New cc.NorlaRix.Remoting.Update.UpdateBeforeEventArgs
             ' A handler of the before event can set Cancel, which returns before the wait cursor
             ' or the rotation is started.
-            Me.Master.Events.DoBeforeLookForUpdate(what)
-            If (what.Cancel = True) Then
+            Me.Master.Events.DoBeforeLookForUpdate(BeforeArgs)
+            If (BeforeArgs.Cancel = True) Then
                 Return
             End If
             Application.WaitCursor = True
@@ -150,8 +150,8 @@ Public Class UpdateEditor
             Dim HasUpdate As Boolean = Me.Master.Web.HasUpdate()
 
             Step1 = 3
-            Dim [when] As New LookForUpdateAfterEventArgs(HasUpdate)
-            Me.Master.Events.DoAfterLookForUpdate([when])
+            Dim AfterArgs As New LookForUpdateAfterEventArgs(HasUpdate)
+            Me.Master.Events.DoAfterLookForUpdate(AfterArgs)
 
             ' Stops the rotation started by Rotate once the update check has returned.
             BGMaster.Clear()
@@ -291,8 +291,8 @@ Public Class UpdateEditor
     ''' Each call replaces BGMaster with a new instance, so Clear affects only the most recent one.
     ''' </summary>
     Private Sub Rotate()
-        Dim [when] As New cc.NorlaRix.Threading.BackGroundTimer(500)
-        Me.BGMaster = New cc.NorlaRix.Threading.BackGroundMaster([when])
+        Dim RotationTimer As New cc.NorlaRix.Threading.BackGroundTimer(500)
+        Me.BGMaster = New cc.NorlaRix.Threading.BackGroundMaster(RotationTimer)
     End Sub
 
     Private IsBreak As Boolean

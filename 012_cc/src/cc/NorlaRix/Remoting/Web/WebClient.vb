@@ -491,9 +491,9 @@ Public Class WebClient(Of WebFileId, WebFile)
             Try
                 If TargetDir.Create Then
 
-                    If Not IsInsideDir(TargetDir.FileDir, CStr(ServerFile.Id.Id)) Then
+                    If Not IsInsideDir(TargetDir.FileDir, ServerFile.Id.Id) Then
                         State.ErrState = ErrStates.GetUpdateItemsErr
-                        Log("Download file", CStr(ServerFile.Id.Id), "invalid file name")
+                        Log("Download file", ServerFile.Id.Id, "invalid file name")
                         Return Nothing
                     End If
                     Dim DesignFile As New Data.File(TargetDir.FileDir & ServerFile.Id.Id)
@@ -1032,7 +1032,7 @@ Public Class WebClient(Of WebFileId, WebFile)
         Return GetBinUpdate1(ServerDir, UpdateDir, Nothing)
     End Function
     Public Function GetBinUpdate1(ServerDir As String, UpdateDir As Data.Dir, BinDir As Data.Dir) As Boolean
-        OpenUpdateInfoFile1(UpdateDir)
+        OpenUpdateInfoFile(UpdateDir)
         mArgs = Nothing
         Return GetBinFiles(ServerDir, UpdateDir, BinDir)
 
@@ -1191,10 +1191,10 @@ Public Class WebClient(Of WebFileId, WebFile)
                         End If
                     End If
                     Dim ExistsInBin As Boolean = False
-                    Dim Ext As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
-                    If Ext > "" Then
+                    Dim DllFileName As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
+                    If DllFileName > "" Then
                         If Not UpFile.Exists Then
-                            Dim MainFile = BinaryDCDir.File(Ext)
+                            Dim MainFile = BinaryDCDir.File(DllFileName)
                             ExistsInBin = MainFile.Exists
                         End If
                     End If
@@ -1211,10 +1211,10 @@ Public Class WebClient(Of WebFileId, WebFile)
                 For Each DesignFile As Object In WebFileIds
                     Dim UpFile As Data.File = DCDesignUpdateDir.File(DesignFile.Id.ToString)
                     Dim ExistsInBin As Boolean = False
-                    Dim Ext As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
-                    If Ext > "" Then
+                    Dim DllFileName As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
+                    If DllFileName > "" Then
                         If Not UpFile.Exists Then
-                            Dim MainFile = BinaryDCDir.File(Ext)
+                            Dim MainFile = BinaryDCDir.File(DllFileName)
                             ExistsInBin = MainFile.Exists
                         End If
                     End If
@@ -1249,9 +1249,9 @@ Public Class WebClient(Of WebFileId, WebFile)
             Dim LongName As String = UpdateDir.LongName.ToLower
             For Each UpName In UpdateDirTree
                 Dim UpName1 As String = ""
-                Dim len As Integer = UpName.IndexOf("\")
-                If len <> 0 Then
-                    UpName1 = UpName.Substring(len + 1)
+                Dim SlashIndex As Integer = UpName.IndexOf("\")
+                If SlashIndex <> 0 Then
+                    UpName1 = UpName.Substring(SlashIndex + 1)
                 End If
                 If Not IsInsideDir(UpdateDir.FileDir, UpName1) Then Continue For
                 Dim UpDir As New Data.Dir(UpdateDir.FileDir & UpName1)
@@ -1270,7 +1270,7 @@ Public Class WebClient(Of WebFileId, WebFile)
 
     End Function
 
-    Private Sub OpenUpdateInfoFile1(UpdateDir As Data.Dir)
+    Private Sub OpenUpdateInfoFile(UpdateDir As Data.Dir)
         Dim dbox As New DataBox("Update", UpdateDir.FileDir & "Update Info.Xml")
         dbox.Value("DownloadState") = "Downloading"
         dbox.SaveToFile()
@@ -1420,10 +1420,10 @@ Public Class WebClient(Of WebFileId, WebFile)
                         End If
                     Else
                         Step1 = 5
-                        Dim Ext As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
-                        If Ext > "" Then
+                        Dim DllFileName As String = cc.NorlaRix.Remoting.Update.UpdateMaster.GetDCDllFileName(DesignFile.Id.ToString)
+                        If DllFileName > "" Then
                             Step1 = 6
-                            Dim MainFile = BinaryDCDir.File(Ext)
+                            Dim MainFile = BinaryDCDir.File(DllFileName)
                             If MainFile.Exists Then
                                 Return True
                             End If
@@ -1453,9 +1453,9 @@ Public Class WebClient(Of WebFileId, WebFile)
                     Application.Log("HasPrivateUpdate.Dir", UpName)
                     Step1 = 4
                     Dim UpName1 As String = ""
-                    Dim len As Integer = UpName.IndexOf("\")
-                    If len <> 0 Then
-                        UpName1 = UpName.Substring(len + 1)
+                    Dim SlashIndex As Integer = UpName.IndexOf("\")
+                    If SlashIndex <> 0 Then
+                        UpName1 = UpName.Substring(SlashIndex + 1)
                     End If
                     Step1 = 5
                     Dim UpDir As New Data.Dir(UpdateDir.FileDir & UpName1)
