@@ -352,8 +352,7 @@ Public Class [To]
     ''' </summary>
     Public Shared Function DateField(ByVal Value As Date) As String
         Dim d As Decimal = CDec(Value.ToOADate)
-        Dim s As String = NumberField(d, True)
-        Return s
+        Return NumberField(d, True)
     End Function
 
     ''' <summary>
@@ -493,7 +492,7 @@ Public Class [To]
         If Value > "" Then
             Dim Ort As Integer
             Dim Num As Integer
-            Dim LastSpace As Boolean
+            Dim LastWasDigit As Boolean
             Dim df As Integer
 
             If SepChar = "" Then SepChar = " "c
@@ -508,26 +507,26 @@ Public Class [To]
             Value = Value.Replace(";", ",")
 
             Dim aStr As String = ""
-            ' Here LastSpace means the previous character was a digit or "+". A single space
+            ' LastWasDigit is True when the previous character was a digit or "+". A single space
             ' right after one is dropped, so "0471 123456" is read as one run of digits.
             For i As Integer = 0 To Value.Length - 1
                 Dim Ch As Char = Value.Substring(i, 1)
                 Select Case Ch
                     Case "0"c To "9"c, "+"c
                         aStr &= Ch
-                        LastSpace = True
+                        LastWasDigit = True
                     Case " "c
-                        If Not LastSpace Then aStr &= Ch
-                        LastSpace = False
+                        If Not LastWasDigit Then aStr &= Ch
+                        LastWasDigit = False
                     Case Else
                         aStr &= Ch
-                        LastSpace = False
+                        LastWasDigit = False
                 End Select
             Next
             Value = aStr
 
             aStr = ""
-            LastSpace = False
+            LastWasDigit = False
             df = PrefLen
             For i As Integer = 0 To Value.Length - 1
                 Dim Ch As Char = Value.Substring(i, 1)
@@ -535,7 +534,7 @@ Public Class [To]
                     Case "0"c To "9"c, "+"c
                         ' Once a prefix has been started, a digit that follows a non-digit
                         ' begins a new number with its own prefix count.
-                        If Not LastSpace And Ort > 0 Then
+                        If Not LastWasDigit And Ort > 0 Then
                             Ort = 0
                             Num = 0
                             aStr &= " "
@@ -603,14 +602,14 @@ Public Class [To]
                                 End If
                             End If
                         End If
-                        LastSpace = True
+                        LastWasDigit = True
                     Case Chr(255)
                         aStr &= " "
-                        LastSpace = False
+                        LastWasDigit = False
                     Case Else
-                        If LastSpace Then aStr &= " "
+                        If LastWasDigit Then aStr &= " "
                         aStr &= Ch
-                        LastSpace = False
+                        LastWasDigit = False
                 End Select
             Next
             ' This collapses the spaces added at group ends and around other characters. The
@@ -645,17 +644,17 @@ Public Class [To]
                 If SepLen = 0 Then
                     Return ProtectChar & Value
                 End If
-                ' IsNumeric becomes True as soon as any character other than a digit appears
+                ' HasNonDigit becomes True as soon as any character other than a digit appears
                 ' before the trailing blanks. Such values are returned unchanged.
-                Dim IsNumeric As Boolean = False
+                Dim HasNonDigit As Boolean = False
                 For i As Integer = 0 To Value.TrimEnd.Length - 1
                     Dim d As Char = Value.Substring(i, 1)
                     If d < "0"c OrElse d > "9"c Then
-                        IsNumeric = True
+                        HasNonDigit = True
                     End If
                 Next
 
-                If IsNumeric Then Return Value
+                If HasNonDigit Then Return Value
 
                 Dim c1 As Integer = 0
                 Dim c2 As Integer = 0
@@ -728,16 +727,16 @@ Public Class From
             Value = Value.Replace("_", ".")
             Value = Value.Replace("/", ".")
             Value = Value.Replace("'", ".")
-            Dim Tag As String() = Value.Split(CChar("."))
-            If Tag.Length = 3 Then
-                Dim Year As Integer = CInt(Val(Tag(2)))
+            Dim Parts As String() = Value.Split(CChar("."))
+            If Parts.Length = 3 Then
+                Dim Year As Integer = CInt(Val(Parts(2)))
                 ' Two-digit years are placed in 2000 to 2099, so "01.02.13" gives 2013-02-01.
                 If Year < 100 Then
                     Year += 2000
                 ElseIf Year > 9999 Then
                     Return Date.MinValue
                 End If
-                Return New Date(Year, CInt(Val(Tag(1))), CInt(Val(Tag(0))))
+                Return New Date(Year, CInt(Val(Parts(1))), CInt(Val(Parts(0))))
             End If
         End If
         Return Date.MinValue
@@ -916,13 +915,13 @@ Public Class From
     ''' read as the sign, never as digit 62. Empty text or Nothing gives 0.
     ''' </summary>
     Public Shared Function Number64(ByVal Value As String) As Int32
-        Dim Radix As Int32 = 0
+        Dim Result As Int32 = 0
         Const Base As Int32 = 64
         Dim IsNegativ As Boolean
 
         If Value > "" Then
             Dim c As Char
-            Dim RadixCount As Int32 = 0
+            Dim DigitPosition As Int32 = 0
             For i As Integer = Value.Length - 1 To 0 Step -1
                 c = Value.Substring(i, 1)
                 If i = 0 AndAlso c = "-" Then
@@ -930,14 +929,14 @@ Public Class From
                 Else
                     ' Math.Pow returns a Double, so each step is computed in floating point
                     ' and then narrowed back to Int32.
-                    Radix += [To].Base64Table.IndexOf(c) * Math.Pow(Base, RadixCount)
-                    RadixCount += 1
+                    Result += [To].Base64Table.IndexOf(c) * Math.Pow(Base, DigitPosition)
+                    DigitPosition += 1
                 End If
             Next
         End If
 
-        If IsNegativ Then Radix = Radix * -1
-        Return Radix
+        If IsNegativ Then Result = Result * -1
+        Return Result
     End Function
 
 #End Region

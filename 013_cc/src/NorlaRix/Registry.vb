@@ -131,11 +131,11 @@ Public Class Registry
             ' OpenSubKey takes a path relative to the root key, so a leading backslash is removed.
             If Path.StartsWith("\") Then Path = Path.Substring(1)
 
-            Dim KeyPak As Microsoft.Win32.RegistryKey = MainKeyOf(MainKeyId)
-            Dim Key As Microsoft.Win32.RegistryKey = KeyPak.OpenSubKey(Path)
+            Dim MainKey As Microsoft.Win32.RegistryKey = MainKeyOf(MainKeyId)
+            Dim Key As Microsoft.Win32.RegistryKey = MainKey.OpenSubKey(Path)
             ' A missing key is created through GetKey, so a read can leave an empty key behind.
             If Key Is Nothing Then
-                Path = KeyPak.Name & "\" & Path
+                Path = MainKey.Name & "\" & Path
                 Key = GetKey(Path)
             End If
 

@@ -76,7 +76,7 @@ Namespace World
                         End If
                         If mLanguageISO = "" Then
                             ' Zero from FromISO marks an unknown code.
-                            If Language.FromISO(CultureId) = 0 Then
+                            If Language.FromISO(CultureId) = LanguageIds.Empty Then
                                 mLanguageISO = "EN"
                             Else
                                 mLanguageISO = CultureId
@@ -107,7 +107,7 @@ Namespace World
                 ' Zero means the ISO code is unknown, for example a registry value not in the
                 ' list. The culture name then decides, so it-IT gives Italian. Other cultures
                 ' return 0, and errors here are ignored.
-                If R = 0 Then
+                If R = LanguageIds.Empty Then
                     Try
                         Select Case Left(Globalization.CultureInfo.CurrentCulture.Name, 2)
                             Case "de"
@@ -131,7 +131,7 @@ Namespace World
             Get
                 ' Zero means not set, so the default follows LanguageId on every read rather than
                 ' being fixed.
-                If mDefaultLanguageId = 0 Then
+                If mDefaultLanguageId = LanguageIds.Empty Then
                     Return LanguageId
                 Else
                     Return mDefaultLanguageId

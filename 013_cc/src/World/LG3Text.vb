@@ -96,8 +96,7 @@ Public Class LG3Texts
   ''' Creates a text bound to this collection without storing it.
   ''' </summary>
   Public Function Add(DE As String, IT As String, EN As String) As LG3Text
-    Dim Item As New LG3Text(Me, DE, IT, EN)
-    Return Item
+    Return New LG3Text(Me, DE, IT, EN)
   End Function
 
 End Class
@@ -140,7 +139,7 @@ Public Class LG3Text
         Dim PrintLanguageId = Parent.PrintLanguageId
         ' Zero means no print language was set. Example: PrintLanguageId 0 and LanguageId Italian
         ' prints IT.
-        If PrintLanguageId = 0 Then PrintLanguageId = Parent.LanguageId
+        If PrintLanguageId = LanguageIds.Empty Then PrintLanguageId = Parent.LanguageId
         Select Case PrintLanguageId
           Case LanguageIds.German : Result = DE
           Case LanguageIds.Italian : Result = IT
@@ -221,8 +220,7 @@ Public Class LG3Text
 
   Public Function Clone() As LG3Text
     ' Shares the same Parent, so a clone follows that collection's language settings.
-    Dim Result As New LG3Text(Parent, DE, IT, EN)
-    Return Result
+    Return New LG3Text(Parent, DE, IT, EN)
   End Function
 
   Public Function IsEmpty() As Boolean

@@ -21,7 +21,7 @@ Public Class Banca
     Public Sub New(ByVal Box As cc.NorlaRix.Data.DataBox)
         OnSet = True
 
-        ' Assigning the WithEvents fields connects their Changed events to mValues_Changed.
+        ' Assigning the WithEvents fields connects their Changed events to Part_Changed.
         mIBAN = New IBAN(Box, "IBAN")
         mBIC = New BIC(Box, "BIC")
 
@@ -101,7 +101,7 @@ Public Class Banca
     ''' One handler forwards changes from IBAN, BIC and Values, with this Banca as sender and the
     ''' original event arguments.
     ''' </summary>
-    Private Sub mValues_Changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles mIBAN.Changed, mBIC.Changed, mValues.Changed
+    Private Sub Part_Changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles mIBAN.Changed, mBIC.Changed, mValues.Changed
         If Not OnSet Then
             RaiseEvent Changed(Me, e)
         End If

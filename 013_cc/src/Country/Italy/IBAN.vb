@@ -497,25 +497,25 @@ Namespace Country.Italy
             Dim appk As Integer
             Dim count As Integer
             Dim totale As Double
-            Dim checkDigit As String = ""
+            Dim quoziente As String = ""
             Dim cifra As String
             Dim controllo As Double
-            Dim guard As String = ""
+            Dim resto As String = ""
 
             Dim rtnValue(1) As String
 
             totale = CType(pDivisore, Double)
 
-            guard = ""
+            resto = ""
             appk = 0
 
             ' dividendo
-            checkDigit = ""
+            quoziente = ""
             For appk = 1 To Len(pDividendo)
                 cifra = Mid(pDividendo, appk, 1)
-                guard = guard & cifra
+                resto = resto & cifra
 
-                controllo = CType(guard, Double)
+                controllo = CType(resto, Double)
                 count = 0
                 ' Before the new digit is added, the remainder is below the divisor, so this
                 ' subtracts at most nine times and each quotient digit is one character. With a
@@ -525,13 +525,13 @@ Namespace Country.Italy
                     controllo = controllo - totale
                     count = count + 1
                 End While
-                checkDigit = checkDigit & Format(count, "0")
-                guard = Format(controllo, "0")
+                quoziente = quoziente & Format(count, "0")
+                resto = Format(controllo, "0")
             Next appk
 
             ' restituisce resto e divisione intera
-            rtnValue(1) = guard
-            rtnValue(0) = checkDigit
+            rtnValue(1) = resto
+            rtnValue(0) = quoziente
 
             While Left(rtnValue(0), 1) = "0" And Len(rtnValue(0)) > 1
                 rtnValue(0) = Mid(rtnValue(0), 2)

@@ -146,11 +146,10 @@ Public Class PartitaIva
     End Property
 
     Public Function Validate() As Boolean
-        Dim Value As String = NumberPart
-        Dim ParitaIva As String = Value
-        Dim TmpTotal As Integer
+        Dim ParitaIva As String = NumberPart
+        Dim DigitCount As Integer
         Dim C As Short
-        Dim CheckDigitValue As Short
+        Dim Sum As Short
         Dim Tmp As Short
         Dim InputControlCifra As Short
 
@@ -160,17 +159,17 @@ Public Class PartitaIva
             For C = 0 To 10
                 Dim Digit As String = ParitaIva.Substring(C, 1)
                 If Digit >= "0" AndAlso Digit <= "9" Then
-                    TmpTotal += 1
+                    DigitCount += 1
                 End If
             Next
             ' All 11 characters must be digits before Val is applied.
-            If TmpTotal <> 11 Then
+            If DigitCount <> 11 Then
                 Return False
             End If
 
             ' Somma i numeri in posizione dispari
             For C = 0 To 9 Step 2
-                CheckDigitValue += Val(ParitaIva.Substring(C, 1))
+                Sum += Val(ParitaIva.Substring(C, 1))
             Next C
 
             ' Somma i numeri in posizione pari, raddoppiati
@@ -179,16 +178,16 @@ Public Class PartitaIva
                 ' and counts as 5.
                 Tmp = Val(ParitaIva.Substring(C, 1)) * 2
                 ' Somma le cifre se Tmp è maggiore di 9
-                CheckDigitValue += Tmp \ 10 + Tmp Mod 10
+                Sum += Tmp \ 10 + Tmp Mod 10
             Next C
 
             ' Confronto con la cifra di controllo
             InputControlCifra = Val(ParitaIva.Substring(10, 1))
             ' Worked example for "01234567897": positions 0+2+4+6+8 give 20, doubled positions
             ' 2+6+1+5+9 give 23, total 43, so the check digit must be 7.
-            If (CheckDigitValue Mod 10) = 0 And (InputControlCifra = 0) Then
+            If (Sum Mod 10) = 0 And (InputControlCifra = 0) Then
                 Return True
-            ElseIf 10 - CheckDigitValue Mod 10 = InputControlCifra Then
+            ElseIf 10 - Sum Mod 10 = InputControlCifra Then
                 Return True
             End If
         End If

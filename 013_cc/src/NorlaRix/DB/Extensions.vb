@@ -54,7 +54,7 @@ Public Class [DataSet]
             Next
 
             ds.Dispose()
-            ' clear the collections (Bug ID 5618: leads to ParentRelations collection leftover causing crashes)
+            ' clear the collections; leftover ParentRelations would otherwise cause crashes
             ds.Clear()
             ' ds.Clear() removes ALL Data from DS; but it LEAVES Parent relations, which should be completely Cleared so there is no state left at all 
             ds.Relations.Clear()

@@ -84,9 +84,9 @@ Namespace NorlaRix.Data
       Get
         If (Me.CanPasteFiles AndAlso My.Computer.Clipboard.ContainsData("Preferred DropEffect")) Then
           Dim ms As Object = My.Computer.Clipboard.GetData("Preferred DropEffect")
-          Dim moveEffect(3) As Byte
-          ms.Read(moveEffect, 0, moveEffect.Length)
-          Return moveEffect(0)
+          Dim effectBytes(3) As Byte
+          ms.Read(effectBytes, 0, effectBytes.Length)
+          Return effectBytes(0)
         Else
           Return -1
         End If
@@ -205,13 +205,13 @@ Namespace NorlaRix.Data
 
       ' The drop effect is a four-byte little-endian value, so only the first byte carries the
       ' effect.
-      Dim moveEffect(3) As Byte
-      moveEffect(0) = Effect
-      moveEffect(1) = Nothing
-      moveEffect(2) = Nothing
-      moveEffect(3) = Nothing
+      Dim effectBytes(3) As Byte
+      effectBytes(0) = Effect
+      effectBytes(1) = Nothing
+      effectBytes(2) = Nothing
+      effectBytes(3) = Nothing
       Dim ms As IO.Stream = New IO.MemoryStream(4)
-      ms.Write(moveEffect, 0, moveEffect.Length)
+      ms.Write(effectBytes, 0, effectBytes.Length)
 
       Dim dob As New DataObject
       ' With autoConvert set to True, the path list is also offered in formats converted from
@@ -234,13 +234,13 @@ Namespace NorlaRix.Data
         i += 1
       Next
 
-      Dim moveEffect(3) As Byte
-      moveEffect(0) = Effect
-      moveEffect(1) = Nothing
-      moveEffect(2) = Nothing
-      moveEffect(3) = Nothing
+      Dim effectBytes(3) As Byte
+      effectBytes(0) = Effect
+      effectBytes(1) = Nothing
+      effectBytes(2) = Nothing
+      effectBytes(3) = Nothing
       Dim ms As IO.Stream = New IO.MemoryStream(4)
-      ms.Write(moveEffect, 0, moveEffect.Length)
+      ms.Write(effectBytes, 0, effectBytes.Length)
 
       Dim dob As New DataObject
       dob.SetData("FileDrop", True, sc)
@@ -254,13 +254,13 @@ Namespace NorlaRix.Data
         Exit Sub
       End If
 
-      Dim moveEffect(3) As Byte
-      moveEffect(0) = Effect
-      moveEffect(1) = Nothing
-      moveEffect(2) = Nothing
-      moveEffect(3) = Nothing
+      Dim effectBytes(3) As Byte
+      effectBytes(0) = Effect
+      effectBytes(1) = Nothing
+      effectBytes(2) = Nothing
+      effectBytes(3) = Nothing
       Dim ms As IO.Stream = New IO.MemoryStream(4)
-      ms.Write(moveEffect, 0, moveEffect.Length)
+      ms.Write(effectBytes, 0, effectBytes.Length)
 
       Dim dob As New DataObject
       dob.SetData("FileDrop", True, Value)

@@ -134,10 +134,10 @@ Public Class CsvFile
                 ' Empty first lines would otherwise divide by zero.
                 If AvgBytesPerLine = 0 Then AvgBytesPerLine = 1
                 Dim ReadedLinesTotal As Integer = CInt(TotalBytes / AvgBytesPerLine)
-                Dim fifthPerc As Integer = CInt(ReadedLinesTotal / 100)
+                Dim OnePercentLines As Integer = CInt(ReadedLinesTotal / 100)
                 ' Under about 100 estimated lines the step would be 0, and Mod 0 throws.
-                If fifthPerc = 0 Then fifthPerc = 1
-                If LinesCount Mod fifthPerc = 0 Then
+                If OnePercentLines = 0 Then OnePercentLines = 1
+                If LinesCount Mod OnePercentLines = 0 Then
                   mProgression.DoState(LinesCount, ReadedLinesTotal)
                   If mProgression.IsBreak Then
                     Exit Do
@@ -170,10 +170,10 @@ Public Class CsvFile
   Private Sub ReadRows()
     If Exists Then
       Try
-        Dim mEncoding As Encoding = Me.mEncoding
+        Dim ReadEncoding As Encoding = Me.mEncoding
         ' GetEncoding is used when no encoding has been set.
-        If mEncoding Is Nothing Then mEncoding = GetEncoding()
-        Dim i As String = My.Computer.FileSystem.ReadAllText(LongName, mEncoding)
+        If ReadEncoding Is Nothing Then ReadEncoding = GetEncoding()
+        Dim i As String = My.Computer.FileSystem.ReadAllText(LongName, ReadEncoding)
         Dim rs As String() = i.Replace(vbCrLf, vbCr).Replace(vbLf, vbCr).Split(vbCr)
         ' --------------------------------------------------------------------------------
         Dim Prog As New ProgressStateBeforeEventArgs(rs.Length)

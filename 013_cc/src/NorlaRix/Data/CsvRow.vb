@@ -78,37 +78,37 @@ Public Class CsvRow
   ''' them.
   ''' </summary>
   Private Function CorrectedFields() As String()
-    Dim mData As String = Data
+    Dim Line As String = Data
     ' Only the first character of Separator is used.
     Dim crCsvSeparator As Char = CChar(CsvFile.Separator)
     Dim crApices As Char = Chr(34)    '  "
     Dim DoCorrect As Boolean
-    Dim crECharOfSjtFrom As Char = Chr(255) '' CorrectChar
+    Dim crPlaceholder As Char = Chr(255) '' CorrectChar
     ' If the line already contains Chr(255), quoted separators are not protected, because restored
     ' characters could not be told apart.
-    If mData.IndexOf(crECharOfSjtFrom) < 0 Then
-      Dim p As Integer = mData.IndexOf(crApices)
-      Do While p >= 0 AndAlso mData.IndexOf(crApices, p + 1) > 0
-        Dim pp As Integer = mData.IndexOf(crApices, p + 1)
+    If Line.IndexOf(crPlaceholder) < 0 Then
+      Dim p As Integer = Line.IndexOf(crApices)
+      Do While p >= 0 AndAlso Line.IndexOf(crApices, p + 1) > 0
+        Dim pp As Integer = Line.IndexOf(crApices, p + 1)
         ' Runs from the opening quote up to, but not including, the closing quote.
-        Dim F As String = mData.Substring(p, pp - p)
+        Dim F As String = Line.Substring(p, pp - p)
         If F.IndexOf(crCsvSeparator) >= 0 Then
-          F = F.Replace(crCsvSeparator, crECharOfSjtFrom)
+          F = F.Replace(crCsvSeparator, crPlaceholder)
           ' -----------------------------------------------------------------------
-          Mid(mData, p + 1, F.Length) = F
+          Mid(Line, p + 1, F.Length) = F
           DoCorrect = True
         End If
-        p = mData.IndexOf(crApices, pp + 1)
+        p = Line.IndexOf(crApices, pp + 1)
       Loop
     End If
     ' --------------------------------------------------------------------------------
-    Dim mFields() As String = mData.Split(crCsvSeparator)
+    Dim mFields() As String = Line.Split(crCsvSeparator)
     If DoCorrect Then
       For n As Integer = 0 To mFields.Length - 1
         Dim F As String = mFields(n)
         If F <> "" Then
-          If F.IndexOf(crECharOfSjtFrom) >= 0 Then
-            mFields(n) = F.Replace(crECharOfSjtFrom, crCsvSeparator)
+          If F.IndexOf(crPlaceholder) >= 0 Then
+            mFields(n) = F.Replace(crPlaceholder, crCsvSeparator)
           End If
         End If
       Next

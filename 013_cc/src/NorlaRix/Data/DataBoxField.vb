@@ -61,8 +61,7 @@ Public Structure DataBoxField
     Public Function IsEmpty() As Boolean
         ' VB string equality treats Nothing as "", so a default field whose value was never set
         ' also counts as empty.
-        Dim e As Boolean = (Value = "")
-        Return e
+        Return Value = ""
     End Function
 
 #End Region '方法

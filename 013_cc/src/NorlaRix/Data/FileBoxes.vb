@@ -62,7 +62,7 @@ Public Class FileBox
 
 	Public Sub Refresh()
 		' Auto refresh is switched off here because reading Box below would call Refresh again.
-		Dim Value As Boolean = IsAutoRefresh
+		Dim WasAutoRefresh As Boolean = IsAutoRefresh
 		IsAutoRefresh = False
 
 		If Box IsNot Nothing AndAlso Box.File IsNot Nothing Then
@@ -74,7 +74,7 @@ Public Class FileBox
 			End If
 		End If
 
-		IsAutoRefresh = Value
+		IsAutoRefresh = WasAutoRefresh
 	End Sub
 
 	Public Sub CloseBox()

@@ -132,16 +132,16 @@ Public Class LogFile
         Return Text & vbTab
     End Function
     Private lTime As Date
-    Private LastSecs As Integer
+    Private LastHundredths As Integer
     Private Function Times() As String
         ' The first timed line sets the reference point, which a Date at its default value marks
         ' as unset.
         If lTime.Equals(Nothing) Then lTime = Now
         ' Hundredths of a second since the reference, e.g. 1.5 s gives 150. If the previous line
         ' was at 25, the line shows 125, then 1.5, then the clock time, each padded to 12.
-        Dim Secs As Integer = CInt(((Now - lTime).TotalSeconds * 100))
-        Dim x As String = (Secs - LastSecs).ToString.PadLeft(12) & ((Secs / 100).ToString.PadLeft(12)) & Now.ToShortTimeString.PadLeft(12)
-        LastSecs = Secs
+        Dim Hundredths As Integer = CInt(((Now - lTime).TotalSeconds * 100))
+        Dim x As String = (Hundredths - LastHundredths).ToString.PadLeft(12) & ((Hundredths / 100).ToString.PadLeft(12)) & Now.ToShortTimeString.PadLeft(12)
+        LastHundredths = Hundredths
         Return x
     End Function
 

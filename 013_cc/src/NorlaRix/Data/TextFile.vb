@@ -207,22 +207,22 @@ Public Class TextFile
     ElseIf Me.FileFormat <> TextFileFormat.Random Then
       ' Non-random formats rewrite the whole file (append False) in the Encoding chosen on this
       ' instance.
-      Dim f As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(LongName, False, Encoding)
+      Dim Writer As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(LongName, False, Encoding)
       Dim allRows = Me.Rows
       ' Save is assigned only inside the loop, so a loaded but empty row list returns False.
       For Each R In allRows
         Dim s As String = R.Data
         If IsOEM Then s = OemOf(s)
         Try
-          f.WriteLine(s)
+          Writer.WriteLine(s)
           Save = True
         Catch
           Save = False
           Exit For
         End Try
       Next
-      f.Flush()
-      f.Close()
+      Writer.Flush()
+      Writer.Close()
     ElseIf Me.Open(OpenMode.Random, OpenAccess.Write, OpenShare.Shared) Then
       Dim allRows = Me.Rows
       For Each R In allRows

@@ -33,50 +33,46 @@ Public Class Numbers
             Return String.Empty
         End If
 
-        Dim retVal = "#,#"
-        Dim Mdec = ".########"
+        Dim Pattern = "#,#"
+        Dim DecimalsPattern = ".########"
         If Decimals > 0 Then
             If FixedDecimals Then
-                Mdec = Mdec.Replace("#", "0")
+                DecimalsPattern = DecimalsPattern.Replace("#", "0")
                 ' Decimals 2 gives "#,#.00", so 2000.2 shows as 2,000.20 with the culture's own
                 ' separators. Above 8 decimals Substring throws.
-                retVal &= Mdec.Substring(0, Decimals + 1)
+                Pattern &= DecimalsPattern.Substring(0, Decimals + 1)
             Else
-                retVal &= Mdec
+                Pattern &= DecimalsPattern
             End If
             ' Grouping is dropped only inside this branch, so with Decimals 0 the Separator flag
             ' has no effect.
-            If Separator = False Then retVal = retVal.Replace(",", "")
+            If Separator = False Then Pattern = Pattern.Replace(",", "")
             If Value < 1 Then
                 ' Makes 0.5 show as 0.50 instead of .50. Negative values also take this path.
-                retVal = retVal.Replace("#.", "0.")
+                Pattern = Pattern.Replace("#.", "0.")
             End If
         End If
 
-        Return Format(Value, retVal)
+        Return Format(Value, Pattern)
     End Function
     Public Shared Function NumericFormat(Value As String, Optional ByVal IsFormated As Boolean = False, Optional ByVal Decimals As Integer = 2, Optional ByVal FixedDecimals As Boolean = True, Optional ByVal Separator As Boolean = True, Optional ByVal ReturnZero As Boolean = False) As String
         Dim theDec As Decimal
         ' Val reads "2.000,42" as 2, so culture-formatted text must go through ValueOfFormated.
         If IsFormated Then theDec = ValueOfFormated(Value) Else theDec = ValueOf(Value)
-        Dim retVal As String = NumericFormat(theDec, Decimals, FixedDecimals, Separator, ReturnZero)
-        Return retVal
+        Return NumericFormat(theDec, Decimals, FixedDecimals, Separator, ReturnZero)
     End Function
     Public Shared Function NumericFormat(Value As Decimal, Formats As Formats) As String
-        Dim retVal As String = NumericFormat(Value, Formats.Decimals, Formats.FixedDecimals, Formats.Separator, Formats.ReturnZero)
-        Return retVal
+        Return NumericFormat(Value, Formats.Decimals, Formats.FixedDecimals, Formats.Separator, Formats.ReturnZero)
     End Function
     Public Shared Function NumericFormat(Value As String, Formats As Formats) As String
-        Dim retVal As String = NumericFormat(Value, Formats.ValueIsFormated, Formats.Decimals, Formats.FixedDecimals, Formats.Separator, Formats.ReturnZero)
-        Return retVal
+        Return NumericFormat(Value, Formats.ValueIsFormated, Formats.Decimals, Formats.FixedDecimals, Formats.Separator, Formats.ReturnZero)
     End Function
 
     ''' <summary>
     ''' Conversion from any value in String format to its value in Decimal format
     ''' </summary>
     Public Shared Function ValueOf(Value As String) As Decimal
-        Dim retVal As Decimal = Val(Value)
-        Return retVal
+        Return Val(Value)
     End Function
     ''' <summary>
     '''  Conversion from any value in formatted String format to its value in Decimal format

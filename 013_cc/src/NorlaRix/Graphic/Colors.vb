@@ -98,19 +98,19 @@ Public Class Colors
     Dim Ret As Integer
 
     Dim SattX, SattY As Single
-    Dim landX, landY As Single
+    Dim HueX, HueY As Single
     Dim lichtX, lichtY As Single
     SattX = x.GetSaturation
     SattY = y.GetSaturation
-    landX = x.GetHue
-    landY = y.GetHue
+    HueX = x.GetHue
+    HueY = y.GetHue
     lichtX = x.GetBrightness
     lichtY = y.GetBrightness
 
-    If landX < landY Then
+    If HueX < HueY Then
       '(1)Soll vor (2)
       Ret = -1
-    ElseIf landX > landY Then
+    ElseIf HueX > HueY Then
       '(1)Soll nach (2)
       Ret = 1
     Else
@@ -195,7 +195,7 @@ Public Class Colors
       ' Its keys are its own value, then the largest value, then the other four in ascending
       ' order, each multiplied by its factor. Example: R 200, G 100, B 0 gives 0, 400, 100, 200,
       ' 200, 300.
-      Dim Val As AbcValue = Vals.GetHighest
+      Dim Val As AbcValue = Vals.GetLowest
 
       A = Val.A
       B = Val.B
@@ -277,7 +277,7 @@ Public Class Colors
         Add(Val)
         Return Val
       End Function
-      Public Function GetHighest() As AbcValue
+      Public Function GetLowest() As AbcValue
         SortVals()
         Return Me.Item(0)
       End Function

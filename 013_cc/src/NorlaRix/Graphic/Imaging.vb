@@ -181,8 +181,7 @@ Public Class Imaging
         If iconBitmap IsNot Nothing Then
             ' Only the width is compared, and the result is always scaled to Size by Size.
             If iconBitmap.Size.Width <> Size Then
-                Dim newBitMap As New Bitmap(iconBitmap, Size, Size)
-                Return newBitMap
+                Return New Bitmap(iconBitmap, Size, Size)
             Else
                 Return iconBitmap
             End If

@@ -194,10 +194,8 @@ Namespace NorlaRix.Numeric
         ''' </summary>
         Public ReadOnly Property ShortDigits() As String
             Get
-                Dim Result As String
                 ' Trailing off flags are dropped, so flags 0 and 2 give "101".
-                Result = Digits.TrimEnd("0")
-                Return Result
+                Return Digits.TrimEnd("0")
             End Get
         End Property
 

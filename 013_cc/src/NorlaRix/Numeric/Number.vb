@@ -137,9 +137,9 @@ Namespace NorlaRix.Numeric
         ''' </summary>
         Public Shared Function GetNumOfDecsOf(ByVal Value As Decimal) As Int32
             Dim Result As Int32
-            Dim StrAmtRate As String = Value.ToString
-            Dim I As Int32 = StrAmtRate.IndexOf(DecimalSeparator)
-            If I > 0 Then Result = StrAmtRate.Substring(I + 1).Length
+            Dim ValueText As String = Value.ToString
+            Dim I As Int32 = ValueText.IndexOf(DecimalSeparator)
+            If I > 0 Then Result = ValueText.Substring(I + 1).Length
             Return Result
         End Function
         ''' <summary>
@@ -150,10 +150,10 @@ Namespace NorlaRix.Numeric
         End Function
 
         Public Shared Function GetIntegerOf(ByVal Value As Decimal) As Integer
-            Dim StrAmtRate As String = Value.ToString
-            Dim I As Integer = StrAmtRate.IndexOf(DecimalSeparator)
+            Dim ValueText As String = Value.ToString
+            Dim I As Integer = ValueText.IndexOf(DecimalSeparator)
             Dim Result As Integer
-            If I > 0 Then Result = Val(StrAmtRate.Substring(0, I))
+            If I > 0 Then Result = Val(ValueText.Substring(0, I))
             Return Result
         End Function
 
@@ -480,8 +480,7 @@ Namespace NorlaRix.Numeric
         End Property
 
         Public Function Clone() As eDecimalValue
-            Dim V As New eDecimalValue(Value, IsEmpty)
-            Return V
+            Return New eDecimalValue(Value, IsEmpty)
         End Function
 
 

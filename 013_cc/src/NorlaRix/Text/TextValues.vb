@@ -114,8 +114,8 @@ Namespace NorlaRix.Text
     ''' </summary>
     Public Overrides Function ToString() As String
         Dim s As String = String.Empty
-        For Each Text As TextValue In Me
-            cc.Add.CommaValue(s, Text.Text)
+        For Each Value As TextValue In Me
+            cc.Add.CommaValue(s, Value.Text)
         Next
         Return s
     End Function

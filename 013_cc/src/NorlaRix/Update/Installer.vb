@@ -285,8 +285,8 @@ Namespace NorlaRix.Update
               Dim InstallerExeName = InstallerExe.Name
               For Each File As Data.File In .Files
                 If Not File.Name.Equals(InstallerExeName, StringComparison.InvariantCultureIgnoreCase) AndAlso Not File.Ext.ToLower.Equals("xml") Then
-                  Dim InstallerFile = BinaryDir.File(File.Name)
-                  If Not File.Verify(InstallerFile) Then
+                  Dim InstalledFile = BinaryDir.File(File.Name)
+                  If Not File.Verify(InstalledFile) Then
                     RetVal = UpdateStates.NewFilesArePresent
                     Return RetVal
                   Else

@@ -435,14 +435,14 @@ Public Class DynamicClassesEditor
     ''' opens in the "DynamicClasses" folder.
     ''' </summary>
     Private Sub ButtonAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bAdd.Click
-        Dim deflautDir As Data.Dir = My.LayoutMaster.DirValue("DCofDir")
-        If deflautDir Is Nothing Then deflautDir = Application.BinDir("DynamicClasses")
+        Dim DefaultDir As Data.Dir = My.LayoutMaster.DirValue("DCofDir")
+        If DefaultDir Is Nothing Then DefaultDir = Application.BinDir("DynamicClasses")
 
         Dim f As Data.File
         Dim Filter As New Data.FileFilter
         Filter.Add(New Data.FilterItem("Dynamic link library", "dll"))
         Filter.Add(New Data.FilterItem("Dynamic extention executable", "exe"))
-        f = Data.File.OpenFile(deflautDir, "*.dll", "dll", Filter)
+        f = Data.File.OpenFile(DefaultDir, "*.dll", "dll", Filter)
         If Not f Is Nothing Then My.LayoutMaster.DirValue("DCofDir") = f.Dir
         ' When copying locally, the file is copied only if the local copy does not verify against
         ' the chosen file. If the copy fails, a message is shown and the chosen file is used

@@ -70,10 +70,10 @@ Namespace NorlaRix.Files.Random
                 ' again.
                 If mRows Is Nothing Then
                     mRows = New Rows(Me)
-                    Dim antr As Integer
-                    antr = Source.Length
+                    Dim SourceLength As Integer
+                    SourceLength = Source.Length
                     ' An empty file yields an empty row list.
-                    If antr Then
+                    If SourceLength Then
                         ' RecordLen is 0 until columns of the first record type are defined, and
                         ' then no rows are read.
                         If RecordLen Then
@@ -81,17 +81,17 @@ Namespace NorlaRix.Files.Random
                                 mProgression.DoText([To].Language("Datei einlesen", "Legge il file", "Reading file"))
                                 ' One progress step per record, e.g. 1000 characters with
                                 ' RecordLen 100 give 10.
-                                mProgression.Maximum = antr / RecordLen
+                                mProgression.Maximum = SourceLength / RecordLen
                             End If
-                            Dim from As Integer
+                            Dim SourceEnd As Integer
                             Dim n As Integer
                             Dim RowIndex As Integer
                             Try
-                                from = Source.Length
+                                SourceEnd = Source.Length
                                 ' n only counts passes and RowIndex gives the offset. A
                                 ' 250-character file with RecordLen 100 makes three passes, and
                                 ' the third finds only 50 characters.
-                                For n = 1 To from Step RecordLen
+                                For n = 1 To SourceEnd Step RecordLen
                                     ' On cancel, the rows read so far stay cached as the whole
                                     ' result.
                                     If Not mProgression Is Nothing AndAlso Not mProgression.DoState Then Exit For

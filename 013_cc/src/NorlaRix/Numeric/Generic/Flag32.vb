@@ -186,9 +186,7 @@ Namespace NorlaRix.Numeric.Generic
         ''' </summary>
         Public ReadOnly Property ShortDigits() As String
             Get
-                Dim Result As String
-                Result = Digits.TrimEnd("0")
-                Return Result
+                Return Digits.TrimEnd("0")
             End Get
         End Property
 

@@ -169,8 +169,7 @@ Namespace NorlaRix.Numeric.Generic
 
         Public ReadOnly Property ShortDigits() As String
             Get
-                Dim Result As String = Me.Digits.TrimEnd(CChar("0"))
-                Return Result
+                Return Me.Digits.TrimEnd(CChar("0"))
             End Get
         End Property
 
