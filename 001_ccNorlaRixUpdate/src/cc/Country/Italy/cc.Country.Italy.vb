@@ -36,7 +36,7 @@ Namespace cc.Country.Italy
         ''' <summary>Return the 3 characters of second name</summary>
         Public ReadOnly Property SecondNamePart As String
             Get
-                If CodiceFiscale > "" Then Return CodiceFiscale.Substring(0, 3)
+                If CodiceFiscale.Length > 2 Then Return CodiceFiscale.Substring(0, 3)
                 Return String.Empty
             End Get
         End Property
@@ -44,7 +44,7 @@ Namespace cc.Country.Italy
         ''' <summary>Return the 3 characters of first name</summary>
         Public ReadOnly Property FirstNamePart As String
             Get
-                If CodiceFiscale.Length > 3 Then Return CodiceFiscale.Substring(3, 3)
+                If CodiceFiscale.Length > 5 Then Return CodiceFiscale.Substring(3, 3)
                 Return String.Empty
             End Get
         End Property
@@ -52,7 +52,7 @@ Namespace cc.Country.Italy
         ''' <summary>Return the 5 characters of date and gender</summary>
         Public ReadOnly Property DatePart As String
             Get
-                If CodiceFiscale.Length > 6 Then Return CodiceFiscale.Substring(6, 5)
+                If CodiceFiscale.Length > 10 Then Return CodiceFiscale.Substring(6, 5)
                 Return String.Empty
             End Get
         End Property
@@ -60,7 +60,7 @@ Namespace cc.Country.Italy
         ''' <summary>Return the 4 letter of municipality code</summary>
         Public ReadOnly Property MunicipalityPart As String
             Get
-                If CodiceFiscale.Length > 11 Then Return CodiceFiscale.Substring(11, 4)
+                If CodiceFiscale.Length > 14 Then Return CodiceFiscale.Substring(11, 4)
                 Return String.Empty
             End Get
         End Property
@@ -348,7 +348,7 @@ Namespace cc.Country.Italy
                     ' A prefix is assumed when both of the first two characters compare above "9",
                     ' so letters count and digits do not. Because the setter upper-cases the
                     ' value, "it" is reported as "IT".
-                    If mPartitaIva.Substring(0, 1) > "9" And mPartitaIva.Substring(1, 1) > "9" Then Return mPartitaIva.Substring(0, 2)
+                    If mPartitaIva.Length > 1 AndAlso (mPartitaIva.Substring(0, 1) > "9" And mPartitaIva.Substring(1, 1) > "9") Then Return mPartitaIva.Substring(0, 2)
                 End If
                 Return String.Empty
             End Get
@@ -359,7 +359,7 @@ Namespace cc.Country.Italy
             Get
                 ' The prefix test is the same as in CountyCode, so NumberPart is the text after
                 ' the two prefix letters, or the whole text when there is no prefix.
-                If Not IsEmpty Then Return If((PartitaIva.Substring(0, 1) > "9" And PartitaIva.Substring(1, 1) > "9"), PartitaIva.Substring(2), PartitaIva)
+                If Not IsEmpty Then Return If(PartitaIva.Length > 1 AndAlso (PartitaIva.Substring(0, 1) > "9" And PartitaIva.Substring(1, 1) > "9"), PartitaIva.Substring(2), PartitaIva)
                 Return String.Empty
             End Get
         End Property
@@ -367,7 +367,7 @@ Namespace cc.Country.Italy
         ''' <summary>Return the 7 digit member code of Partita Iva numeric part</summary>
         Public ReadOnly Property MemberPart As String
             Get
-                If Not IsEmpty Then Return NumberPart.Substring(0, 7)
+                If NumberPart.Length > 6 Then Return NumberPart.Substring(0, 7)
                 Return String.Empty
             End Get
         End Property
@@ -375,7 +375,7 @@ Namespace cc.Country.Italy
         ''' <summary>Return the 3 digit zone code of Partita Iva</summary>
         Public ReadOnly Property ZonePart As String
             Get
-                If NumberPart.Length > 7 Then Return NumberPart.Substring(7, 3)
+                If NumberPart.Length > 9 Then Return NumberPart.Substring(7, 3)
                 Return String.Empty
             End Get
         End Property
