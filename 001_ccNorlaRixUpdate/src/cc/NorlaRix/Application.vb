@@ -414,8 +414,8 @@ Public Class Application
     Public Shared ReadOnly Property WaitCursor(SetWait As Boolean) As Boolean
         Get
             Dim result As Boolean = Windows.Forms.Cursor.Current.Equals(Windows.Forms.Cursors.WaitCursor)
-            WaitCursor = SetWait
-            WaitCursor = result
+            Windows.Forms.Cursor.Current = If(SetWait, Windows.Forms.Cursors.WaitCursor, Windows.Forms.Cursors.Default)
+            Return result
         End Get
     End Property
 
