@@ -32,6 +32,7 @@ Namespace cc.NorlaRix.Data
         ''' </summary>
         Public Sub CreateLogFile()
             MyBase.Delete()
+            lTime = Nothing : LastSecs = 0
             Init()
         End Sub
         Public Sub CloseLogFile()
@@ -292,7 +293,17 @@ Namespace cc.NorlaRix.Data
                                 Exit For
                             End Try
                         Next
+                        Dim Written As Long = Seek(f) - 1
                         FileClose(f) : f = 0
+                        If Save OrElse mRows.Count = 0 Then
+                            Try
+                                Using fs As New FileStream(MyClass.LongName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
+                                    fs.SetLength(Written)
+                                End Using
+                            Catch ex As Exception
+                                Save = False
+                            End Try
+                        End If
                     End If
                 Case Else
                     ' Overwrites the whole file using Encoding, which is ASCII unless changed.
