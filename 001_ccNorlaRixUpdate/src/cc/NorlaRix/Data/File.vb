@@ -586,12 +586,14 @@ Namespace cc.NorlaRix.Data
                         Catch : End Try
                         ' FileInfo.MoveTo throws when the destination exists, so any existing
                         ' target is cleared of read-only and deleted first.
-                        If NewFile.Exists Then
+                        If NewFile.Exists AndAlso Not String.Equals(NewFile.FileInfo.FullName, Me.FileInfo.FullName, StringComparison.OrdinalIgnoreCase) Then
                             NewFile.Delete()
                         End If
+                        Dim OldLength = Me.Length
+                        Dim OldTime = Me.LastTime
                         Me.FileInfo.MoveTo(NewLongName)
                         Dim Result As Result
-                        Result.Done = (NewFile.Exists AndAlso Verify(NewFile))
+                        Result.Done = (NewFile.Exists AndAlso NewFile.Verify(OldLength, OldTime))
                         If Result.Done Then Result.File = NewFile
                         Return Result
                     End If
