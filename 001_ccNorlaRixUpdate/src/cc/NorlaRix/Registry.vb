@@ -65,12 +65,13 @@ Public Class Registry
     Public Shared Function [Get](MainKeyId As MainKeys, Path As String, Id As String, [Default] As String) As String
         Try
             Dim MainKey = MainKeyOf(MainKeyId)
-            Dim Key As RegistryKey = MainKey.OpenSubKey(Path)
-            If Key IsNot Nothing Then
-                ' GetValue returns Default for a missing value; CStr turns a DWORD 5 into "5",
-                ' while a binary value throws and is caught, giving Default.
-                Return CStr(Key.GetValue(Id, [Default]))
-            End If
+            Using Key As RegistryKey = MainKey.OpenSubKey(Path)
+                If Key IsNot Nothing Then
+                    ' GetValue returns Default for a missing value; CStr turns a DWORD 5 into "5",
+                    ' while a binary value throws and is caught, giving Default.
+                    Return CStr(Key.GetValue(Id, [Default]))
+                End If
+            End Using
         Catch ex As Exception
             LastEx = ex
         End Try
@@ -112,7 +113,7 @@ Public Class Registry
     Public Shared Function Delete(MainKeyId As MainKeys, Path As String, Id As String) As Boolean
         Try
             Dim MainKey = MainKeyOf(MainKeyId)
-            Dim Key = MainKey.CreateSubKey(Path)
+            Dim Key = MainKey.OpenSubKey(Path, True)
             If Not IsNothing(Key) Then
                 ' False means a missing value raises no error, so True is returned whether or not
                 ' the value existed.
