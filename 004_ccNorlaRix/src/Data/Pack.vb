@@ -92,6 +92,7 @@ Namespace Data
             Set(ByVal value As DataBox)
                 ' Nothing is ignored; the current manifest stays as it is.
                 If Microsoft.VisualBasic.IsNothing(value) Then Exit Property
+                mManifest = value
                 value.SaveToFile()
                 MyBase.Add(value.File)
             End Set
@@ -110,7 +111,7 @@ Namespace Data
             ' Saves the manifest and writes it into the archive before any delete below. If it was
             ' never loaded, nothing is written.
             Manifest = mManifest
-            If DeleteManifestFile Then Manifest.File.Delete()
+            If DeleteManifestFile AndAlso mManifest IsNot Nothing Then mManifest.File.Delete()
         End Sub
 
     End Class
