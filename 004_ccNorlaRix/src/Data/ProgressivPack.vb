@@ -92,9 +92,9 @@ Namespace Data
             If IsNothing(NamePartBeforeProgr) Then NamePartBeforeProgr = String.Empty
             If IsNothing(NamePartAfterProgr) Then NamePartAfterProgr = String.Empty
             Dim Progressiv As String
-            ' One "?" per digit, so length 3 searches "Log???.zip". A length of 0 or less searches
-            ' the name without any number.
-            If ProgressivLenght > 0 Then Progressiv = New String("?"c, ProgressivLenght) Else Progressiv = String.Empty
+            ' One "?" per digit plus "*" for longer numbers, so length 3 searches "Log???*.zip". A
+            ' length of 0 or less searches the name without any number.
+            If ProgressivLenght > 0 Then Progressiv = New String("?"c, ProgressivLenght) & "*" Else Progressiv = String.Empty
             Dim FileName As String = NamePartBeforeProgr & Progressiv & NamePartAfterProgr
             Dim PartsBeforeLenght As Integer = NamePartBeforeProgr.Length
             Dim Files As Files = Dir.Files(FileName)
@@ -102,6 +102,10 @@ Namespace Data
             Dim HighestProgressivNumber As Integer
             For Each File As File In Files
                 Dim sProgr As String = File.Name
+                If ProgressivLenght > 0 Then
+                    Dim DigitsLenght As Integer = sProgr.Length - PartsBeforeLenght - NamePartAfterProgr.Length
+                    If DigitsLenght <= 0 OrElse sProgr.Substring(PartsBeforeLenght, DigitsLenght) Like "*[!0-9]*" Then Continue For
+                End If
                 ' Val reads digits after the prefix and stops at the first non-numeric character,
                 ' so "007.zip" gives 7.
                 Dim ThisProgressivNumber As Integer = Val(sProgr.Substring(PartsBeforeLenght))
