@@ -415,11 +415,11 @@ Public Class SchedulerTask
                         End If
                     Else
                         ' The repeat anchor is StartTime while it lies after the check minute.
-                        ' Otherwise it is today's date at the start hour and minute.
+                        ' Otherwise it is the check minute's date at the start hour and minute.
                         If StartTime.Time > DoTimeMin.Time Then
                             Time = StartTime.Time
                         Else
-                            Time = New Date(Now.Year, Now.Month, Now.Day, StartTime.Hour.Value, StartTime.Value, 0)
+                            Time = New Date(DoTime.Year, DoTime.Month, DoTime.Day, StartTime.Hour.Value, StartTime.Value, 0)
                         End If
                         ' RepeatMins is non-zero in this branch, so the Mod cannot divide by zero.
                         ' Repeats fall on multiples of RepeatMins counted from midnight, not from
@@ -518,6 +518,7 @@ Public Class SchedulerTask
                 Return True
             Else
                 Every = CType(Box.IntegerValue("Every"), Short)
+                If Every = 0 Then Return False
                 Time = cc.NorlaRix.Time.Dates.Lower(CType(LastExecutionTime, Time.Hour).Date, DoTime.Date)
                 If Time.Equals(Nothing) Then Time = DoTime.Date
                 ' The reference date is moved to the check date's weekday within its own week, so
@@ -541,7 +542,7 @@ Public Class SchedulerTask
     End Function
 
     ''' <summary>
-    ''' Months holds two-digit month numbers as text, matched against the check date's "MM". On 2
+    ''' Months holds two-digit month numbers as text, matched against the check date's "MM" where an even number of digits stands before it. On 2
     ''' selects the nth given weekday of the month, On 3 the last day of the month, and anything
     ''' else the day number stored in Every.
     ''' </summary>
@@ -558,7 +559,7 @@ Public Class SchedulerTask
         Dim MatchedWeek As Short
 
         If AdmissibleMonths = "" Then AdmissibleMonths = String.Empty
-        If AdmissibleMonths.IndexOf(Format(DoTime, "MM")) >= 0 Then
+        If HasMonth(AdmissibleMonths, Format(DoTime, "MM")) Then
             Select Case Box.IntegerValue("On")
                 Case 2
                     DoTimeOnDay = DoTime.Date.DayOfWeek
@@ -597,6 +598,15 @@ Public Class SchedulerTask
                     Return DoTime.Date.Day = Box.IntegerValue("Every")
             End Select
         End If
+    End Function
+
+    Private Function HasMonth(ByVal Months As String, ByVal Month As String) As Boolean
+        Dim Index As Integer = Months.IndexOf(Month)
+        Do While Index >= 0
+            If Linq.Enumerable.Count(Months.Substring(0, Index), AddressOf Char.IsDigit) Mod 2 = 0 Then Return True
+            Index = Months.IndexOf(Month, Index + 1)
+        Loop
+        Return False
     End Function
 End Class
 End Namespace
