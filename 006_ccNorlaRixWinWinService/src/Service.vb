@@ -91,7 +91,10 @@ Public Class Service
     ''' </summary>
     Private Sub Fill()
 
-        ServiceClass.OnStart(args)
+        Dim job As IServiceClass = ServiceClass
+        If job IsNot Nothing Then
+            job.OnStart(args)
+        End If
 
     End Sub
 
