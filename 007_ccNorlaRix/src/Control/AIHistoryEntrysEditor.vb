@@ -136,6 +136,8 @@ Public Class AIHistoryEntrysEditor
     Private Sub AIHistoryEntrysEditor_NodeMouseUp(sender As Object, e As DevComponents.AdvTree.TreeNodeMouseEventArgs) Handles MyBase.NodeMouseUp
         ' A release within 2 pixels right of the icon counts as a delete click; the same margin
         ' lights the icon in NodeMouseMove.
+        If e.Node Is RootNode Then Exit Sub
+
         If e.X <= (e.Node.Cells(Cols.Creation).ImageBounds.Right + 2) Then
             ' The node leaves the tree before its entry is deleted, so the tree no longer shows
             ' it.
