@@ -57,6 +57,7 @@ Public Class AIProfileForm
         Dim AIProfile As New AI.AIProfile(Me.AIProfile.Parent)
         If AIProfile.Edit Then
             Me.AIProfile.Parent.Add(AIProfile)
+            Me.cloneProfiles.Add(AIProfile)
             ' Sets OK without closing, so a later close skips the save prompt.
             Me.DialogResult = DialogResult.OK
         End If
@@ -70,6 +71,7 @@ Public Class AIProfileForm
             String.Format("Do you want to delete the {0}", AIProfileText))
         If [Do].Msg(mymsg, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Me.AIProfile.Parent.Remove(AIProfile)
+            Me.cloneProfiles.Remove(AIProfile)
             ' A deleted selection falls back to the first profile of the context.
             If Context.SelectedAIProfile Is AIProfile Then
                 Context.SelectedAIProfile = Context.AIProfiles(0)
