@@ -20,8 +20,8 @@ Public Class AIProfileSelector
             "Set Language, creativity of the AI and other"))
         ' When bound to WinCo, the app info and update entries are hidden. Their texts are never
         ' set.
+        SetAIModelText(True)
         If Not Context.IsWinCoBound Then
-            SetAIModelText(True)
             SetLabelText(lbAppInfo, "AI Master", cc.NorlaRix.Application.Text, cc.NorlaRix.Application.VersionText + " - Copyright by NorlaRix Hans Beispiel")
             SetLabelText(lbUpdate, "Update", [To].Language(
             "Programm aktualisieren",
@@ -108,7 +108,7 @@ Public Class AIProfileSelector
         If n > 0 Then
             If Label Is lbAIModel Then
                 AIModelCloseText = Part1 + Part2
-                AIModelOpenText = Text.Substring(n)
+                If AIModelOpenText Is Nothing Then AIModelOpenText = Text.Substring(n)
             ElseIf Label Is lbAppInfo Then
                 AppInfoCloseText = Part1 + Part2
                 AppInfoOpenText = Text.Substring(n)
