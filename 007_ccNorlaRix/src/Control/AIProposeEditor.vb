@@ -127,7 +127,7 @@ Public Class AIProposeEditor
         For Each line In txPrompt.Lines
             If line > String.Empty AndAlso TemplateText > String.Empty AndAlso line.StartsWith(TemplateText) Then
                 'line can be changed, else not
-                If line.IndexOf(": " & ElementText & ",") < 0 AndAlso line.IndexOf(", " & ElementText & ",") < 0 Then
+                If line.IndexOf(": " & ElementText & ",") < 0 AndAlso line.IndexOf(", " & ElementText & ",") < 0 AndAlso Not line.EndsWith(": " & ElementText) AndAlso Not line.EndsWith(", " & ElementText) Then
                     txPrompt.Value = txPrompt.Value.Replace(line, line & ", " & ElementText)
                 End If
                 txPrompt.TextBox.SelectionStart = txPrompt.TextBox.TextLength + 1
