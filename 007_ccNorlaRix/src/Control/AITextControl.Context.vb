@@ -94,7 +94,7 @@ Public Class AITextControlContext
                 TemplateElementBorder = Color.FromArgb(148, 148, 158)
 
                 ProfileElementLabelBC = ChatRequestDark
-                ProfileElementLabelFC = SystemColors.ControlText
+                ProfileElementLabelFC = Color.White
                 ProfileContainerBC = ChatRequestDark
                 ProfileElementBC = ChatIcon
                 ProfileElementBorder = Color.FromArgb(148, 148, 158)
@@ -376,13 +376,15 @@ Public Class AITextControlContext
                     File.Dispose()
                 Else
                     File.Delete()
+                    SaveChatEntrys = True
                 End If
                 Step_ = 5
                 [Do].CursorReset()
                 ChatEntrys.IsChanged = False
-                Return True
+                Return SaveChatEntrys
             End If
         Catch ex As Exception
+            [Do].CursorReset()
             [Do].Msg("Profile.SaveChat.Step" & Step_, ex)
         End Try
     End Function
