@@ -323,6 +323,11 @@ Public Class BarItem
         Catch ex As Exception
         End Try
 
+        Try
+          mBoundItem.control = Control
+        Catch ex As Exception
+        End Try
+
 
       End If
     End Set
