@@ -51,8 +51,8 @@ Public Class ProgressBar
     Private Sub ProgressBarList_ProgressChanged(ByVal sender As Object, ByVal e As cc.NorlaRix.Control.Bars.ProgressBarListEventArgs) Handles mProgressBarList.ProgressChanged
         ' A hidden bar is shown even when the throttle then skips the value update.
         If Not Visible AndAlso AutoHide Then Visible = True
-        ' Applies at most one update per 100 ms, so intermediate values are dropped.
-        If LastFire.AddMilliseconds(100) < Now Then
+        ' Applies at most one update per 100 ms, except on completion, so intermediate values are dropped.
+        If LastFire.AddMilliseconds(100) < Now OrElse e.Value >= e.Max Then
             Me.Maximum = e.Max
             Me.Value = e.Value
             LastFire = Now
@@ -63,6 +63,9 @@ Public Class ProgressBar
     ''' When AutoHide is set, the next ProgressChanged shows the bar again.
     ''' </summary>
     Private Sub mProgressBarList_ProgressEnded(sender As Object, e As ProgressBarListEventArgs) Handles mProgressBarList.ProgressEnded
+        Me.Maximum = e.Max
+        Me.Value = e.Value
+        LastFire = Now
         If AutoHide Then
             Hide()
         End If
@@ -102,7 +105,7 @@ Public Class ProgressBarListEventArgs
         Get
             If Max > 0 Then
                 ' Example: 45 of 60 gives 4500 / 60 = 75.
-                Return CInt(Value * 100) / Max
+                Return CLng(Value) * 100 / Max
             Else
                 ' A Max of zero or less counts as complete.
                 Return 100
