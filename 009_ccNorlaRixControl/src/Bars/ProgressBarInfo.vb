@@ -58,7 +58,7 @@ Public Class ProgressBarInfo
 
         If max > 0 Then
             ' Example: 1,220 of 54,000 gives 2.26, shown as 2%.
-            Percent = CInt((Value * 100) / max)
+            Percent = CInt((CLng(Value) * 100) / max)
         Else
             Percent = 100
         End If
@@ -79,7 +79,7 @@ Public Class ProgressBarInfo
         lLabelValue.Text = Value.ToString("#,#")
         lLabelValue1.Text = Percent & "%"
         lLabelValue2.Text = [To].Text(Elapsed)
-        lLabelDiff.Text = Diff.ToString("#,#")
+        lLabelDiff.Text = Diff.ToString("#,0")
         lLabelDiff1.Text = (100 - Percent) & "%"
         lLabelDiff2.Text = [To].Text(DiffTime)
         lLabelMax.Text = max.ToString("#,#")
@@ -155,6 +155,7 @@ Public Class ProgressBarInfo
     End Sub
 
     Private Sub ProgressBarList_ProgressEnded(sender As Object, e As ProgressBarListEventArgs) Handles mProgressBarList.ProgressEnded
+        UpdateBar()
         If AutoHide Then Hide()
     End Sub
 End Class
