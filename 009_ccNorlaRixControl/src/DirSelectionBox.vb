@@ -340,14 +340,14 @@ Partial Public Class DirSelectionBox
 
 
     Private Sub DirSelectionBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
-        If Not HasUnDo Then
+        If HasUnDo Then
             If Not Me.UnDoMaster Is Nothing Then Me.UnDoMaster.SetBefore(Me, Me.TextBox1.Text)
         End If
 
     End Sub
 
     Private Sub DirSelectionBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
-        If Not HasUnDo Then
+        If HasUnDo Then
             If Not Me.UnDoMaster Is Nothing Then Me.UnDoMaster.SetAfter(Me, Me.TextBox1.Text)
         End If
     End Sub
