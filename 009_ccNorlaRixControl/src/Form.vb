@@ -21,7 +21,7 @@ Public Class Form
         RaiseEvent BeforeClose(Me, be)
         If Not be.Cancel Then
             ' DoNotClose skips the layout save and the base call, so FormClosing subscribers are
-            ' not notified, yet AfterClose is still raised.
+            ' not notified, and cancels the close.
             If Not Me.DoNotClose Then
                 ' Layout is saved only when a layout name was set explicitly (the default Name &
                 ' "Layout" is not saved here) and only if the closing has not already been
@@ -30,8 +30,12 @@ Public Class Form
                     Me.SaveLayout()
                 End If
                 MyBase.OnFormClosing(e)
+            Else
+                e.Cancel = True
             End If
-            RaiseEvent AfterClose(Me, be)
+            If Not e.Cancel Then
+                RaiseEvent AfterClose(Me, be)
+            End If
         Else
             ' A cancel from a BeforeClose handler becomes a cancel of the close itself.
             e.Cancel = True
@@ -216,9 +220,9 @@ Public Class Form
     End Property
     Private WasMaximized As Boolean
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
-        ' With IsResizeOnEnd, the base resize, and so the Resize event, is held back until the
-        ' drag ends and runs once in OnResizeEnd.
-        If Not IsResizeOnEnd Then
+        ' With IsResizeOnEnd, the base resize, and so the Resize event, is held back during a
+        ' drag and runs once in OnResizeEnd.
+        If Not IsResizeOnEnd OrElse Not mIsOnResize Then
             MyBase.OnResize(e)
         End If
         ' Only changes into or out of Maximized are tracked, and not during a drag.
