@@ -17,27 +17,31 @@ Public Class Splitter
         If PaddingLeft > 0 OrElse PaddingRight > 0 Then
             Dim Rectangle As Rectangle
 
-            ' The band between the margins takes BackColor. Example: clip width 100 with margins 5
+            ' The band between the margins takes BackColor. Example: control width 100 with margins 5
             ' and 10 gives a band starting 5 in and 85 wide.
-            Rectangle = New Rectangle(e.ClipRectangle.Left + PaddingLeft, e.ClipRectangle.Top, e.ClipRectangle.Width - PaddingLeft - PaddingRight, e.ClipRectangle.Height)
-            e.Graphics.FillRectangle(New SolidBrush(BackColor), Rectangle)
+            Rectangle = New Rectangle(ClientRectangle.Left + PaddingLeft, ClientRectangle.Top, ClientRectangle.Width - PaddingLeft - PaddingRight, ClientRectangle.Height)
+            Using Brush As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(Brush, Rectangle)
+            End Using
 
-            Rectangle = New Rectangle(e.ClipRectangle.Left, e.ClipRectangle.Top, PaddingLeft, e.ClipRectangle.Height)
-            e.Graphics.FillRectangle(New SolidBrush(PaddingColor), Rectangle)
+            Using Brush As New SolidBrush(PaddingColor)
+                Rectangle = New Rectangle(ClientRectangle.Left, ClientRectangle.Top, PaddingLeft, ClientRectangle.Height)
+                e.Graphics.FillRectangle(Brush, Rectangle)
 
-            Rectangle = New Rectangle(e.ClipRectangle.Right - PaddingRight, e.ClipRectangle.Top, PaddingRight, e.ClipRectangle.Height)
-            e.Graphics.FillRectangle(New SolidBrush(PaddingColor), Rectangle)
+                Rectangle = New Rectangle(ClientRectangle.Right - PaddingRight, ClientRectangle.Top, PaddingRight, ClientRectangle.Height)
+                e.Graphics.FillRectangle(Brush, Rectangle)
+            End Using
 
             '비정상적인 디자인이 최대한 표시되지 않도록
             If Padding.Left > 0 Then
                 ' Drawn after the margins, so wherever standard Padding overlaps a margin, the
                 ' system control colour covers it.
-                Rectangle = New Rectangle(e.ClipRectangle.Left, e.ClipRectangle.Top, Padding.Left, e.ClipRectangle.Height)
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), Rectangle)
+                Rectangle = New Rectangle(ClientRectangle.Left, ClientRectangle.Top, Padding.Left, ClientRectangle.Height)
+                e.Graphics.FillRectangle(SystemBrushes.Control, Rectangle)
             End If
             If Padding.Right > 0 Then
-                Rectangle = New Rectangle(e.ClipRectangle.Right - Padding.Right, e.ClipRectangle.Top, Padding.Right, e.ClipRectangle.Height)
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), Rectangle)
+                Rectangle = New Rectangle(ClientRectangle.Right - Padding.Right, ClientRectangle.Top, Padding.Right, ClientRectangle.Height)
+                e.Graphics.FillRectangle(SystemBrushes.Control, Rectangle)
 
             End If
         End If
