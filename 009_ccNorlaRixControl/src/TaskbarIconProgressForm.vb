@@ -10,7 +10,7 @@ Public Class TaskbarIconProgressForm
     Inherits Form
 
     Dim m_State As IconProgressStates = IconProgressStates.NoProgress
-    Dim m_Maximum As Integer = 0
+    Dim m_Maximum As Integer = 100
 
     Dim m_Value As Integer = 0
 
@@ -103,6 +103,7 @@ Public Class TaskbarIconProgressForm
         ' Reading Handle creates the window handle if it does not exist yet. Taskbar errors are
         ' swallowed so progress updates never throw to the caller.
         Try
+            If WM_TaskbarButtonCreated = -1 Then WM_TaskbarButtonCreated = RegisterWindowMessage("TaskbarButtonCreated")
             TaskbarList.SetProgressState(Me.Handle, m_State)
             ' The value follows the state because the value only shows in some states.
             SetProgressValue()
