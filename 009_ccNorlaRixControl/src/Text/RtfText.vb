@@ -178,7 +178,7 @@ Partial Public Class RtfText
     Private mPosition As Integer = -1
     Private Sub DoPositionInfo(ByVal Reset As Boolean)
         Dim Zeile As Integer = RichTextBox1.GetLineFromCharIndex(RichTextBox1.SelectionStart) + 1
-        If Reset OrElse Zeile <> mLine Then
+        If Reset OrElse Zeile <> mLine OrElse RichTextBox1.SelectionStart <> mPosition Then
             Dim i As Integer = RichTextBox1.SelectionStart
             If Reset OrElse i <> mPosition Then
                 mPosition = i
@@ -539,6 +539,11 @@ Partial Public Class RtfText
                         End If
 
                         inrtf = inrtf.Replace("\pnindent0", "\pnindent4")
+                        If gesamttext Then
+                            RichTextBox1.Rtf = inrtf
+                        Else
+                            RichTextBox1.SelectedRtf = inrtf
+                        End If
                     End If
 
                 End If
@@ -581,7 +586,7 @@ Partial Public Class RtfText
                 Dim mRichTextJustify As New clsRichTextJustify
                 Dim start As Integer = RichTextBox1.SelectionStart
                 Dim leng As Integer = RichTextBox1.SelectionLength
-                mRichTextJustify.Justify(RichTextBox1.Handle, start, leng)
+                mRichTextJustify.Justify(RichTextBox1.Handle, start, start + leng)
             Case CommandIds.CmdTextColor
                 ' Data that is not a Color is ignored. The colour also becomes the menu's default;
                 ' the settings are read, changed and assigned back as a whole.
@@ -670,6 +675,7 @@ Partial Public Class RtfText
 
 
                     My.Computer.Clipboard.Clear()
+                    img.Dispose()
 
                 End If
 
@@ -785,7 +791,7 @@ Partial Public Class RtfText
                     .BulletsNumChecked = True
                 End If
 
-                If Text.StartsWith("viewkind") = False AndAlso Text.IndexOf("\ltrpar\") < 0 Then
+                If RichTextBox1.SelectedRtf.StartsWith("viewkind") = False AndAlso RichTextBox1.SelectedRtf.IndexOf("\ltrpar\") < 0 Then
                     ' Escaped backslashes are turned into "+" first, so typed text such as "\qj\"
                     ' (stored as "\\qj\\") cannot match the justify control word.
                     .AlignJustifyChecked = RichTextBox1.Rtf.Replace("\\", "+").IndexOf("\qj\") >= 0
@@ -1047,6 +1053,10 @@ Partial Public Class RtfText
         ''' success.
         ''' </summary>
         Public Sub Justify(ByVal hwndr As IntPtr, ByRef intStart As Short, ByRef intEnd As Short)
+            Justify(hwndr, CInt(intStart), CInt(intEnd))
+        End Sub
+
+        Public Sub Justify(ByVal hwndr As IntPtr, ByVal intStart As Integer, ByVal intEnd As Integer)
             Dim udtPara As PARAFORMAT2
             udtPara.cbsize = CShort(Len(udtPara))
             Dim udtCharRange As Charrange
@@ -1117,7 +1127,7 @@ Partial Public Class RtfText
             ''' <summary>
             ''' VBFixedArray(31) gives 32 slots, with indices 0 to 31.
             ''' </summary>
-            <VBFixedArray(31)> Dim lTabstops() As Integer
+            <VBFixedArray(31), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=32)> Dim lTabstops() As Integer
             Dim dySpaceBefore As Integer
             Dim dySpaceAfter As Integer
             Dim dyLineSpacing As Integer
