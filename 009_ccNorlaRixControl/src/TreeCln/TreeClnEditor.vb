@@ -673,6 +673,7 @@ Public Class TreeClnEditor
         Set(ByVal Value As cc.NorlaRix.Control.UnDo.UnDoMaster)
             ' Passed on to the panels so they record into the same undo master.
             mUnDoMaster = Value
+            HasUnDo = Not Value Is Nothing
             Panels.UnDoMaster = Value
         End Set
     End Property
