@@ -95,14 +95,13 @@ Namespace UnDo
             Set(ByVal Value As IUnDoInfo)
                 ' Does nothing without an earlier SetBefore. Only the Value of the new info is
                 ' used, to compare against the stored snapshot. If it changed, the stored
-                ' before-info goes onto the undo list; if not, the pending snapshot is discarded.
+                ' before-info goes onto the undo list; either way the pending snapshot is discarded.
                 If Owners.ContainsKey(Owner) Then
                     Dim OldInfo As IUnDoInfo = Owners(Owner)
                     If OldInfo.IsChanged(Value.Value) Then
                         AddUnDo(OldInfo)
-                    Else
-                        Owners.Remove(Owner)
                     End If
+                    Owners.Remove(Owner)
                 End If
             End Set
         End Property
@@ -122,6 +121,7 @@ Namespace UnDo
         Public Sub AddUnDo(ByVal Item As IUnDoInfo)
             If OnUnDo Then Exit Sub
             Insert(UnDoList, Item)
+            ReDoList.Clear()
             RaiseEvent UnDoChanged(Me, New UnDoEventArgs(Me))
         End Sub
 
