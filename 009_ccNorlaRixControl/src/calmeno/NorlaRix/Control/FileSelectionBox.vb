@@ -302,7 +302,7 @@ Public Property IsReadOnly As Boolean
     End Property
 
     Private Sub FileSelectionBox_GotFocus(sender As Object, e As EventArgs) Handles MyBase.GotFocus
-        If Not HasUnDo AndAlso UnDoMaster IsNot Nothing Then
+        If HasUnDo AndAlso UnDoMaster IsNot Nothing Then
             UnDoMaster.SetBefore(Me, TextBox1.Text)
         End If
     End Sub
@@ -315,7 +315,7 @@ Public Property IsReadOnly As Boolean
     End Sub
 
     Private Sub FileSelectionBox_LostFocus(sender As Object, e As EventArgs) Handles MyBase.LostFocus
-        If Not HasUnDo AndAlso UnDoMaster IsNot Nothing Then
+        If HasUnDo AndAlso UnDoMaster IsNot Nothing Then
             UnDoMaster.SetAfter(Me, TextBox1.Text)
         End If
     End Sub
