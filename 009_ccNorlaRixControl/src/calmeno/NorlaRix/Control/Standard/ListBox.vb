@@ -170,6 +170,7 @@ Public Class ListBox
     <System.Diagnostics.DebuggerStepThrough()> Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
         e.DrawBackground()
         e.DrawFocusRectangle()
+        If e.Index < 0 Then Exit Sub
         Dim OItem As Object = Me.Items(e.Index)
         Dim sText As String
         If TypeOf OItem Is String Then
@@ -179,7 +180,9 @@ Public Class ListBox
         End If
 
         If Not HasNewEntryItem Then
-            e.Graphics.DrawString(sText, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top)
+            Using TextBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(sText, e.Font, TextBrush, e.Bounds.Left, e.Bounds.Top)
+            End Using
         Else
             If HasNewEntryItem Then
                 ' The strip size comes from the row height. For a 16 px row, w = 17, so on a row
@@ -187,7 +190,7 @@ Public Class ListBox
                 Dim w As Integer = (e.Bounds.Bottom - e.Bounds.Top) + 1
 
                 EditRect = New Rectangle(e.Bounds.Right - w - 8, e.Bounds.Y, w + 8, w)
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.ControlLight), EditRect)
+                e.Graphics.FillRectangle(SystemBrushes.ControlLight, EditRect)
 
                 Dim LineColor As Color
 
@@ -202,16 +205,19 @@ Public Class ListBox
                         BackColor = Color.Orange
                     End If
                     LineColor = SystemColors.ControlLight
-                    e.Graphics.FillRectangle(New SolidBrush(BackColor), e.Bounds)
-                    e.Graphics.DrawString(sText, e.Font, New SolidBrush(ForeColor), e.Bounds.Left, e.Bounds.Top)
+                    Using BackBrush As New SolidBrush(BackColor), TextBrush As New SolidBrush(ForeColor)
+                        e.Graphics.FillRectangle(BackBrush, e.Bounds)
+                        e.Graphics.DrawString(sText, e.Font, TextBrush, e.Bounds.Left, e.Bounds.Top)
+                    End Using
                     ' Shrink the icon by 1 px on each side so it sits inside the banner.
                     ImageRect = New Rectangle(ImageRect.X + 1, ImageRect.Y + 1, ImageRect.Width - 2, ImageRect.Height - 2)
                     e.Graphics.DrawImage(My.Resources.Resources.New16, ImageRect)
                 Else
                     LineColor = SystemColors.ControlDark
-                    Dim EditFont As New Font(e.Font, FontStyle.Bold)
-                    Dim TextRect As New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - w - 8, e.Bounds.Height)
-                    e.Graphics.DrawString(sText, EditFont, New SolidBrush(e.ForeColor), TextRect)
+                    Using EditFont As New Font(e.Font, FontStyle.Bold), TextBrush As New SolidBrush(e.ForeColor)
+                        Dim TextRect As New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - w - 8, e.Bounds.Height)
+                        e.Graphics.DrawString(sText, EditFont, TextBrush, TextRect)
+                    End Using
                     ' The edit icon is drawn once: on row 1 when there is a single real entry,
                     ' otherwise on row 2, shifted up 8 px.
                     If (e.Index = 1 And Me.Count = 2) OrElse (e.Index = 2 And Me.Count > 2) Then
@@ -222,12 +228,14 @@ Public Class ListBox
                     End If
                 End If
 
-                e.Graphics.DrawLine(New Pen(LineColor), New Point(EditRect.Left, EditRect.Top), New Point(EditRect.Left, EditRect.Bottom))
+                Using LinePen As New Pen(LineColor)
+                    e.Graphics.DrawLine(LinePen, New Point(EditRect.Left, EditRect.Top), New Point(EditRect.Left, EditRect.Bottom))
+                End Using
 
                 If e.Index <> 0 Then
                     ' The strip gets a bottom edge only under the last row.
                     If e.Index = Me.Count - 1 Then
-                        e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), New Point(EditRect.Left, EditRect.Bottom + 0), New Point(EditRect.Right, EditRect.Bottom + 0))
+                        e.Graphics.DrawLine(SystemPens.ControlDark, New Point(EditRect.Left, EditRect.Bottom + 0), New Point(EditRect.Right, EditRect.Bottom + 0))
                     End If
                 End If
             End If
@@ -472,9 +480,9 @@ Public Class ListBox
         ' Whitespace-only text counts as empty.
         Dim enabled As Boolean = EditTextBox.Text.Trim <> "" AndAlso Not OnFill
         If enabled <> mIsEndEditEnabled Then
-            ' The cached flag changes only while an EndEditButton is assigned.
+            ' The button is updated only while an EndEditButton is assigned.
+            mIsEndEditEnabled = enabled
             If EndEditButton IsNot Nothing Then
-                mIsEndEditEnabled = enabled
                 EndEditButton.Enabled = enabled
             End If
             RaiseEvent EditButtonsEnabledChanged(Me, Me)
@@ -810,6 +818,7 @@ Public Class ListBox
     ''' last row, the new last row is selected; an emptied list ends at -1.
     ''' </summary>
     Public Overloads Sub Remove(ByVal Index As Integer)
+        If Index < 0 Then Exit Sub
         Me.Items.RemoveAt(Index)
         If Me.Items.Count > Index Then
             Me.SelectedIndex = Index
