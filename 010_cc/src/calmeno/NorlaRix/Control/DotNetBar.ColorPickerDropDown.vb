@@ -14,6 +14,11 @@ Public Class ColorPickerDropDown
         ' The event is shared on LocalizationKeys, so this handler also receives keys raised by
         ' other DotNetBar controls; keys not listed below fall through unchanged.
         AddHandler DevComponents.DotNetBar.LocalizationKeys.LocalizeString, AddressOf LocalizeStrings
+        AddHandler Me.Disposed, AddressOf DetachLocalizeStrings
+    End Sub
+
+    Private Sub DetachLocalizeStrings(ByVal sender As Object, ByVal e As EventArgs)
+        RemoveHandler DevComponents.DotNetBar.LocalizationKeys.LocalizeString, AddressOf LocalizeStrings
     End Sub
 
     Private Sub LocalizeStrings(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.LocalizeEventArgs)
