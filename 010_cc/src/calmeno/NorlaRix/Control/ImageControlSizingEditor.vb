@@ -94,10 +94,12 @@ Public Class ImageControlSizingEditor
         Dim formatP As New StringFormat()
         formatP.Alignment = StringAlignment.Center
         formatP.LineAlignment = StringAlignment.Far
-        Dim Rec As Rectangle = e.ClipRectangle
+        Dim Rec As Rectangle = SliderCompression.ClientRectangle
         Rec.Y -= 1
         Rec.Height -= 1
         e.Graphics.DrawString(DefaultText, Me.Font, grY, Rec, formatP)
+        formatP.Dispose()
+        grY.Dispose()
     End Sub
 End Class
 End Namespace
