@@ -61,6 +61,7 @@ Public Class DCRibbonControl
         Item.BoundItem = RibbonTabItem
         RibbonTabItem.Panel = RibbonPanel
         Me.Items.Add(RibbonTabItem, Position)
+        If Item.Checked Then RibbonTabItem.Checked = True
 
         RibbonPanel.ResumeLayout(False)
 
