@@ -308,11 +308,11 @@ Public Class DirectoryField
   Private HasUnDo As Boolean
 
   Private Sub TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
-    If Not Me.HasUnDo AndAlso Me.UnDoMaster IsNot Nothing Then Me.UnDoMaster.SetBefore(Me, Me.Text)
+    If Me.HasUnDo AndAlso Me.UnDoMaster IsNot Nothing Then Me.UnDoMaster.SetBefore(Me, Me.Text)
   End Sub
 
   Private Sub TextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
-    If Not Me.HasUnDo AndAlso Me.UnDoMaster IsNot Nothing Then Me.UnDoMaster.SetAfter(Me, Me.Text)
+    If Me.HasUnDo AndAlso Me.UnDoMaster IsNot Nothing Then Me.UnDoMaster.SetAfter(Me, Me.Text)
   End Sub
 End Class
 End Namespace
