@@ -119,14 +119,15 @@ Public Class DCButtonX : Inherits DevComponents.DotNetBar.ButtonX
             Dim Color As Color = BorderColor
             ' An unset BorderColor falls back to ControlDark.
             If Color.IsEmpty Then Color = SystemColors.ControlDark
-            Dim Pen As New Pen(Color, 1)
-            ' Width and Height are reduced by one because DrawRectangle with a 1-pixel pen draws
-            ' the right and bottom edges one pixel past the rectangle's size, which would fall
-            ' outside the area.
-            Dim Rectangle As Rectangle = e.ClipRectangle
-            Rectangle.Width -= 1
-            Rectangle.Height -= 1
-            e.Graphics.DrawRectangle(Pen, Rectangle)
+            Using Pen As New Pen(Color, 1)
+                ' Width and Height are reduced by one because DrawRectangle with a 1-pixel pen draws
+                ' the right and bottom edges one pixel past the rectangle's size, which would fall
+                ' outside the area.
+                Dim Rectangle As Rectangle = Me.ClientRectangle
+                Rectangle.Width -= 1
+                Rectangle.Height -= 1
+                e.Graphics.DrawRectangle(Pen, Rectangle)
+            End Using
         End If
     End Sub
 
