@@ -276,11 +276,11 @@ Partial Public Class FileField
     End Property
 
     Private Sub TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
-        If Not HasUnDo Then If UnDoMaster IsNot Nothing Then UnDoMaster.SetBefore(Me, MyBase.Text)
+        If HasUnDo Then If UnDoMaster IsNot Nothing Then UnDoMaster.SetBefore(Me, MyBase.Text)
     End Sub
 
     Private Sub TextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.LostFocus
-        If Not HasUnDo Then If UnDoMaster IsNot Nothing Then UnDoMaster.SetAfter(Me, MyBase.Text)
+        If HasUnDo Then If UnDoMaster IsNot Nothing Then UnDoMaster.SetAfter(Me, MyBase.Text)
     End Sub
 
     Private Sub FileField_ButtonClearClick(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.ButtonClearClick
