@@ -67,9 +67,9 @@ Public Class InfoHolderControl
         If Value Is Nothing Then Return String.Empty
         Dim temp As New System.Text.StringBuilder
         For Each s As String In Value
+            temp.Append(s)
             temp.Replace("<", "[")
             temp.Replace(">", "]")
-            temp.Append(s)
             temp.Append(ControlChars.CrLf)
         Next
         Return temp.ToString
@@ -92,6 +92,7 @@ Public Class InfoHolderControl
     End Function
 
     Public Sub ReplaceTerms(ByVal OldValue As String, ByVal NewValue As String)
+        If InfoText Is Nothing Then Return
         For i As Integer = 0 To InfoText.Length - 1
             If InfoText(i).IndexOf(OldValue) >= 0 Then
                 InfoText(i) = InfoText(i).Replace(OldValue, NewValue)
