@@ -27,10 +27,11 @@ Public Class MetroForm
                 If mLayoutName <> "" AndAlso e.Cancel = False Then SaveLayout()
             Else
                 'do not close
+                e.Cancel = True
             End If
-            ' Raised also when DoNotClose is set, so handlers cannot assume the form actually
-            ' closed.
-            RaiseEvent AfterClose(Me, args)
+            If Not e.Cancel Then
+                RaiseEvent AfterClose(Me, args)
+            End If
         Else
             e.Cancel = True
         End If
