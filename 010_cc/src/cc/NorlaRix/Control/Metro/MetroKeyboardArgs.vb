@@ -92,6 +92,7 @@ Namespace cc.NorlaRix.Control.Metro
         ''' Clearing the field lets the next focus open a new window.
         ''' </summary>
         Private Shared Sub mMetroKeyBoardForm_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles mMetroKeyBoardForm.FormClosed
+            mMetroKeyboardForms.Remove(TryCast(sender, MetroKeyboardForm))
             mMetroKeyBoardForm = Nothing
         End Sub
         ''' <summary>
@@ -135,7 +136,7 @@ Namespace cc.NorlaRix.Control.Metro
                 ' The cursor is over the text box only for the Focus call and is then put back
                 ' where it was.
                 Dim OldCursorPosition As Point = Cursor.Position
-                Cursor.Position = TextBox.PointToScreen(TextBox.Location)
+                Cursor.Position = TextBox.PointToScreen(Point.Empty)
 
                 NextFocusControl.Focus()
 
@@ -159,7 +160,7 @@ Namespace cc.NorlaRix.Control.Metro
             ' IsDoNotShowKeyboard set, a keyboard that is still visible is hidden, so turning the
             ' flag on takes effect at the next focus.
             If Not (Not OnENTER AndAlso Not IsQuit) OrElse IsDoNotShowKeyboard Then
-                If IsDoNotShowKeyboard Then
+                If IsDoNotShowKeyboard AndAlso Keyboard IsNot Nothing Then
                     If Keyboard.Control.Visible Then
                         HideKeyBoard()
                     End If
@@ -435,7 +436,7 @@ Namespace cc.NorlaRix.Control.Metro
     End Class
 
     ''' <summary>
-    ''' Each form is added once and never removed here. HideAll(Nothing) hides all of them.
+    ''' Each form is added once and removed when it closes. HideAll(Nothing) hides all of them.
     ''' </summary>
     Friend Class MetroKeyboardForms
         Inherits System.Collections.Generic.List(Of MetroKeyboardForm)
