@@ -79,6 +79,7 @@ Class MetroKeyboardForm
             Args.IsDoNotHideKeyboard = False
             Args = Nothing
             ControlTextBox = Nothing
+            KeyboardControl = Nothing
         End If
         If Control IsNot Nothing Then
             Control.Parent = Nothing
