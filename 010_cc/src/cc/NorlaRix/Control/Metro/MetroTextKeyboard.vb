@@ -47,10 +47,10 @@ Public Class MetroTextKeyboard
                     TouchKeyboard.SetShowTouchKeyboard(Args.Control, TouchKeyboardStyle.Floating)
                 ElseIf Args.Alignment = MetroKeyboardAlignments.Emtpy Then
                     TouchKeyboard.SetShowTouchKeyboard(f, TouchKeyboardStyle.Inline)
-                    TouchKeyboard.Location = New Point(CInt((f.ClientSize.Width - TouchKeyboard.KeyboardControl.Width / 2)), CInt(f.ClientSize.Height - TouchKeyboard.KeyboardControl.Height))
+                    TouchKeyboard.Location = New Point(CInt((f.ClientSize.Width - TouchKeyboard.KeyboardControl.Width) / 2), CInt(f.ClientSize.Height - TouchKeyboard.KeyboardControl.Height))
                 Else
                     TouchKeyboard.SetShowTouchKeyboard(f, TouchKeyboardStyle.Inline)
-                    TouchKeyboard.Location = New Point(CInt((f.ClientSize.Width - TouchKeyboard.KeyboardControl.Width / 2)), CInt(f.ClientSize.Height - TouchKeyboard.KeyboardControl.Height))
+                    TouchKeyboard.Location = New Point(CInt((f.ClientSize.Width - TouchKeyboard.KeyboardControl.Width) / 2), CInt(f.ClientSize.Height - TouchKeyboard.KeyboardControl.Height))
                 End If
 
             End If
@@ -79,7 +79,7 @@ Public Class MetroTextKeyboard
         KeyboardLocation.X -= TouchKeyboardControl.Width / 3
 
         Dim ControlRect As Rectangle
-        ControlRect.Location = TextBox.PointToScreen(TextBox.Location)
+        ControlRect.Location = TextBox.PointToScreen(Point.Empty)
         ControlRect.Size = Args.Control.Size
         Dim keyboardRect = New Rectangle(KeyboardLocation, Size)
 
