@@ -111,6 +111,8 @@ Public Class MetroTreeItemsContainer
             ' Returning to level 0 rebuilds it, and that rebuild is what drops the selection. At
             ' level 0 NavigateTo does nothing.
             NavigateTo(0)
+            UnSelectItem()
+            DoAfterSelectItem(New MetroTreeItemsEditorItemEventArgs(Nothing))
             DoAfterClearSelection(Args)
         End If
     End Sub
@@ -324,9 +326,10 @@ Public Class MetroTreeItemsContainer
                     parentItem = parentItem.ParentItem
                 End While
                 If itemDeepness <= mSelectedLevel Then
-                    'We simply have to unselect and navigate to the item
-                    NavigateTo(itemDeepness)
-                Else
+                    'The item is not shown in this level so we go back to the first level
+                    NavigateTo(0)
+                End If
+                If itemDeepness >= mSelectedLevel Then
                     'We have parents but these are not in the level so we need to change level
                     For n As Integer = mSelectedLevel To itemDeepness - 1
                         parentItem = parentItems(n)
@@ -860,7 +863,7 @@ Public Class MetroTreeItemsContainer
         End If
 
         'First set new scroll pos
-        Dim NewScrollPos As Point = SubScrollPos(mSelectedLevel)
+        Dim NewScrollPos As Point = SubScrollPos(Level + 1)
 
         ' Parents above the target level are dropped so later navigation cannot reuse them.
         For n = Level + 1 To mSelectedLevel
@@ -878,6 +881,9 @@ Public Class MetroTreeItemsContainer
     End Sub
 
     Public Sub NavigateUp()
+        If mSelectedLevel <= 0 Then
+            Exit Sub
+        End If
         Dim levelbeforeeventargs As New MetroTreeItemsContainerLevelBeforeEventArgs(mSelectedLevel, mSelectedLevel - 1)
         RaiseEvent BeforeLevelChange(Me, levelbeforeeventargs)
         If levelbeforeeventargs.Cancel Then
@@ -906,9 +912,10 @@ Public Class MetroTreeItemsContainer
             Exit Sub
         End If
         'First set new scroll pos
-        Dim NewScrollPos As Point = SubScrollPos(mSelectedLevel)
+        Dim NewScrollPos As Point = New Point(0)
 
         mSelectedLevel += 1
+        SubScrollPos(mSelectedLevel) = Me.ItemPanel.AutoScrollPosition
         Dim IsAddItems As Boolean = True
         Dim SubSelected As ITreeItem = SubTreeItems(mSelectedLevel)
         If SubSelected Is Nothing Then
