@@ -10,6 +10,7 @@ Public Class PartitaIvaField
     Private WithEvents TextBox1 As System.Windows.Forms.TextBox
     Public Sub New()
         MyBase.New()
+        AllowedChars = "0123456789"
 
         TextBox1 = TextBox
 
