@@ -274,11 +274,14 @@ Public Class TabPanelItem
             RaiseEvent BeforeFillControl(Me, e)
             If Not e.Cancel AndAlso Not FillControl Is Nothing Then
                 [Do].CursorWait()
-                Me.Add(FillControl.Control)
-                ' FillControl must also implement IFillControl, or this CType throws
-                ' InvalidCastException.
-                CType(FillControl, IFillControl).Fill()
-                [Do].CursorReset()
+                Try
+                    Me.Add(FillControl.Control)
+                    ' FillControl must also implement IFillControl, or this CType throws
+                    ' InvalidCastException.
+                    CType(FillControl, IFillControl).Fill()
+                Finally
+                    [Do].CursorReset()
+                End Try
                 ' Handlers get the same args object that BeforeFillControl received, including its
                 ' Cancel value.
                 RaiseEvent AfterFillControl(Me, e)
@@ -365,8 +368,9 @@ Public Class TabPanelItem
     ''' </summary>
     Public Sub Quit()
         If Not HostedControl Is Nothing Then
-            HostedControl.Dispose()
+            Dim Hosted As Windows.Forms.Control = HostedControl
             HostedControl = Nothing
+            Hosted.Dispose()
         End If
         MyBase.Dispose()
     End Sub
