@@ -85,7 +85,9 @@ Module Master
                 End If
             End If
         Loop
-        Return bmp.GetThumbnailImage(Size.Width, Size.Height, ThumbnailCallback, IntPtr.Zero)
+        Dim Thumb As Image = bmp.GetThumbnailImage(Size.Width, Size.Height, ThumbnailCallback, IntPtr.Zero)
+        bmp.Dispose()
+        Return Thumb
     End Function
 
     ''' <summary>
