@@ -223,10 +223,15 @@ Public Module MailMaster
     End Function
     '///<summary>Sendet eine Nachricht.</summary>
     Public Function [Send](ByVal From As String, ByVal [To] As String, ByVal Subject As String, ByVal Body As String, ByVal Attachment As Data.File) As Boolean
+        Dim FromAddress As New MailAddress(From)
+        Dim ToAddress As New MailAddress([To])
         Dim MailAttachment As System.Net.Mail.Attachment = New System.Net.Mail.Attachment(Attachment.LongName)
-        Dim Email As MailMessage = EmailFrom(New MailAddress(From), New MailAddress([To]), Subject, Body)
+        Dim Email As MailMessage = EmailFrom(FromAddress, ToAddress, Subject, Body)
         Email.Attachments.Add(MailAttachment)
-        Return Send(Email)
+        If Not Send(Email) Then Return False
+        ' A sent message releases its file; a queued one keeps it for SendEmails.
+        MailAttachment.Dispose()
+        Return True
     End Function
 #End Region
 #End Region
