@@ -66,7 +66,7 @@ Friend Class ApplicationClientBG
                 Try
                     Client.GetDatas()
                 Catch ex As Exception
-
+                    Client.Log("BW.GetData.Error: " & ex.ToString, UserText)
                 End Try
             Case ApplicationClientBGActions.RefreshConnection
                 Try
@@ -84,7 +84,7 @@ Friend Class ApplicationClientBG
                         Client.Log("BW.RefreshConnection.IsloggedOut", Client.IsloggedOut.ToString)
                     End If
                 Catch ex As Exception
-
+                    Client.Log("BW.RefreshConnection.Error: " & ex.ToString, UserText)
                 End Try
 
         End Select
