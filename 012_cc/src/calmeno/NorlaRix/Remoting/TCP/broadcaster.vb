@@ -63,7 +63,7 @@ Public Class Broadcaster
 
                     Log("MesAH raised")
                 Catch ex As Exception
-                    MessageArrivedEvent = CType([Delegate].Remove(MessageArrivedEvent, d), MessageArrivedHandler)
+                    RemoveHandler MessageArrived, CType(d, MessageArrivedHandler)
                     Log("MesAH EX: " & ex.Message)
                 End Try
 
