@@ -273,12 +273,17 @@ Namespace cc.NorlaRix.Remoting.Mail
         End Function
 
         Public Function Send(ByVal From As String, ByVal [To] As String, ByVal Subject As String, ByVal Body As String, ByVal Attachment As cc.NorlaRix.Data.File) As Boolean
+            Dim FromAddress As New System.Net.Mail.MailAddress(From)
+            Dim ToAddress As New System.Net.Mail.MailAddress([To])
             Dim file As New System.Net.Mail.Attachment(Attachment.LongName)
-            Dim Mailer As System.Net.Mail.MailMessage = EmailFrom(New System.Net.Mail.MailAddress(From), New System.Net.Mail.MailAddress([To]), Subject, Body)
+            Dim Mailer As System.Net.Mail.MailMessage = EmailFrom(FromAddress, ToAddress, Subject, Body)
 
             Mailer.Attachments.Add(file)
 
-            Return Send(Mailer)
+            If Not Send(Mailer) Then Return False
+            ' A sent message releases its file; a queued one keeps it for SendEmails.
+            file.Dispose()
+            Return True
         End Function
 
         Public Function SendEmails() As Boolean
