@@ -94,7 +94,8 @@ Namespace cc.NorlaRix.Remoting.Mail
                 If Messages.Contains(Email) Then
                     Messages.Remove(Email)
                 End If
-                Message.Dispose()
+                Email.Dispose()
+                If Email Is mMessage Then mMessage = Nothing
                 Return True
             Catch ex As Exception
                 LastEx = ex
