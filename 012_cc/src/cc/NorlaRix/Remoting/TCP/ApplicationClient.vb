@@ -71,8 +71,9 @@ Public Class ApplicationClient
         Return NotConnectedResult("Login")
     End Function
     ''' <summary>
-    ''' Returns an empty TcpResult on success. All other paths, including a cancelled BeforeLogout,
-    ''' set the logged-out flag and return NotConnectedResult.
+    ''' Returns an empty TcpResult on success and the server result when the server reports a
+    ''' failure. All other paths, including a cancelled BeforeLogout, set the logged-out flag and
+    ''' return NotConnectedResult.
     ''' </summary>
     Public Function Logout() As TcpResult
         Log("LogOut", UserText)
@@ -87,7 +88,13 @@ Public Class ApplicationClient
                         BackgroundMaster.Clear()
                         Dim Result As TcpResult
                         Result = Server.Logout(Me.UserName)
+                        If Result IsNot Nothing AndAlso Result.Type = TcpResultTypes.Ok Then
+                            mIsLoggedIn = False
+                            mIsloggedOut = True
+                        End If
                         RaiseEvent AfterLogout(Me, Arg1)
+                        If Result Is Nothing Then Exit Try
+                        If Result.Type <> TcpResultTypes.Ok Then Return Result
                         Return New TcpResult
                     End If
                 End If
