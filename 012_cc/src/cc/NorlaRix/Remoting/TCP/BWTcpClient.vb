@@ -147,6 +147,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 
                 If True Then
                     IsStayAlive = True
+                    TcpClient.IsFirstConnectDone = True
                     StayAliveWithBCServer()
                     IsStayAlive = False
                 Else
@@ -235,7 +236,9 @@ Namespace cc.NorlaRix.Remoting.TCP
                     ' Clear unregisters and drops the channel and proxy, so the second attempt
                     ' builds everything fresh. Because Clear also resets Ex, the Error raised
                     ' below carries the second attempt's exception.
+                    Dim StayAlive As Boolean = IsStayAlive
                     Clear()
+                    IsStayAlive = StayAlive
                     If FindRemoteServer2() Then
                         IsIn = False
                         Return True
@@ -472,10 +475,9 @@ Namespace cc.NorlaRix.Remoting.TCP
                 Try
                     BroadCaster.SendBroadcastMessage(e)
                 Catch ex As Exception
-                    ' A failed send triggers a full restart through Start, which stays in its
-                    ' keep-alive loop until that ends. A second failure is reported as a BCError
-                    ' state and is not thrown.
-                    Start()
+                    ' A failed send triggers a reconnect through FindRemoteServer. A second
+                    ' failure is reported as a BCError state and is not thrown.
+                    FindRemoteServer()
                     Try
                         BroadCaster.SendBroadcastMessage(e)
                     Catch ex2 As Exception
