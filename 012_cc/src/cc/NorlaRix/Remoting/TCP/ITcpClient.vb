@@ -112,18 +112,19 @@ Namespace cc.NorlaRix.Remoting.TCP
 
         Public Shared Function Edit(Settings As TcpSettings) As Boolean
 
-            Dim f As New TcpForm
-            f.Fill()
-            f.SetData(Settings)
-            Select Case f.ShowDialog
+            Using f As New TcpForm
+                f.Fill()
+                f.SetData(Settings)
+                Select Case f.ShowDialog
 
-                Case DialogResult.OK
-                    f.GetData(Settings)
-                    Edit = True
+                    Case DialogResult.OK
+                        f.GetData(Settings)
+                        Edit = True
 
-                Case Else
+                    Case Else
 
-            End Select
+                End Select
+            End Using
 
         End Function
 
