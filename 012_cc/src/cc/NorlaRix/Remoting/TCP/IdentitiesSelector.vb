@@ -29,10 +29,10 @@ Namespace cc.NorlaRix.Remoting.TCP
       End Sub
 
       Private Function GetTime() As String
-        ' Shows hours, minutes and seconds with two digits each. For example, 1 h 5 min 9 s since
+        ' Shows hours, minutes and seconds with at least two digits each. For example, 1 h 5 min 9 s since
         ' login gives 01:05:09.
         Dim Duration As TimeSpan = Now - Me.Identity.LoginTime
-        Return Duration.Hours.ToString("00") & ":" & Duration.Minutes.ToString("00") & ":" & Duration.Seconds.ToString("00")
+        Return (Duration.Days * 24 + Duration.Hours).ToString("00") & ":" & Duration.Minutes.ToString("00") & ":" & Duration.Seconds.ToString("00")
       End Function
 
     End Class
@@ -161,7 +161,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 
 
         Catch ex As Exception
-
+          My.ServerMaster.Log("UpdateIdentities", ex.ToString())
         End Try
 
 
@@ -173,6 +173,11 @@ Namespace cc.NorlaRix.Remoting.TCP
 
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer.Tick
       Me.UpdateIdentities()
+    End Sub
+
+    Private Sub IdentitiesSelector_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+      Me.Timer.Stop()
+      Me.Timer.Dispose()
     End Sub
 
 #End Region
