@@ -10,6 +10,7 @@ Imports System.ServiceProcess
 Namespace cc.NorlaRix.Remoting
 
   Public Class ServiceController
+    Inherits System.ComponentModel.Component
 
     Public ReadOnly Property ServiceName As String
     Public ReadOnly Property MachineName As String = "."

@@ -96,9 +96,11 @@ Namespace cc.NorlaRix.Remoting.TCP
 
     Private Sub SetServiceStatus()
       ' When the service is missing, the label and buttons keep whatever MyService last set.
-      If Me.MyService Is Nothing Then Exit Sub
+      Dim oCtl As ServiceController = Me.MyService
+      If oCtl Is Nothing Then Exit Sub
 
-      Dim oSrvc As ServiceControllerStatus = Me.MyService.Status
+      Dim oSrvc As ServiceControllerStatus = oCtl.Status
+      oCtl.Dispose()
       Dim oSrvcStat As ServiceStates
       Dim sSrvcStat As String
 
@@ -156,6 +158,7 @@ Namespace cc.NorlaRix.Remoting.TCP
         Dim oStat As Object = oService.Status
         Return oService
       Catch iEx As Exception
+        oService.Dispose()
         If ServiceMSGDone Then Return Nothing
         Me.ServiceMSGDone = True
         Me.LastState = ServiceStates.ErrorOccured
@@ -246,8 +249,9 @@ Namespace cc.NorlaRix.Remoting.TCP
 #Region "IServiceEditor"
     Function StartService() As ServiceStates Implements IServiceEditor.StartService
       If Me.OnSet Then Exit Function
+      Dim oSrvc As ServiceController = Nothing
       Try
-        Dim oSrvc As New ServiceController(Me.ServiceId)
+        oSrvc = New ServiceController(Me.ServiceId)
         Dim oSt = oSrvc.Status
         ' The comparison below uses the numeric values of ServiceStates and
         ' ServiceControllerStatus.
@@ -261,28 +265,35 @@ Namespace cc.NorlaRix.Remoting.TCP
             ' below handles that.
             oSrvc.WaitForStatus(ServiceControllerStatus.Running, New TimeSpan(0, 0, 12))
             SetServiceStatus()
+          Else
+            SetServiceStatus()
           End If
         End If
       Catch ex As Exception
-        ' OnSet is False here, so checking bStop raises its CheckedChanged handler, which runs
-        ' StopService.
-        Me.bStop.Checked = True
+        ' The error is shown and the buttons are set to the actual state of the service.
+        cc.Do.Msg(ex.Message)
+        SetServiceStatus()
+      Finally
+        If oSrvc IsNot Nothing Then oSrvc.Dispose()
       End Try
       Return Me.LastState
     End Function
 
     Function StopService() As ServiceStates Implements IServiceEditor.StopService
       If Me.OnSet Then Exit Function
-      ' Each MyService call creates a new ServiceController and queries it again.
-      If Me.MyService Is Nothing Then Exit Function
+      ' MyService creates a new ServiceController; this one is used for the whole stop request.
+      Dim oCtl As ServiceController = Me.MyService
+      If oCtl Is Nothing Then Exit Function
       Try
-        Dim oSrvcSt As ServiceStates = CType(Me.MyService.Status, ServiceStates)
+        Dim oSrvcSt As ServiceStates = CType(oCtl.Status, ServiceStates)
         If oSrvcSt <> ServiceStates.Stopped Then
-          Dim oArg As New ServiceEditorBeforeArgs(oSrvcSt, ServiceStates.Running, ServiceStates.Running.ToString)
+          Dim oArg As New ServiceEditorBeforeArgs(oSrvcSt, ServiceStates.Stopped, ServiceStates.Stopped.ToString)
           RaiseEvent StateChanging(Me, oArg)
           If Not oArg.Cancel Then
-            Me.MyService.Stop()
-            Me.MyService.WaitForStatus(ServiceControllerStatus.Stopped, New TimeSpan(0, 0, 12))
+            oCtl.Stop()
+            oCtl.WaitForStatus(ServiceControllerStatus.Stopped, New TimeSpan(0, 0, 12))
+            SetServiceStatus()
+          Else
             SetServiceStatus()
           End If
 
@@ -290,6 +301,8 @@ Namespace cc.NorlaRix.Remoting.TCP
 
       Catch ex As Exception
         SetServiceStatus()
+      Finally
+        oCtl.Dispose()
       End Try
       Return Me.LastState
     End Function
