@@ -278,6 +278,7 @@ Public Class TcpClientBar
 #End Region 'Übername Da es sonst kein Update gibt
 #Region "Button Handling"
     Private Sub btRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRun.Click
+        If TcpClient Is Nothing Then Return
         TcpClient.ReStart()
         ' Stays disabled until a state in SetRunButton's Case Else enables it.
         btRun.Enabled = False
