@@ -48,7 +48,12 @@ Public Class TcpEditor
 			' In server mode the caller's ServerName is kept; the box only shows the machine name.
 			If Not IsServerMode Then .ServerName = TextServerName.Text
 			' Val reads the leading number, so "8080x" gives 8080 and empty text gives 0.
-			.PortNumber = CInt(Val(TextPort.Text))
+			' A value outside the Integer range gives 0.
+			If Val(TextPort.Text) >= Integer.MinValue AndAlso Val(TextPort.Text) <= Integer.MaxValue Then
+				.PortNumber = CInt(Val(TextPort.Text))
+			Else
+				.PortNumber = 0
+			End If
 		End With
 	End Sub
 
@@ -98,9 +103,9 @@ Public Class TcpEditor
 	End Property
 
 	Public Function Validate() As Boolean
-		' Port must be above 0 and at most 2^16. The server name is only required outside server
+		' Port must be above 0 and below 2^16. The server name is only required outside server
 		' mode.
-		If Val(TextPort.Text) > 0 AndAlso Val(TextPort.Text) <= 2 ^ 16 Then
+		If Val(TextPort.Text) > 0 AndAlso Val(TextPort.Text) < 2 ^ 16 Then
 			If IsServerMode Then
 				Return True
 			Else
