@@ -188,6 +188,7 @@ Public Class UpdateEditor
                         RaiseEvent Downloading(Me, New System.EventArgs())
                         Application.WaitCursor = True
                         Me.ProgressBar1.Visible = True
+                        Me.LabelProgress.Visible = True
                         Me.bProxy.Visible = False
 
                         Step1 = 9
@@ -278,6 +279,17 @@ Public Class UpdateEditor
                 End If
             End If
         Catch ex As Exception
+            OnDownload = False
+            If Not Me.BGMaster Is Nothing Then
+                BGMaster.Clear()
+            End If
+            Application.WaitCursor = False
+            Me.ProgressBar1.Visible = False
+            Me.LabelProgress.Visible = False
+            Me.bProxy.Visible = ShowProxy
+            Me.bBreak.Visible = False
+            Me.bExit.Visible = True
+            Me.bUpdate.Enabled = True
             ' Example: a failure inside the second DownloadUpdate reports
             ' "UpdateEditor.GetUpdate.Step11".
             [Do].Msg("UpdateEditor.GetUpdate.Step" & Step1, ex)
