@@ -77,7 +77,7 @@ Namespace cc.NorlaRix.Remoting.Web
                 If mBytesTransfered > 0 Then
                     BT = mBytesTransfered
                 ElseIf Not IsBefore Then
-                    BT = CObj(WebFileId).Length
+                    BT = TotalBytes
                 End If
                 Return BT
             End Get
