@@ -48,6 +48,10 @@ Namespace cc.NorlaRix.Remoting
       Return 0
     End Function
 
+    ''' <summary>Status is read afresh each time, so there is nothing cached to refresh.</summary>
+    Public Sub Refresh()
+    End Sub
+
     Public ReadOnly Property Status As ServiceControllerStatus
       Get
         If String.IsNullOrEmpty(ImagePath) Then

@@ -41,6 +41,7 @@ Namespace cc.NorlaRix.Remoting.WinService
         Public ReadOnly Property Status() As System.ServiceProcess.ServiceControllerStatus
             Get
                 Try
+                    Service.Refresh()
                     Return Service.Status
                 Catch ex As Exception
                     ' The leading digit marks the source: 0 Status, 1 Start, 2 Stop, 3 polling.
@@ -97,8 +98,10 @@ Namespace cc.NorlaRix.Remoting.WinService
 
             Try
 
-                Dim State As ServiceStates = Service.Status()
-                Log(State.ToString & " = " & Now.ToString)
+                Service.Refresh()
+                Dim Current As ServiceControllerStatus = Service.Status()
+                Dim State As ServiceStates = CType(Current, ServiceStates)
+                Log(Current.ToString & " = " & Now.ToString)
                 ' LastState starts at zero, which no service status has, so the first successful
                 ' poll always raises the event.
                 If State <> LastState Then
