@@ -44,6 +44,7 @@ Namespace cc.NorlaRix.Remoting.WinService
         Public Sub Quit()
             ' After this, StartService and StopService do nothing until Service is read again and
             ' recreates the controller.
+            If mService IsNot Nothing Then mService.Dispose()
             mService = Nothing
         End Sub
 
@@ -51,8 +52,9 @@ Namespace cc.NorlaRix.Remoting.WinService
 
         Public Sub EditService()
 
-            Dim frmMngr As New ServiceForm
-            frmMngr.Fill(Me)
+            Using frmMngr As New ServiceForm
+                frmMngr.Fill(Me)
+            End Using
 
         End Sub
 
@@ -65,6 +67,7 @@ Namespace cc.NorlaRix.Remoting.WinService
         Public ReadOnly Property Status() As System.ServiceProcess.ServiceControllerStatus
             Get
                 Try
+                    Service.Refresh()
                     Return Service.Status
                 Catch ex As Exception
                 End Try
