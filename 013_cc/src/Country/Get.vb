@@ -10,7 +10,11 @@ Namespace Country
             Select Case Key
                 Case "ITAL" : Return "IT"
                 Case "DEUT", "GERM" : Return "DE"
-                Case "AUST", "ÖSTE" : Return "AT"
+                Case "ÖSTE" : Return "AT"
+                Case "AUST"
+                    ' AUST begins both AUSTRIA and AUSTRALIA, so the longer prefix decides.
+                    If UCaseCountry.StartsWith("AUSTRAL") Then Return String.Empty
+                    Return "AT"
                 Case "FRAN" : Return "FR"
                 Case "SPAN", "ESPA" : Return "ES"
                 Case "POLE", "POLO" : Return "PL"
