@@ -266,6 +266,7 @@ Namespace Country
         ''' loaded value back into Row.
         ''' </summary>
         Public Sub BindTo(ByVal Row As System.Data.DataRow, ByVal FieldName As String)
+            Me.BoundFieldName = ""
             If Not IsDBNull(Row(FieldName)) Then
                 Me.Value = Row(FieldName)
             Else
