@@ -66,7 +66,8 @@ Public Class BIC
     Public ReadOnly Property Validate() As Boolean
         Get
             ' Only the length is checked, 8 or 11 characters. The content is not inspected.
-            Return ToString().Length = 8 OrElse ToString().Length = 11
+            Dim Value As String = ToString()
+            Return Value IsNot Nothing AndAlso (Value.Length = 8 OrElse Value.Length = 11)
         End Get
     End Property
 
