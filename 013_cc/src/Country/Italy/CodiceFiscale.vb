@@ -62,7 +62,7 @@ Namespace Country.Italy
         Public ReadOnly Property SecondNamePart() As String
             Get
                 If ToString() > "" Then
-                    Return ToString.Substring(0, 3)
+                    Return Left(ToString, 3)
                 Else
                     Return String.Empty
                 End If
@@ -72,7 +72,7 @@ Namespace Country.Italy
         Public ReadOnly Property FirstNamePart() As String
             Get
                 If ToString().Length > 3 Then
-                    Return ToString.Substring(3, 3)
+                    Return Mid(ToString, 4, 3)
                 Else
                     Return String.Empty
                 End If
@@ -82,7 +82,7 @@ Namespace Country.Italy
         Public ReadOnly Property DatePart() As String
             Get
                 If ToString().Length > 6 Then
-                    Return ToString.Substring(6, 5)
+                    Return Mid(ToString, 7, 5)
                 Else
                     Return String.Empty
                 End If
@@ -92,7 +92,7 @@ Namespace Country.Italy
         Public ReadOnly Property AreaPart() As String
             Get
                 If ToString().Length > 11 Then
-                    Return ToString.Substring(11, 4)
+                    Return Mid(ToString, 12, 4)
                 Else
                     Return String.Empty
                 End If
@@ -496,6 +496,7 @@ Namespace Country.Italy
         ''' value straight back into the row. DBNull loads as empty.
         ''' </summary>
         Public Sub BindTo(ByVal Row As DataRow, ByVal FieldName As String)
+            BoundFieldName = String.Empty
             If IsDBNull(Row(FieldName)) = False Then
                 FromString(Row(FieldName))
             Else
