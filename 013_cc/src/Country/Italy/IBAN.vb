@@ -444,7 +444,7 @@ Namespace Country.Italy
 
             ' sposta le lettere a destra skippando il checkdigit e portando in fondo
             ' converte la lettere in numeri secondo una tabella
-            ibanApp = Mid(pcodiban, 5) & Right(pcodiban, 4)
+            ibanApp = Mid(pcodiban, 5) & Left(pcodiban, 4)
 
             ' effettua la divisione per 97 
             CheckIBAN = (CInt(DivisioneIntera(AlfaToNumber(ibanApp), CStr(Divisore))(1)) = 1)
@@ -657,7 +657,7 @@ Namespace Country.Italy
         ''' setters run by FromString do not write back into the row being read.
         ''' </summary>
         Public Sub BindTo(ByVal Row As DataRow, ByVal FieldName As String)
-
+            BoundFieldName = String.Empty
             If Not IsDBNull(Row(FieldName)) Then
                 FromString(CStr(Row(FieldName)))
             Else
