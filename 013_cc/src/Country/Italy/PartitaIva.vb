@@ -88,7 +88,7 @@ Public Class PartitaIva
     ''' </summary>
     Public ReadOnly Property MemberPart() As String
         Get
-            If Not IsEmpty Then
+            If NumberPart.Length >= 7 Then
                 ' This needs a number part of at least 7 characters. For example, "01234567897"
                 ' gives "0123456".
                 Return NumberPart.Substring(0, 7)
@@ -103,7 +103,7 @@ Public Class PartitaIva
     ''' </summary>
     Public ReadOnly Property ZonePart() As String
         Get
-            If NumberPart.Length > 7 Then
+            If NumberPart.Length >= 10 Then
                 ' Characters 8 to 10 of the number part, for example "789" for "01234567897".
                 Return NumberPart.Substring(7, 3)
             Else
@@ -217,6 +217,7 @@ Public Class PartitaIva
     End Function
 
     Public Sub BindTo(ByVal Row As DataRow, ByVal FieldName As String)
+        BoundFieldName = String.Empty
         ' A DBNull field loads as empty.
         If Not IsDBNull(Row(FieldName)) Then
             FromString(Row(FieldName))
