@@ -18,8 +18,8 @@ Namespace Country.Italy
 
         Public Sub New(ByVal VATBase As Decimal, ByVal VATRate As Integer)
 
-            mVATBase = VATBase
             Me.VATRate = VATRate
+            Me.VATBase = VATBase
 
         End Sub
 
@@ -156,7 +156,7 @@ Namespace Country.Italy
 
             Dim dec As Decimal
 
-            dec = Math.Floor(TotalAmount / ((VATRate + 100) / 100) - 0.4999999999)
+            dec = Math.Floor(TotalAmount / ((CDec(VATRate) + 100) / 100))
 
             Return TotalAmount - dec
 
