@@ -27,7 +27,7 @@ Namespace Country
 
                 ' Takes up to three leading letters and stops at the first non-letter, so
                 ' "ATU12345675" gives ATU and "DE123456788" gives DE.
-                For nChar As Integer = 0 To 2
+                For nChar As Integer = 0 To Math.Min(2, Original.Length - 1)
                     Dim [cChar] As String = Original.Substring(nChar, 1)
                     If [cChar] < "A" OrElse [cChar] > "Z" Then Exit For
                     Result &= Original.Substring(nChar, 1)
