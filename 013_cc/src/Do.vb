@@ -30,7 +30,7 @@ Public Class [Do]
    <DebuggerStepThrough()>
    Overloads Shared Function Msg(Text As String, Style As MsgBoxStyle) As MsgBoxResult
       Dim Title As String = cc.NorlaRix.Application.Text
-      If Title = "" Then Title = cc.NorlaRix.Application.Text
+      If Title = "" Then Title = Global.System.Windows.Forms.Application.ProductName
       Return Msg(Text, Style, Title)
    End Function
 
