@@ -13,7 +13,9 @@ Public Module Has
         Dim Key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
         ' Only tests that the program's key exists under HKEY_CLASSES_ROOT; nothing is
         ' started.
-        Return (Key.OpenSubKey(FBName) IsNot Nothing)
+        Using SubKey As Microsoft.Win32.RegistryKey = Key.OpenSubKey(FBName)
+            Return (SubKey IsNot Nothing)
+        End Using
     End Function
     Public Function SameSign(ByVal Value1 As Decimal, ByVal Value2 As String) As Boolean
         ' Value2 must convert with CDec under the current culture, or the call throws.
@@ -42,7 +44,7 @@ Public Module Has
         ' The fraction is scaled by 10^Decimals and compared with its floor. With 1.25, 1
         ' decimal gives 2.5 (True) and 2 decimals give 25 (False). With -1 any fraction is
         ' True; otherwise False is returned.
-        If (Value - System.Math.Floor(Value)) * System.Math.Pow(10, Decimals) <> System.Math.Floor((Value - System.Math.Floor(Value)) * System.Math.Pow(10, Decimals)) Then
+        If (Value - System.Math.Floor(Value)) * CDec(System.Math.Pow(10, Decimals)) <> System.Math.Floor((Value - System.Math.Floor(Value)) * CDec(System.Math.Pow(10, Decimals))) Then
             Return True
         End If
     End Function
