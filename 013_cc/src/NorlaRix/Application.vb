@@ -271,7 +271,7 @@ Public Class Application
 
 
     Public Shared Sub Restart()
-        EndProcess()
+        Restart(Nothing)
     End Sub
 
     Public Shared Sub Restart(ByVal OpenForms As FormCollection)
@@ -282,7 +282,7 @@ Public Class Application
                 F1.Close()
             Next
         End If
-        Restart()
+        EndProcess()
     End Sub
 
     Public Shared Sub EndProcess()
@@ -352,7 +352,9 @@ Public Class Application
 
     Public Shared ReadOnly Property WaitCursor(ByVal SetWait As Boolean) As Boolean
         Get
-            Return Forms.Cursor.Current.Equals(Forms.Cursors.WaitCursor)
+            Dim Result As Boolean = Forms.Cursor.Current.Equals(Forms.Cursors.WaitCursor)
+            Forms.Cursor.Current = If(SetWait, Forms.Cursors.WaitCursor, Forms.Cursors.Default)
+            Return Result
         End Get
     End Property
 #End Region
@@ -454,7 +456,7 @@ Public Class Application
     End Property
     Public Shared ReadOnly Property IsWindowsAdministrator() As Boolean
         Get
-            Return My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) OrElse IsLinkAdministrator
+            Return My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator)
         End Get
     End Property
     Public Shared ReadOnly Property IsLinkAdministrator() As Boolean
@@ -549,7 +551,7 @@ Public Class Application
             End If
             If WithTime Then
                 T = Now - LogStartTime
-                Text = T.Seconds.ToString("0").PadLeft(2) & "," & T.Milliseconds.ToString("000").PadLeft(3, "0"c) & " - " & (T.TotalMilliseconds - LastTotalMilliseconds).ToString("#,0").ToString & " - " & Text
+                Text = Math.Floor(T.TotalSeconds).ToString("0").PadLeft(2) & "," & T.Milliseconds.ToString("000").PadLeft(3, "0"c) & " - " & (T.TotalMilliseconds - LastTotalMilliseconds).ToString("#,0").ToString & " - " & Text
                 LastTotalMilliseconds = T.TotalMilliseconds
             End If
             LogFile.Log(Text, Value)
@@ -573,6 +575,7 @@ Public Class Application
     Public Shared ReadOnly Property RegistryPath(ByVal AppName As String) As String
         Get
             Name = AppName
+            mRegistryPath = ""
             Return RegistryPath()
         End Get
     End Property
@@ -1227,11 +1230,16 @@ Public Class Application
         End Function
 
         Private Function GetBeforeTime(ByVal aMeasure As SpeedMeasure) As String
+            Dim B As SpeedMeasure = Nothing
             For Each S As SpeedMeasure In Me
                 If Not S.IsAfter AndAlso S.Feature = aMeasure.Feature AndAlso S.Text = aMeasure.Text Then
-                    Return (aMeasure.ActivationTime - S.ActivationTime).TotalMilliseconds.ToString
+                    B = S
                 End If
+                If S Is aMeasure Then Exit For
             Next
+            If B IsNot Nothing Then
+                Return (aMeasure.ActivationTime - B.ActivationTime).TotalMilliseconds.ToString
+            End If
             Return ""
         End Function
 
