@@ -143,7 +143,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage16 = Graphic.Imaging.GetThumb(mImage, 16)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage16 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 16)
+                        mImage16 = ThumbFromIcon(mIcon, 16)
                     Else
                         mImage16 = GetAnyImage(16)
                     End If
@@ -167,7 +167,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage24 = Graphic.Imaging.GetThumb(mImage, 24)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage24 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 24)
+                        mImage24 = ThumbFromIcon(mIcon, 24)
                     Else
                         mImage24 = GetAnyImage(24)
                     End If
@@ -189,7 +189,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage32 = Graphic.Imaging.GetThumb(mImage, 32)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage32 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 32)
+                        mImage32 = ThumbFromIcon(mIcon, 32)
                     Else
                         mImage32 = GetAnyImage(32)
                     End If
@@ -211,7 +211,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage48 = Graphic.Imaging.GetThumb(mImage, 48)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage48 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 48)
+                        mImage48 = ThumbFromIcon(mIcon, 48)
                     Else
                         mImage48 = GetAnyImage(48)
                     End If
@@ -233,7 +233,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage64 = Graphic.Imaging.GetThumb(mImage, 64)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage64 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 64)
+                        mImage64 = ThumbFromIcon(mIcon, 64)
                     Else
                         mImage64 = GetAnyImage(64)
                     End If
@@ -255,7 +255,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage128 = Graphic.Imaging.GetThumb(mImage, 128)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage128 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 128)
+                        mImage128 = ThumbFromIcon(mIcon, 128)
                     Else
                         mImage128 = GetAnyImage(128)
                     End If
@@ -277,7 +277,7 @@ Public Class ImageItem
                     If mImage IsNot Nothing Then
                         mImage256 = Graphic.Imaging.GetThumb(mImage, 256)
                     ElseIf mIcon IsNot Nothing Then
-                        mImage256 = Graphic.Imaging.GetThumb(mIcon.ToBitmap, 256)
+                        mImage256 = ThumbFromIcon(mIcon, 256)
                     Else
                         mImage256 = GetAnyImage(256)
                     End If
@@ -384,19 +384,19 @@ Public Class ImageItem
     ''' 48-pixel icon with MaxSize x256 gets 16 to 48 only.
     ''' </summary>
     Public Sub FromIcon(Value As Icon, MaxSize As ImageSizes)
-        Image16 = Graphic.Imaging.GetThumb(Value.ToBitmap, 16)
+        Image16 = ThumbFromIcon(Value, 16)
         If MaxSize >= ImageSizes.x24 Then
-            Image24 = Graphic.Imaging.GetThumb(Value.ToBitmap, 24)
+            Image24 = ThumbFromIcon(Value, 24)
             If MaxSize >= ImageSizes.x32 Then
-                Image32 = Graphic.Imaging.GetThumb(Value.ToBitmap, 32)
+                Image32 = ThumbFromIcon(Value, 32)
                 If MaxSize >= ImageSizes.x48 Then
-                    Image48 = Graphic.Imaging.GetThumb(Value.ToBitmap, 48)
+                    Image48 = ThumbFromIcon(Value, 48)
                     If MaxSize > ImageSizes.x48 AndAlso Value.Size.Width > 48 Then
-                        Image64 = Graphic.Imaging.GetThumb(Value.ToBitmap, 64)
+                        Image64 = ThumbFromIcon(Value, 64)
                         If MaxSize > ImageSizes.x64 AndAlso Value.Size.Width > 64 Then
-                            Image128 = Graphic.Imaging.GetThumb(Value.ToBitmap, 128)
+                            Image128 = ThumbFromIcon(Value, 128)
                             If MaxSize > ImageSizes.x128 AndAlso Value.Size.Width > 128 Then
-                                Image256 = Graphic.Imaging.GetThumb(Value.ToBitmap, 256)
+                                Image256 = ThumbFromIcon(Value, 256)
                             End If
                         End If
                     End If
@@ -404,6 +404,12 @@ Public Class ImageItem
             End If
         End If
     End Sub
+
+    Private Shared Function ThumbFromIcon(Icon As Icon, Size As Integer) As Image
+        Using bmp As Image = Icon.ToBitmap
+            Return Graphic.Imaging.GetThumb(bmp, Size)
+        End Using
+    End Function
 
     ''' <summary>
     ''' Reads through the properties, so every size not yet made is made here. Returns False as soon
