@@ -43,6 +43,7 @@ Public Class ImageItems
         Get
             ' A key is redirected only when its stored target is not empty; otherwise it is used
             ' as given.
+            PersonalKeys()
             If HasPersonalKeys Then
                 Dim pk As String = PersonalKeys.TextValue(Key)
                 If pk > "" Then Key = pk
