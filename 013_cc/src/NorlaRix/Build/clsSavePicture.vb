@@ -175,11 +175,13 @@ Private Function GetImageItem() As ImageItem
 End Function
 Default Public ReadOnly Property ImageFile(ByVal ImageSize As ImageSizes) As ImageFile
 	Get
+		If Not Me.ImageItem.ImageFiles Is Nothing Then
 		For Each IF1 As ImageFile In Me.ImageItem.ImageFiles
 			If IF1.ImageSize = ImageSize Then
 				Return IF1
 			End If
 		Next
+		End If
 		' When no file of that size exists, an ImageFile for the expected name is returned, and
 		' that file may not exist yet.
 		Return New ImageFile(Me.FileNameOf(ImageSize), ImageSize)
