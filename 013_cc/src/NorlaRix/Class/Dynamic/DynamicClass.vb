@@ -193,7 +193,7 @@ Public Class DynamicClass
                         mClass = mDynamicClass.Class
                         If mClass IsNot Nothing Then
                             'Für die Kompabilität wo noch kein Name Attribute besitzt
-                            mClass = mClass.Class
+                            If mClass.Class IsNot Nothing Then mClass = mClass.Class
                             ' For the master class, the name reported by the loaded object
                             ' replaces the stored name and is saved back to the settings file at
                             ' once.
