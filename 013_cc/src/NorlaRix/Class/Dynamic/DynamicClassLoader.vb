@@ -1,6 +1,7 @@
 Option Compare Text
 
 Imports System.Runtime.CompilerServices
+Imports System.Linq
 
 Namespace NorlaRix.Class.Dynamic
 Public Class DynamicClassLoader
@@ -41,18 +42,20 @@ Public Class DynamicClassLoader
         Dim Pos As Integer
         For Each File As Data.File In Files
             Dim IsValid As Boolean = True
+            Dim CacheKey As Object = Tuple.Create(File.LongName, InterfaceType)
+            Dim FirstPos As Integer = Pos
             If IsCacheTypesPerFile Then
                 If mTypesPerFile Is Nothing Then mTypesPerFile = New Hashtable
-                Dim Typ As Type = mTypesPerFile.Item(File.LongName)
-                If Typ IsNot Nothing Then
-                    If (Typ IsNot GetType(String)) Then
+                Dim Cached As Type() = DirectCast(mTypesPerFile.Item(CacheKey), Type())
+                If Cached IsNot Nothing Then
+                    For Each Typ As Type In Cached
                         ReDim Preserve TypeArr(Pos)
                         TypeArr(Pos) = Typ
                         Pos += 1
-                    End If
+                    Next
                     IsValid = False
                 Else
-                    mTypesPerFile.Item(File.LongName) = GetType(String)
+                    mTypesPerFile.Item(CacheKey) = Cln.Array.EmptyArr(Of Type)()
                 End If
             End If
             Dim FileName As String = File.Name
@@ -63,7 +66,7 @@ Public Class DynamicClassLoader
                 Try
                     Dim Modules() As Reflection.Module = System.[Reflection].Assembly.LoadFrom(FilePath).GetModules(False)
                     For Each Modul As Reflection.Module In Modules
-                        Dim Types As Type() = Modules(0).GetTypes
+                        Dim Types As Type() = Modul.GetTypes
                         For Each typ As Type In Types
                             If typ.IsClass AndAlso IncludeClassName(typ.Name) Then
                                 Try
@@ -71,7 +74,7 @@ Public Class DynamicClassLoader
                                     ReDim Preserve TypeArr(Pos)
                                     TypeArr(Pos) = iType
                                     Pos += 1
-                                    If IsCacheTypesPerFile Then mTypesPerFile.Item(File.LongName) = iType
+                                    If IsCacheTypesPerFile Then mTypesPerFile.Item(CacheKey) = TypeArr.Skip(FirstPos).ToArray()
                                     If IsCopyLocally And File IsNot Nothing Then
                                         Dim cancel As New Data.FileBeforeEventArgs(File)
                                         RaiseEvent BeforeCopyOfFile(Me, cancel)
@@ -117,7 +120,7 @@ Public Class DynamicClassLoader
             Dim Types As Type()
             For Each Modul As Reflection.Module In Modules
                 Try
-                    Types = Modules(0).GetTypes
+                    Types = Modul.GetTypes
                     For Each typ As Type In Types
                         If typ.IsClass AndAlso IncludeClassName(typ.Name) Then
                             Try
@@ -162,7 +165,7 @@ Public Class DynamicClassLoader
                     Try
                         Dim Modules() As Reflection.Module = System.[Reflection].Assembly.LoadFrom(FilePath).GetModules(False)
                         For Each Modul As Reflection.Module In Modules
-                            Dim Types As Type() = Modules(0).GetTypes
+                            Dim Types As Type() = Modul.GetTypes
                             For Each typ As Type In Types
                                 If typ.IsClass AndAlso IncludeClassName(typ.Name) Then
                                     Try
@@ -207,7 +210,7 @@ Public Class DynamicClassLoader
         Dim TypeArr() As Type = GetClassTypesByInterface(File.Dir, File.Name, InterfaceType)
         For Each typ As Type In TypeArr
             Try
-                If Args IsNot Nothing AndAlso Args(0) Is Nothing AndAlso Args.Length = 1 Then Args = Nothing
+                If Args IsNot Nothing AndAlso Args.Length = 1 AndAlso Args(0) Is Nothing Then Args = Nothing
                 Dim OneClass As IDynamicClass = CreateInstance(typ, Args)
                 Dim NewClass As DynamicClass = New DynamicClass(OneClass)
                 Classes.Add(NewClass)
@@ -223,7 +226,7 @@ Public Class DynamicClassLoader
         Dim TypeArr() As Type = GetClassTypesByInterface(FilePattern, InterfaceType)
         For Each typ As Type In TypeArr
             Try
-                If Args IsNot Nothing AndAlso Args(0) Is Nothing AndAlso Args.Length = 1 Then Args = Nothing
+                If Args IsNot Nothing AndAlso Args.Length = 1 AndAlso Args(0) Is Nothing Then Args = Nothing
                 Dim OneClass As IDynamicClass = CreateInstance(typ, Args)
                 Dim NewClass As DynamicClass = New DynamicClass(OneClass)
                 Classes.Add(NewClass)
@@ -238,7 +241,7 @@ Public Class DynamicClassLoader
         Dim TypeArr() As Type = GetClassTypesByName(File.Dir, File.Name, ClassName)
         For Each typ As Type In TypeArr
             Try
-                If Args IsNot Nothing AndAlso Args(0) Is Nothing AndAlso Args.Length = 1 Then Args = Nothing
+                If Args IsNot Nothing AndAlso Args.Length = 1 AndAlso Args(0) Is Nothing Then Args = Nothing
                 Dim OneClass As IDynamicClass = CreateInstance(typ, Args)
                 Dim NewClass As DynamicClass = New DynamicClass(OneClass)
                 Classes.Add(NewClass)
@@ -255,7 +258,7 @@ Public Class DynamicClassLoader
         Dim TypeArr() As Type = GetClassTypesByName(FilePattern, ClassName)
         For Each typ As Type In TypeArr
             Try
-                If Args IsNot Nothing AndAlso Args(0) Is Nothing AndAlso Args.Length = 1 Then Args = Nothing
+                If Args IsNot Nothing AndAlso Args.Length = 1 AndAlso Args(0) Is Nothing Then Args = Nothing
                 Dim OneClass As IDynamicClass = CreateInstance(typ, Args)
                 Dim NewClass As DynamicClass = New DynamicClass(OneClass)
                 Classes.Add(NewClass)
@@ -266,7 +269,7 @@ Public Class DynamicClassLoader
 
     End Function
     Public Function CreateInstance([Class] As Type, ParamArray Args As Object()) As IDynamicClass
-        If Args IsNot Nothing AndAlso Args(0) Is Nothing AndAlso Args.Length = 1 Then Args = Nothing
+        If Args IsNot Nothing AndAlso Args.Length = 1 AndAlso Args(0) Is Nothing Then Args = Nothing
         Return System.Activator.CreateInstance([Class], Args)
     End Function
     Public Function CreateInstance(File As Data.File, InterfaceType As Type, ParamArray Args As Object()) As IDynamicClass
@@ -332,14 +335,15 @@ Public Class DynamicClassLoader
     End Function
     Public Function SelectDynamicClasses(FilePattern As String, DynamicInterface As Type) As DynamicClasses
 
-        Dim Form As New DynamicClassesForm
-        Dim Args As DynamicClassArgs = New DynamicClassArgs(DynamicInterface)
-        Args.FilePattern = FilePattern
-        Form.Fill()
-        Form.SetData(Args)
-        If Form.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Return Form.CheckedClasses
-        End If
+        Using Form As New DynamicClassesForm
+            Dim Args As DynamicClassArgs = New DynamicClassArgs(DynamicInterface)
+            Args.FilePattern = FilePattern
+            Form.Fill()
+            Form.SetData(Args)
+            If Form.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Return Form.CheckedClasses
+            End If
+        End Using
         Return New DynamicClasses
 
     End Function
