@@ -304,7 +304,7 @@ Public Class DynamicClassesEditor
             Item.SubItems(2).Text = .Description
             Item.SubItems(3).Text = .File.LongName
             Item.Checked = .IsSelected
-            If Not .File.Exists Then Item.ForeColor = Color.DarkGray
+            If Not .File.Exists Then Item.ForeColor = Color.DarkGray Else Item.ForeColor = ListView1.ForeColor
             Item.Tag = DynamicClass
         End With
     End Sub
@@ -379,7 +379,7 @@ Public Class DynamicClassesEditor
         If ListView1.SelectedItems.Count > 0 Then
             bDelete.Enabled = True
             ' Settings can be opened only for a class that both has settings and is ticked.
-            bSettings.Enabled = SelectedClass.HasSettings AndAlso SelectedClass.IsSelected
+            bSettings.Enabled = SelectedClass.HasSettings AndAlso ListView1.SelectedItems(0).Checked
             ShowInfo(ListView1.SelectedItems(0))
         Else
             bDelete.Enabled = False
