@@ -8,6 +8,7 @@ Public Class DynamicClassesForm
         DynamicClassesEditor1.Fill()
     End Sub
     Public Sub Fill(FormText As String, EditorText As String, Description As String)
+        Text = FormText
         DynamicClassesEditor1.Fill(EditorText, Description)
     End Sub
     Public Sub SetData(DynamicClasses As DynamicClasses, DynamicInterface As Type)
