@@ -7,6 +7,7 @@ Public Class GenericBoxList(Of T As IBoxListItem)
     Implements IBoxList(Of T)
 
     Private List As New List(Of T)
+    Private mPosition As Integer = -1
 
     Private mBox As Data.DataBox
     Public Sub New()
@@ -89,10 +90,12 @@ Public Class GenericBoxList(Of T As IBoxListItem)
             Return List(Index)
         End Get
         Set(value As T)
-            List(Index) = value
             If value Is Nothing Then
-                Remove(value)
+                RemoveAt(Index)
             Else
+                Box.Boxes.Remove(List(Index).Box)
+                List(Index) = value
+                Box.Insert(Index, value.Box)
                 RenameBoxes()
             End If
         End Set
@@ -134,7 +137,7 @@ Public Class GenericBoxList(Of T As IBoxListItem)
 
     Public ReadOnly Property Current As T Implements IEnumerator(Of T).Current
         Get
-            Return List.GetEnumerator().Current
+            Return List(mPosition)
         End Get
     End Property
     Private ReadOnly Property System_Collections_IEnumerator_Current As Object Implements IEnumerator.Current
@@ -144,10 +147,12 @@ Public Class GenericBoxList(Of T As IBoxListItem)
     End Property
 
     Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-        Return List.GetEnumerator().MoveNext()
+        mPosition += 1
+        Return mPosition < List.Count
     End Function
 
     Private Sub System_Collections_IEnumerator_Reset() Implements IEnumerator.Reset
+        mPosition = -1
     End Sub
 
 #Region " IDisposable Support "
