@@ -96,9 +96,13 @@ Public Class GenericKeyedBoxList(Of T As IKeyedBoxListItem)
             Return List.Item(Index)
         End Get
         Set(value As T)
-            List(Index) = value
             If value Is Nothing Then
-                Remove(value)
+                RemoveAt(Index)
+            Else
+                Box.Boxes.Remove(List(Index).Box)
+                value.Box.Name = value.NamePrefix & value.Key
+                Box.Add(value.Box)
+                List(Index) = value
             End If
         End Set
     End Property
@@ -154,9 +158,12 @@ Public Class GenericKeyedBoxList(Of T As IKeyedBoxListItem)
         Return Box.SaveToFile(FileName)
     End Function
 
+    Private mEnumerator As IEnumerator(Of T)
+
     Public ReadOnly Property Current As T Implements IEnumerator(Of T).Current
         Get
-            Return List.GetEnumerator().Current
+            If mEnumerator Is Nothing Then Return Nothing
+            Return mEnumerator.Current
         End Get
     End Property
     Private ReadOnly Property System_Collections_IEnumerator_Current As Object Implements IEnumerator.Current
@@ -166,10 +173,12 @@ Public Class GenericKeyedBoxList(Of T As IKeyedBoxListItem)
     End Property
 
     Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-        Return List.GetEnumerator().MoveNext()
+        If mEnumerator Is Nothing Then mEnumerator = List.GetEnumerator()
+        Return mEnumerator.MoveNext()
     End Function
 
     Private Sub System_Collections_IEnumerator_Reset() Implements IEnumerator.Reset
+        mEnumerator = Nothing
     End Sub
 
 #Region " IDisposable Support "
