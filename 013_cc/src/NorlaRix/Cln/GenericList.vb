@@ -11,6 +11,7 @@ Namespace NorlaRix.Cln
 
 		Dim List As List(Of T) = New List(Of T)
 		Dim disposedValue As Boolean = False        ' Dient zur Erkennung redundanter Aufrufe.
+		Dim mEnumerator As IEnumerator(Of T) = Nothing
 
 		Public Sub Add(Item As T) Implements IGenericList(Of T).Add
 			List.Add(Item)
@@ -106,7 +107,8 @@ Namespace NorlaRix.Cln
 
 		Public ReadOnly Property Current As T Implements IEnumerator(Of T).Current
 			Get
-				Return List.GetEnumerator.Current
+				If mEnumerator Is Nothing Then Return Nothing
+				Return mEnumerator.Current
 			End Get
 		End Property
 
@@ -117,10 +119,12 @@ Namespace NorlaRix.Cln
 		End Property
 
 		Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-			Return List.GetEnumerator.MoveNext
+			If mEnumerator Is Nothing Then mEnumerator = List.GetEnumerator
+			Return mEnumerator.MoveNext
 		End Function
 
 		Private Sub Reset() Implements IEnumerator.Reset
+			mEnumerator = Nothing
 		End Sub
 
 		' IDisposable
