@@ -179,7 +179,10 @@ Public Class LayoutMaster
     End Property
     Public ReadOnly Property LongValue(ByVal Id As String, ByVal DefaultValue As Long) As Long
         Get
-            Return Val(Me(Id, DefaultValue))
+            Dim Raw As String = Me(Id, DefaultValue)
+            Dim Parsed As Long
+            If Long.TryParse(Raw, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, Parsed) Then Return Parsed
+            Return Val(Raw)
         End Get
     End Property
 
@@ -300,7 +303,7 @@ Public Class LayoutMaster
                     Result.FromOAField(Raw)
                 End If
             End If
-            If Result Is Nothing Then Result = DefaultValue
+            If Result.IsEmpty AndAlso DefaultValue IsNot Nothing Then Result = DefaultValue
             Return Result
         End Get
     End Property
@@ -343,6 +346,7 @@ Public Class LayoutMaster
                         Idx += 1
                     End If
                 Next
+                ReDim Preserve Ar(Idx - 1)
                 TextList(Name) = Ar
             Else
                 TextList(Name) = Nothing
