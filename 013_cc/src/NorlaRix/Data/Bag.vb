@@ -26,10 +26,9 @@ Public Class Bag
     Friend FieldName As String
     Private mProperties As String
     ''' <summary>
-    ''' This field is NonSerialized, and deserialization runs no field initializer, so a
-    ''' deserialized bag holds Nothing here.
+    ''' This value is a constant, so a deserialized bag holds the same value here.
     ''' </summary>
-    <NonSerialized> Private CryptoKey As String = "cc.NorlaRix.Data.Bag.Value"
+    Private Const CryptoKey As String = "cc.NorlaRix.Data.Bag.Value"
 
     Private ReadOnly C As Char = Chr(255)
 
@@ -194,7 +193,7 @@ Public Class Bag
         Get
             Dim Text As String = Value(Name)
             If Text > "" Then
-                Return Text.Split(Separator)
+                Return Text.Split(New String() {Separator}, StringSplitOptions.None)
             Else
                 Return New String() {}
             End If
@@ -541,7 +540,7 @@ Public Class Bag
                 Box.IntegerValue("Style") = value.Style
                 BagValue(Name) = Box
             Else
-                Me.Value(Name) = String.Empty
+                BagValue(Name) = Nothing
             End If
         End Set
     End Property
