@@ -263,7 +263,7 @@ Namespace NorlaRix.Data
       ms.Write(effectBytes, 0, effectBytes.Length)
 
       Dim dob As New DataObject
-      dob.SetData("FileDrop", True, Value)
+      dob.SetData(DataFormats.Bitmap, True, Value)
       dob.SetData("Preferred DropEffect", ms)
       My.Computer.Clipboard.SetDataObject(dob)
     End Sub
@@ -326,10 +326,14 @@ Namespace NorlaRix.Data
 
     Public Shared Function GetClipBoard(ByVal Format As String) As DataBox
       ' The payload is expected to be the XML string written by SetClipBoard.
-      Dim d As String = My.Computer.Clipboard.GetData(Format)
+      Dim d As String = TryCast(My.Computer.Clipboard.GetData(Format), String)
       If Not d Is Nothing Then
         Dim box As New DataBox(Format)
-        box.FromXml(d)
+        Try
+          box.FromXml(d)
+        Catch ex As Exception
+          Return Nothing
+        End Try
         Return box
       Else
         Return Nothing
@@ -376,6 +380,14 @@ Namespace NorlaRix.Data
          Private Shared Function SetClipboardViewer(ByVal hWnd As IntPtr) As IntPtr
       End Function
 
+      <Runtime.InteropServices.DllImport("user32")> _
+         Private Shared Function ChangeClipboardChain(ByVal hWndRemove As IntPtr, ByVal hWndNewNext As IntPtr) As Boolean
+      End Function
+
+      <Runtime.InteropServices.DllImport("user32")> _
+         Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+      End Function
+
       Private Sub New()
         ' Outside Windows there is no viewer chain (user32): a timer looks at the clipboard once a
         ' second and reports a change of its formats or text, as WM_DRAWCLIPBOARD does.
@@ -392,6 +404,15 @@ Namespace NorlaRix.Data
         Select Case m.Msg
           Case &H308 'WM_DRAWCLIPBOARD
             RaiseEvent Changed(Me, EventArgs.Empty)
+            If Not _hview.Equals(IntPtr.Zero) Then
+              SendMessage(_hview, m.Msg, m.WParam, m.LParam)
+            End If
+          Case &H30D 'WM_CHANGECBCHAIN
+            If m.WParam.Equals(_hview) Then
+              _hview = m.LParam
+            ElseIf Not _hview.Equals(IntPtr.Zero) Then
+              SendMessage(_hview, m.Msg, m.WParam, m.LParam)
+            End If
         End Select
         MyBase.WndProc(m)
       End Sub
@@ -415,8 +436,8 @@ Namespace NorlaRix.Data
           Poll.Dispose()
         ElseIf Not Me.disposedValue Then
 
+          ChangeClipboardChain(Handle, _hview)
           MyBase.DestroyHandle()
-          SetClipboardViewer(_hview)
         End If
         Me.disposedValue = True
       End Sub
