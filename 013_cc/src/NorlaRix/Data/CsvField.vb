@@ -121,8 +121,8 @@ Namespace NorlaRix.Data
 			Dim FieldName As String = Column.ColumnName
 
 			' An empty field becomes DBNull only when the column allows nulls and its DefaultValue
-			' is Nothing. Otherwise it goes through the type conversion below.
-			If Me.IsEmpty AndAlso Column.AllowDBNull AndAlso Column.DefaultValue Is Nothing Then
+			' is Nothing or DBNull. Otherwise it goes through the type conversion below.
+			If Me.IsEmpty AndAlso Column.AllowDBNull AndAlso (Column.DefaultValue Is Nothing OrElse Column.DefaultValue Is System.DBNull.Value) Then
 				Row.Item(FieldName) = System.DBNull.Value
 				Exit Sub
 			End If
