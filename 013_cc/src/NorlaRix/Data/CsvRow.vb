@@ -47,6 +47,7 @@ Public Class CsvRow
   End Property
   Sub Clear()
     Data = ""
+    WasEmpty = False
     mTextFields = Nothing
     mCsvFields = Nothing
   End Sub
@@ -211,7 +212,7 @@ Public Class CsvRow
       End If
     End Get
     Set(value As Date)
-      FieldValue(FieldIndex) = value.ToOADate().ToString()
+      FieldValue(FieldIndex) = value.ToOADate().ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Set
   End Property
   ' ----------------------------------------------------------------------------------------------
@@ -335,9 +336,8 @@ Public Class CsvRow
     ElseIf TypeOf Value Is String Then
       Add(CStr(Value))
     ElseIf TypeOf Value Is Date Then
-      ' The date becomes a Double, which goes through the Object overload and is written as serial
-      ' number text.
-      Add(CDate(Value).ToOADate())
+      ' The date is written as serial number text.
+      Add(CDate(Value).ToOADate().ToString(System.Globalization.CultureInfo.InvariantCulture))
     ElseIf TypeOf Value Is Boolean Then
       Add(CInt(Value).ToString())
     ElseIf IsNumeric(Value) Then
@@ -360,7 +360,8 @@ Public Class CsvRow
       If mGetCsv <> "" Then
 
         ' --------------------------------------------------------------------------------
-        If mGetCsv.EndsWith("""") Then
+        If mGetCsv.Length >= 2 AndAlso mGetCsv.EndsWith("""") AndAlso
+           (mGetCsv.StartsWith("""") OrElse (mGetCsv.StartsWith("=""") AndAlso mGetCsv.Length >= 3)) Then
           ' Strips =" and the closing quote. Example: ="0012" gives 0012, and "a;b" gives a;b.
           If mGetCsv.StartsWith("=") Then
             mGetCsv = mGetCsv.Substring(2)
