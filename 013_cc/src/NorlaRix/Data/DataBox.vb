@@ -91,8 +91,7 @@ Public Class DataBox
     ''' as UTF-16. OldValue is also replaced where it appears inside tag or attribute names.
     ''' </summary>
     Public Sub ReplaceFileContext(ByVal OldValue As String, ByVal NewValue As String)
-        Dim HeaderRow As String = BaseDoc.FirstChild.OuterXml
-        Dim Txt As String = System.Text.Encoding.Unicode.GetString(Me.File.Binary).Replace(HeaderRow, HeaderRow & ControlChars.CrLf & Me.Text)
+        Dim Txt As String = System.Text.Encoding.Unicode.GetString(Me.File.Binary)
         Txt = Txt.Replace(OldValue, NewValue)
         Me.File.Binary = System.Text.Encoding.Unicode.GetBytes(Txt)
     End Sub
@@ -104,7 +103,7 @@ Public Class DataBox
     ''' </summary>
     Public Function NewBox(ByVal Name As String) As DataBox
         Dim b As New DataBox(Name, NewBoxEnum.None)
-        b.mParent = Me.Parent
+        b.mParent = Me
         b.RootNode = RootNode.OwnerDocument.CreateElement(Encode(GetNameOf(Name)))
         Me.RootNode.AppendChild(b.RootNode)
         Me.Boxes.AddNewBox(b)
@@ -233,6 +232,8 @@ Public Class DataBox
     End Sub
     Public Sub FromFile(ByVal File As File, ByVal Encoding As System.Text.Encoding)
         Me.File = File
+        NeedInitBox = False
+        Boxes.Clear()
         LoadFileInDoc(File.LongName, Nothing, Encoding)
     End Sub
 
@@ -363,7 +364,7 @@ Public Class DataBox
             Dim CL As New Generic.List(Of XmlNode)
             For Each SubN As XmlNode In C.ChildNodes : CL.Add(SubN) : Next
             For Each SubN As XmlNode In CL : NewNode.AppendChild(SubN) : Next
-            NewNode.InnerText = C.InnerText
+            If Not NewNode.HasChildNodes Then NewNode.InnerText = C.InnerText
             T = XmlDocument.CreateAttribute("xmlns", Prefix, "http://www.w3.org/2000/xmlns/")
             T.InnerText = Uri
             NewNode.Attributes.Append(T)
@@ -665,8 +666,10 @@ Public Class DataBox
                 If Value.Name > "" Then
                     CType(RootNode, XmlElement).SetAttribute(Value.Name, Value.Value)
                     Dim NewA As XmlAttribute = RootNode.Attributes(Value.Name)
-                    RootNode.ReplaceChild(NewA, OldA)
-                    RootNode.Attributes.Remove(OldA)
+                    If Not NewA Is OldA Then
+                        RootNode.Attributes.InsertBefore(NewA, OldA)
+                        RootNode.Attributes.Remove(OldA)
+                    End If
                 Else
                     RootNode.Attributes.Remove(OldA)
                 End If
@@ -940,7 +943,7 @@ Public Class DataBox
             B.IntegerValue("FieldsCount") = C
             For i As Integer = 0 To C - 1
                 Dim f As String = Field(i).Name
-                B(f) = Value(f)
+                B(f) = RootNode.Attributes(i).Value
             Next
         End If
         C = Boxes.Count
@@ -980,6 +983,7 @@ Public Class DataBox
                 End If
             Loop While Not b Is Nothing
         Else
+            Dim pcon As Boolean
             Try
                 Dim H As String = ""
                 Dim New_Or_Changed As Boolean
@@ -998,7 +1002,7 @@ Public Class DataBox
                     ' The concurrency lock keeps this very file open with writing locked for
                     ' others. That also blocks this process's own write, so the lock is dropped
                     ' for the save and taken again afterwards.
-                    Dim pcon As Boolean = mIsProtectForConcurrency
+                    pcon = mIsProtectForConcurrency
                     If IsProtectionEnabled Then
                         If mIsProtectForConcurrency Then
                             IsProtectForConcurrency = False
@@ -1028,6 +1032,7 @@ Public Class DataBox
                 End If
             Catch ex As Exception
                 mLastEx = ex
+                If pcon Then IsProtectForConcurrency = True
                 ' A read-only file gets its attribute cleared and the save is tried once more.
                 ' IsRepeateSave is never reset, so this happens at most once in the life of the
                 ' instance.
@@ -1110,7 +1115,7 @@ Public Class DataBox
             Dim b As DataBox = Me
             Do
                 If b.IsFileMode Then
-                    b.SaveToFile(FileName)
+                    Return b.SaveToFile(FileName)
                     Exit Do
                 Else
                     If b.Parent Is Nothing Then
@@ -1650,7 +1655,7 @@ Public Class DataBox
         Get
             Dim tv As String = Me.Value(Name)
             If tv > "" Then
-                Return tv.Split(Separator)
+                Return tv.Split(New String() {Separator}, StringSplitOptions.None)
             Else
                 Return New String() {}
             End If
@@ -1659,13 +1664,13 @@ Public Class DataBox
             If value Is Nothing Then Me.Value(Name) = String.Empty : Exit Property
             Dim S As New System.Text.StringBuilder
             For Each b As String In value
-                S.AppendLine(b)
+                S.Append(b).Append(vbNewLine)
             Next
-            ' AppendLine ends every item with a line break. The breaks become separators, and the
-            ' last character, the trailing separator, is cut.
+            ' Every item ends with a line break. The breaks become separators, and the
+            ' trailing separator is cut.
             If S.Length > 1 Then
                 S.Replace(vbNewLine, Separator)
-                S.Remove(S.Length - 1, 1)
+                S.Remove(S.Length - Separator.Length, Separator.Length)
             End If
             Me.Value(Name) = S.ToString
         End Set
@@ -2051,8 +2056,7 @@ Public Class DataBox
             End If
         End Set
     End Property
-    <NonSerialized()> _
-    Private CryptoKey As String = "CRYPTO_KEY_PLACEHOLDER"
+    Private Const CryptoKey As String = "CRYPTO_KEY_PLACEHOLDER"
     Public Property CryptedValue(ByVal Name As String) As String
         Get
             Return CryptedValue(Name, CryptoKey)
