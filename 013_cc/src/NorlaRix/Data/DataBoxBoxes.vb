@@ -141,7 +141,7 @@ Partial Public Class DataBox
                                 ' Otherwise the old element stays, though the list entry is still
                                 ' replaced. ChildNodes(1) relies on one node, such as the
                                 ' declaration, standing before the root.
-                                If BN.OwnerDocument.ChildNodes(1).Name = "ELOService" Then
+                                If BN.OwnerDocument.ChildNodes.Count > 1 AndAlso BN.OwnerDocument.ChildNodes(1).Name = "ELOService" Then
                                     If BN.OwnerDocument.ChildNodes(1).Attributes Is Nothing OrElse BN.OwnerDocument.ChildNodes(1).Attributes.Item("Version") Is Nothing Then
                                     Else
                                         DoRep = BN.OwnerDocument.ChildNodes.Item(1).Attributes.Item("Version").Value = "1.1"
@@ -231,7 +231,7 @@ Partial Public Class DataBox
         Private Sub Insert(ByVal index As Integer, ByVal value As Object) Implements System.Collections.IList.Insert
             If TypeOf value Is DataBox Then
                 Dim Box As DataBox = CType(value, DataBox)
-                If GetItemIndex(Box.Name) >= 0 And index >= 0 Then
+                If GetItemIndex(Box.Name) < 0 And index >= 0 Then
                     If index >= Boxes.Count Then
                         Add(Box)
                     Else
@@ -256,12 +256,10 @@ Partial Public Class DataBox
             Dim N1 As XmlNode = B1.XMLNode
             Parent.RootNode.InsertBefore(Box.RootNode, N1)
             Boxes.Insert(Index, Box)
+            Box.Parent = Me.Parent
         End Sub
         Private Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo
-            For Each B As DataBox In array
-                Insert(index, B)
-                index += 1
-            Next
+            Boxes.CopyTo(array, index)
         End Sub
 
         ''' <summary>
