@@ -126,7 +126,7 @@ Namespace NorlaRix.Data
             Set(ByVal Value As String)
                 ' Assigning "" clears the caches and sets IsEmpty, but mLongName keeps its
                 ' previous text.
-                If Not IsEmpty Then mName = "" : mPath = "" : mIsEmpty = True
+                mName = "" : mPath = "" : mIsEmpty = True
                 If Value <> "" Then
                     If Delimiter = "\" Then
                         If Value.Length > 2 Then
@@ -153,7 +153,7 @@ Namespace NorlaRix.Data
                 ' Truncates only when Name is more than 6 characters longer than Length. With
                 ' Length 10, a 17-character name becomes 10 characters plus "...", while a
                 ' 16-character name is returned whole.
-                If n.Length - 6 > Length Then
+                If Not n Is Nothing AndAlso n.Length - 6 > Length Then
                     Return n.Substring(0, Length) + "..."
                 Else
                     Return n
