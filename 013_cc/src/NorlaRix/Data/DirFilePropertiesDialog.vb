@@ -16,13 +16,13 @@ Friend Class DirFilePropertiesDialog
         Friend lpParameters As String
         Friend lpDirectory As String
         Friend nShow As Integer
-        Friend hInstApp As Integer
-        Friend lpIDList As Integer
+        Friend hInstApp As IntPtr
+        Friend lpIDList As IntPtr
         Friend lpClass As String
-        Friend hkeyClass As Integer
+        Friend hkeyClass As IntPtr
         Friend dwHotKey As Integer
-        Friend hIcon As Integer
-        Friend hProcess As Integer
+        Friend hIcon As IntPtr
+        Friend hProcess As IntPtr
     End Structure
 
     ''' <summary>
@@ -73,7 +73,7 @@ Friend Class DirFilePropertiesDialog
     Public Function ShowDirFilePropertiesDialog(Optional SuppressErrMsg As Boolean = False) As Integer
         Dim t As New SHELLEXECUTEINFO
         With t
-            .cbSize = 60
+            .cbSize = Marshal.SizeOf(GetType(SHELLEXECUTEINFO))
             .lpFile = mPath
             .nShow = SW_SHOW
             .fMask = SEE_MASK_INVOKEIDLIST
