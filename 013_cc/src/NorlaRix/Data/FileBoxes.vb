@@ -107,7 +107,12 @@ Public Class FileBox
 	End Property
 
 	Public Function Save() As Boolean
-		If Box IsNot Nothing Then
+		' Auto refresh is held off while reading Box, so a reload does not discard edits.
+		Dim WasAutoRefresh As Boolean = IsAutoRefresh
+		IsAutoRefresh = False
+		Dim CurrentBox As DataBox = Box
+		IsAutoRefresh = WasAutoRefresh
+		If CurrentBox IsNot Nothing Then
 			' Returns True without writing when nothing changed. After a successful write, the
 			' snapshot and file time are renewed so Refresh does not reload the box. Returns False
 			' when there is no box or the save fails.
