@@ -193,7 +193,7 @@ Public Class Excel97FilterItem
 	Inherits FilterItem
 	Sub New()
 		MyBase.New("Excel 97-2003 " & [To].Language("Arbeitsmappe", "Cartella di lavoro", "Workbook"),
-			 "xl*;xlsx;xlsm;xlsb;xlam;xltx;xltm;xls;xla;xlt;xlm;xlw")
+			 "xls;xla;xlt;xlm;xlw")
 	End Sub
 End Class
 
