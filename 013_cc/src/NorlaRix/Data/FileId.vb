@@ -110,8 +110,9 @@ Namespace NorlaRix.Data
                 sName = Name
             End If
             Dim Seq As Integer
+            Dim HasSeq As Boolean = False
             Dim k As Integer = sName.LastIndexOf("(")
-            If k >= 0 Then
+            If k >= 0 AndAlso k + 2 <= sName.Length Then
                 Dim j As Integer = sName.IndexOf(")", k + 2)
                 If j > 0 Then
                     Dim number As String = sName.Substring(k + 1, j - k - 1)
@@ -120,12 +121,13 @@ Namespace NorlaRix.Data
                         ' a new counter is appended instead.
                         If Val(number).ToString = number Then
                             Seq = CInt(Val(number))
+                            HasSeq = True
                             sName = sName.Substring(0, k + 1) & "?" & sName.Substring(j)
                         End If
                     End If
                 End If
             End If
-            If Seq = Nothing Then sName = sName & "(?)"
+            If Not HasSeq Then sName = sName & "(?)"
             Seq += 1
             Dim newName As String = sName.Replace("?", Seq.ToString)
             If IsShortName Then
