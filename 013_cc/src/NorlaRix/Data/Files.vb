@@ -66,7 +66,9 @@ Public Class Files
 		Files.AddRange(Me)
 		For Each File In Files
 			If File.HasDeleteFile() Then
-				MyBase.Remove(File)
+				If MyBase.Remove(File) Then
+					RemoveDeleteFiles = True
+				End If
 			End If
 		Next
 	End Function
