@@ -282,6 +282,8 @@ Namespace NorlaRix.Execution
                 ' Stored even when disabled, so Value still reports the last step.
                 mValue = e.Value
             Catch ex As Exception
+                mValue = e.Value
+                [Do].Msg("Progression.DoState", ex)
             End Try
         End Sub
 
