@@ -102,7 +102,7 @@ Namespace NorlaRix.Files.Csv
 				' Only serial numbers strictly between 1000 and 90000 are read as OLE dates. Empty
 				' or other text returns Nothing, which is Date.MinValue.
 				If IsNumeric(S) AndAlso CDbl(S) > 1000 AndAlso CDbl(S) < 90000 Then
-					Return Date.FromOADate(Val(S))
+					Return Date.FromOADate(CDbl(S))
 				Else
 					Return Nothing
 				End If
