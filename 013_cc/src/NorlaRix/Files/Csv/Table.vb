@@ -48,10 +48,11 @@ Namespace NorlaRix.Files.Csv
             Get
                 If mColumns Is Nothing Then
                     ' Loading the rows also builds the columns from the first record; a missing or
-                    ' empty file reads no record, so Columns stays Nothing.
+                    ' empty file reads no record, so an empty Columns is created here.
                     If Not HeaderDone Then
                         mRows = Rows
-                    Else
+                    End If
+                    If mColumns Is Nothing Then
                         mColumns = New Columns(Me)
                     End If
                 End If
@@ -159,8 +160,10 @@ Namespace NorlaRix.Files.Csv
         ''' writer cannot be opened or no line is written.
         ''' </summary>
         Public Function Save() As Boolean Implements ITable.Save
+            Dim sw As IO.StreamWriter = Nothing
             Try
-                Dim sw As IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(File.LongName, False, Encoding)
+                mRows = Rows
+                sw = My.Computer.FileSystem.OpenTextFileWriter(File.LongName, False, Encoding)
 
                 If HasHeaderRow Then
                     Dim sHead As String = ""
@@ -190,14 +193,26 @@ Namespace NorlaRix.Files.Csv
                 sw.Close()
             Catch ex As Exception
                 [Do].Msg(ex)
+            Finally
+                If sw IsNot Nothing Then sw.Close()
             End Try
         End Function
         Private Function Zeile(ByVal Row As IRow) As String
             Zeile = String.Empty
+            Dim First As Boolean = True
             For Each Field As IField In Row.Fields.Values
-                If Zeile > "" Then Zeile &= Delimiter
-                Zeile &= Field.Value
+                If Not First Then Zeile &= Delimiter
+                First = False
+                Zeile &= QuoteField(Field.Value)
             Next
+        End Function
+
+        Private Function QuoteField(ByVal Value As String) As String
+            If Value Is Nothing Then Return String.Empty
+            If Value.Contains(Delimiter) OrElse Value.Contains("""") OrElse Value.Contains(vbCr) OrElse Value.Contains(vbLf) Then
+                Return """" & Value.Replace("""", """""") & """"
+            End If
+            Return Value
         End Function
 
         Public Property Name As String Implements ITable.Name
