@@ -536,7 +536,7 @@ Namespace NorlaRix.Files.Random
                 If iPosition >= 0 And Data.Length > iPosition Then
                     ' 0-based offset, spaces trimmed on both sides: with A(3), B(7) and Data "ABC
                     ' Smith", B gives "Smith".
-                    ValueOf = Data.Substring(iPosition, Field.Column.Size).Trim(" ")
+                    ValueOf = Data.Substring(iPosition, Math.Min(Field.Column.Size, Data.Length - iPosition)).Trim(" ")
                 Else
                     ValueOf = String.Empty
                 End If
