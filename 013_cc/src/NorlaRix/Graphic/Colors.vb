@@ -8,7 +8,7 @@ Public Class Colors
 
   ''' <summary>
   ''' Value holds red in the low byte, green in the next and blue in the third; the top byte is
-  ''' ignored. Example: &amp;HFF8000 gives R 0, G 128, B 255. Zero and negative values skip the
+  ''' ignored. Example: &amp;HFF8000 gives R 0, G 128, B 255. Negative values skip the
   ''' branch and return the default Color.
   ''' </summary>
   Public Shared Function FromVb6(ByVal Value As Integer) As Color
@@ -16,7 +16,7 @@ Public Class Colors
     Dim g As Integer
     Dim b As Integer
 
-    If Value > 0 Then
+    If Value >= 0 Then
       r = &HFF& And Value
       g = (&HFF00& And Value) \ &H100&
       b = (&HFF0000 And Value) \ &H10000
@@ -320,10 +320,13 @@ Public Class Colors
     Dim bit As New Bitmap(Size.Width, Size.Height)
     Dim g As Graphics = Graphics.FromImage(bit)
     Dim s As New SolidBrush(Color)
-    Dim p As New Pen(New SolidBrush(Drawing.Color.DarkGray))
+    Dim p As New Pen(Drawing.Color.DarkGray)
     g.FillRectangle(s, New Rectangle(1, 1, Size.Width - 2, Size.Height - 2))
 
-    g.DrawRectangle(p, New Rectangle(0, 0, Size.Width, Size.Height))
+    g.DrawRectangle(p, New Rectangle(0, 0, Size.Width - 1, Size.Height - 1))
+    p.Dispose()
+    s.Dispose()
+    g.Dispose()
     Return bit
   End Function
 End Class
