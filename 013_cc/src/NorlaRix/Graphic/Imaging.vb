@@ -26,7 +26,7 @@ Public Class Imaging
 
     End Function
 
-    <DllImport("user32.dll", CallingConvention:=CallingConvention.Cdecl)>
+    <DllImport("user32.dll")>
     Private Shared Function GetIconInfo(ByVal hIcon As IntPtr, ByRef piconinfo As ICONINFO) As Boolean
 
     End Function
@@ -43,6 +43,7 @@ Public Class Imaging
         DeleteObject(ii.hbmMask)
 
         If Image.GetPixelFormatSize(bmp.PixelFormat) < 32 Then
+            bmp.Dispose()
             Return Icon.ToBitmap()
         End If
 
@@ -85,14 +86,21 @@ Public Class Imaging
 
         Next
 
+        Dim Result As Bitmap
+        If hasAlpha Then
+            Result = New Bitmap(dstBitmap)
+        Else
+            Using IconBitmap As Bitmap = Icon.ToBitmap
+                Result = New Bitmap(IconBitmap)
+            End Using
+        End If
+        dstBitmap.Dispose()
+
         ' Every read through Scan0 has to happen before this unlock.
         bmp.UnlockBits(bmData)
+        bmp.Dispose()
 
-        If hasAlpha Then
-            Return New Bitmap(dstBitmap)
-        Else
-            Return New Bitmap(Icon.ToBitmap)
-        End If
+        Return Result
     End Function
 
     Public Shared Function IconToAlphaBitmap(ByVal icon As Icon, ByVal Size As Integer) As Bitmap
@@ -204,7 +212,10 @@ Public Class Imaging
     End Function
 
     Public Shared Function GetThumb(ByVal OfFile As File, ByVal Size As Integer, ByVal IsSquare As Boolean) As Image
-        Dim Result As Image = GetThumb(Image.FromFile(OfFile.LongName), Size)
+        Dim Result As Image
+        Using Source As Image = Image.FromFile(OfFile.LongName)
+            Result = GetThumb(Source, Size)
+        End Using
         If IsSquare Then
             Result = CenterImage(Result, New Size(Size, Size))
         End If
@@ -227,9 +238,11 @@ Public Class Imaging
         ' Images already within the box are never enlarged.
         If imgWIn <= Size AndAlso imgHIn <= Size Then
             If IsSquare Then
-                Return CenterImage(OfImage.Clone, New Size(Size, Size))
+                Dim Squared As Image = CenterImage(OfImage, New Size(Size, Size))
+                OfImage.Dispose()
+                Return Squared
             Else
-                Return OfImage.Clone
+                Return OfImage
             End If
         End If
 
@@ -258,6 +271,7 @@ Public Class Imaging
         gOut.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
         gOut.InterpolationMode = Drawing2D.InterpolationMode.High
         gOut.DrawImage(OfImage, rectOut, 0, 0, imgWIn, imgHIn, GraphicsUnit.Pixel)
+        gOut.Dispose()
 
 
         Dim info As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
@@ -318,13 +332,15 @@ Public Class Imaging
         ' object.
         If Size.Equals(Image.Size) Then Return New Bitmap(Image)
         If Image.Height > Size.Height OrElse Image.Width > Size.Width Then
-            If Size.Height > Size.Width Then
+            If Size.Height < Size.Width Then
                 Image = GetThumb(Image, Size.Height)
             Else
                 Image = GetThumb(Image, Size.Width)
             End If
         End If
-        Dim BitmapOut As New Bitmap(Size.Width, Size.Height, Image.PixelFormat)
+        Dim OutFormat As PixelFormat = Image.PixelFormat
+        If (OutFormat And PixelFormat.Indexed) = PixelFormat.Indexed Then OutFormat = PixelFormat.Format32bppArgb
+        Dim BitmapOut As New Bitmap(Size.Width, Size.Height, OutFormat)
         Dim gr As Graphics = Graphics.FromImage(BitmapOut)
         ' Offsets are half the free space. A 60-wide image in a 100-wide frame lands at x = 20,
         ' and the margins stay as the new bitmap's empty pixels.
@@ -496,7 +512,7 @@ Public Class Imaging
         Try
 
 
-            If Image.RawFormat Is Format Then Return Image
+            If Image.RawFormat.Equals(Format) Then Return Image
 
             Dim Result As File = ConvertImageToFile(Image, Format)
 
@@ -604,8 +620,8 @@ Public Class Imaging
         'Create a Graphics object
         Dim g As Graphics = Graphics.FromImage(bmpScreenshot)
         ' Location is relative to the parent, so the parent converts it to screen coordinates. A
-        ' control without a parent throws here.
-        Dim p As Point = Ctrl.Parent.PointToScreen(Ctrl.Location)
+        ' control without a parent already has its Location in screen coordinates.
+        Dim p As Point = If(Ctrl.Parent Is Nothing, Ctrl.Location, Ctrl.Parent.PointToScreen(Ctrl.Location))
 
         'Copy from the screen to the bitmap
         g.CopyFromScreen(p, Point.Empty, bmpScreenshot.Size)
@@ -658,7 +674,9 @@ Public Class Imaging
     Public Shared Function GetImageFromColor(ByVal Color As Color, ByVal Size As Size) As Image
         ' Width and height must be positive, or the Bitmap constructor throws.
         Dim Res As New Bitmap(Size.Width, Size.Height)
-        Graphics.FromImage(Res).FillRectangle(New SolidBrush(Color), New Rectangle(0, 0, Size.Width, Size.Height))
+        Using G As Graphics = Graphics.FromImage(Res), B As New SolidBrush(Color)
+            G.FillRectangle(B, New Rectangle(0, 0, Size.Width, Size.Height))
+        End Using
         Return Res
     End Function
 End Class
