@@ -74,19 +74,16 @@ Namespace NorlaRix.Numeric
         ''' </summary>
         Public Property Value() As Long
             Get
-                ' The halves are combined as MaxM1 * Int1 + Int2, so this is not the bit pattern
-                ' of the flags. Int1 = 1 and Int2 = 0 give 4294967295.
-                Return MaxM1 * Int1 + Int2
+                ' Int1 gives bits 0..31 and Int2 bits 32..63, so this is the bit pattern of the
+                ' flags. Int1 = 1 and Int2 = 0 give 1.
+                Return (CLng(Int2) << 32) Or (CLng(Int1) And MaxM1)
             End Get
             Set(ByVal Value As Long)
                 ' Int2 is set first, so with a box the field is written twice, the first time with
-                ' the old Int1. A remainder above Int32.MaxValue, e.g. Value 3000000000, does not
-                ' fit Int2 and throws OverflowException.
-                Int2 = Value Mod MaxM1
-                Value -= Int2
-                ' Value is now a multiple of MaxM1. For example, 2 * 4294967295 + 7 gives Int2 = 7
-                ' and Int1 = 2.
-                Int1 = Value / MaxM1
+                ' the old Int1. Int2 takes the high 32 bits and Int1 the low 32 bits.
+                Int2 = CInt(Value >> 32)
+                ' The low 32 bits are sign-extended so that they fit Int1 when bit 31 is on.
+                Int1 = CInt(((Value And MaxM1) Xor &H80000000L) - &H80000000L)
             End Set
         End Property
 
