@@ -153,15 +153,18 @@ Namespace NorlaRix.Numeric.Generic
                 ' Per-flag Changed events are suppressed while loading, and one Changed follows
                 ' even if nothing changed.
                 OnSetDigit = True
-                ' Clearing first leaves flags beyond the string off. Characters after the 32nd
-                ' throw from Flag.
-                Clear()
-                If Value > "" Then
-                    For i As Short = 0 To Value.Length - 1
-                        Me.Flag(Convert.ChangeType(i, GetType(Integer))) = Value.Substring(i, 1) = "1"
-                    Next
-                End If
-                OnSetDigit = False
+                Try
+                    ' Clearing first leaves flags beyond the string off. Characters after the 32nd
+                    ' throw from Flag.
+                    Clear()
+                    If Value > "" Then
+                        For i As Short = 0 To Value.Length - 1
+                            Me.Flag(Convert.ChangeType(i, GetType(Integer))) = Value.Substring(i, 1) = "1"
+                        Next
+                    End If
+                Finally
+                    OnSetDigit = False
+                End Try
                 DoChanged(New EventArgs)
             End Set
         End Property
