@@ -38,6 +38,7 @@ Namespace NorlaRix.Security
 
         Public Function Confirm() As Boolean
             Dim f As New ConfirmationForm
+            mIsConfirmed = False
             f.Fill(Me)
             ' Blocks until the dialog closes.
             f.ShowDialog()
