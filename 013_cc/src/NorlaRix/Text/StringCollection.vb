@@ -68,13 +68,15 @@ Namespace NorlaRix.Text
     ''' </summary>
     Public Overloads Function ToString(ByVal FieldSeparator As String, ByVal IncludeEmptyLines As Boolean) As String
         Dim sb As New StringBuilder
+        Dim Written As Boolean = False
         For Each Line As String In Me
             If IncludeEmptyLines OrElse Line > String.Empty Then
                 ' Nothing also counts as empty here, so each item gets its own line ending.
                 If FieldSeparator = String.Empty Then
                     sb.AppendLine(Line.Trim)
                 Else
-                    If sb.Length > 0 Then sb.Append(FieldSeparator)
+                    If Written Then sb.Append(FieldSeparator)
+                    Written = True
                     sb.Append(Line.Trim)
                 End If
             End If
@@ -115,7 +117,7 @@ Namespace NorlaRix.Text
         Next
     End Sub
 
-    Public Sub ToArray(ByVal Value As String())
+    Public Sub ToArray(ByRef Value As String())
         If IsEmpty Then Exit Sub
         ReDim Value(Count - 1)
         Dim i As Integer
