@@ -58,7 +58,11 @@ Public Class Languages
 
     Public Sub Assign(ByVal Control As System.Windows.Forms.Control, ByVal TextId As String, ByVal [Default] As String)
         Dim DefText As String = Text(TextId)
-        If DefText = "" Then Control.Text = [Default]
+        If DefText > "" Then
+            Control.Text = DefText
+        Else
+            Control.Text = [Default]
+        End If
     End Sub
 
     Public Function [Get](ByVal TextId As String) As String
