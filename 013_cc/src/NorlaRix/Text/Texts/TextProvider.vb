@@ -115,6 +115,7 @@ Public Class TextProvider
             mMasterBox = New cc.NorlaRix.Data.DataBox("TextProvider")
             mMasterBox.FromXml(Value)
             mMasterBox.Value("Id") = Id
+            Assign(Me, mMasterBox)
         End Set
     End Property
 
