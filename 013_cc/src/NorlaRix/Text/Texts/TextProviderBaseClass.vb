@@ -25,6 +25,7 @@ Public MustInherit Class TextProviderBaseClass
     Protected Friend TextProvider As TextProvider
     Protected Friend Box As cc.NorlaRix.Data.DataBox
     Protected Friend mId As String
+    Private mDetachedFrom As cc.NorlaRix.Data.DataBox
     Public ReadOnly Property Id() As String
         Get
             Return mId
@@ -72,6 +73,7 @@ Public MustInherit Class TextProviderBaseClass
     Public Sub Delete()
         ' Detaches the box. A later Add or SetType on this object re-fetches it from the parent by
         ' Id.
+        mDetachedFrom = Box.Parent
         Box.Parent.Boxes.Remove(Box)
     End Sub
 
@@ -95,6 +97,7 @@ Public MustInherit Class TextProviderBaseClass
         'Check if it was created, and possibly deleted
         If Box.Parent Is Nothing Then
             If Not Parent Is Nothing Then Box = Parent.Box.Box(Id)
+            If Parent Is Nothing AndAlso Not mDetachedFrom Is Nothing Then Box = mDetachedFrom.Box(Id)
         End If
     End Sub
 
