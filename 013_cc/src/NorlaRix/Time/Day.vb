@@ -57,7 +57,7 @@ Namespace NorlaRix.Time
       End Get
       Set(ByVal Value As Date)
         ' The error text lists the bounds. An unset bound prints as Date.MinValue.
-        If Not Validate(Value) Then
+        If Not Validate(Value.Date) Then
           Dim Message As String = "Value is out of range: (" & Value.ToString & ") "
           If mMin.Equals(Date.MinValue) Then
             Message &= Date.MinValue.ToShortDateString
