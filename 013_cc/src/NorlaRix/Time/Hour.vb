@@ -73,7 +73,7 @@ Namespace NorlaRix.Time
       End Set
     End Property
     Public Overloads Function Validate(ByVal Hour As Integer) As Boolean
-      Return Value >= 0 And Value < 24 And MyBase.Validate(MyBase.Value)
+      Return Hour >= 0 And Hour < 24 And MyBase.Validate(MyBase.Value)
     End Function
     ''' <summary>
     ''' Private Shadows hides these members only when used through an Hour reference. Through a Day
