@@ -104,7 +104,6 @@ Public Class [To]
         Dim DisplayText As String = ""
         If TimeSpan.TotalDays >= 1 Then
             DisplayText &= Int(TimeSpan.TotalDays) & [To].Language("Tage", "gg.", "days") & ", "
-            DisplayText &= Int(TimeSpan.TotalDays).ToString("00") & ":"
         End If
 
         If TimeSpan.TotalMinutes >= 1 Then
