@@ -25,24 +25,27 @@ Public Class LanguageEditor
   End Sub
 
   Private OnSet As Boolean
+  Private mFallback As LanguageIds = LanguageIds.English
   Public IsSupportsDictionary As Boolean = False
   <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
   <System.ComponentModel.Browsable(False)>
   Public Property SelectedLanguage As LanguageIds
     Get
+      ' A language the buttons cannot show reads back as set until the user picks one; otherwise
       ' English is the fallback, so a state with no button checked reads as English.
       If rdDE.Checked Then
         Return LanguageIds.German
       ElseIf rdIT.Checked Then
         Return LanguageIds.Italian
       Else
-        Return LanguageIds.English
+        Return mFallback
       End If
     End Get
     Set(value As LanguageIds)
       ' Checking a radio button raises CheckedChanged on both the old and the new button; OnSet
       ' keeps programmatic changes from setting IsChanged or raising AfterValueChanged.
       OnSet = True
+      mFallback = value
       Select Case value
         Case LanguageIds.German
           rdDE.Checked = True
@@ -97,6 +100,7 @@ Public Class LanguageEditor
     rdIT.CheckedChanged, rdDE.CheckedChanged
     If OnSet Then Exit Sub
     IsChanged = True
+    mFallback = LanguageIds.English
     RaiseEvent AfterValueChanged(Me, e)
   End Sub
 
