@@ -24,7 +24,7 @@ Public Class LanguageTranslation
    End Function
 
    Public Function GetTranslation(ByVal ModuleName As String, ByVal Context As String, ByVal Language As LanguageIds, ByVal DE As String, ByVal IT As String, ByVal EN As String) As String
-      Dim Result = Dictionarys.GetTranslation(ModuleName, Context, Language, DE, IT, EN)
+      Dim Result As String = If(Current.LanguageSettingsDir Is Nothing, Nothing, Dictionarys.GetTranslation(ModuleName, Context, Language, DE, IT, EN))
       ' Nothing from the dictionaries also counts as empty here. Any language other than German
       ' and Italian falls back to the English original.
       If Result = String.Empty Then
