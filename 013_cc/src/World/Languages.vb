@@ -138,7 +138,7 @@ Public Class LanguagesItem
   Private mText As String
   Public Property Text As String Implements NorlaRix.Build.ITreeItem.Text
     Get
-      If mText = "" Then Return LanguageId.DefaultText Else Return mText
+      If mText = "" Then Return Languages.DefaultText Else Return mText
     End Get
     Set(value As String)
       mText = value
