@@ -17,6 +17,7 @@ Public Class MailDefaultTextEditor
     End Sub
 
     Dim mIsReadOnly As Boolean = False
+    Dim mOriginalText As String = ""
 
     Public Sub Fill()
         lbText.Text = [To].Language("Name des Email Textes", "Nome del Testo Email", "Name of the Email text")
@@ -38,6 +39,7 @@ Public Class MailDefaultTextEditor
     Public Sub SetData(Value As NorlaRix.Net.MailDefaultText)
         Clear()
         txText.Value = Value.Text
+        mOriginalText = txText.Value
         MailTextsEditor.SetData(Value.MailTexts)
     End Sub
 
@@ -77,7 +79,7 @@ Public Class MailDefaultTextEditor
 
     Public ReadOnly Property IsChanged As Boolean
         Get
-            Return MailTextsEditor.IsChanged
+            Return MailTextsEditor.IsChanged OrElse txText.Value <> mOriginalText
         End Get
     End Property
 
