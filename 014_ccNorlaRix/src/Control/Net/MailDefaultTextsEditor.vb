@@ -47,7 +47,7 @@ Public Class MailDefaultTextsEditor
         ElseIf Parent.Parent IsNot Nothing AndAlso TypeOf Parent.Parent Is System.Windows.Forms.Form Then
             MailDefaultTexts.Edit.AddNew(CType(Parent.Parent, System.Windows.Forms.Form), Mode)
         Else
-            MailDefaultTexts.Edit.AddNew()
+            MailDefaultTexts.Edit.AddNew(Nothing, Mode)
         End If
     End Sub
 
