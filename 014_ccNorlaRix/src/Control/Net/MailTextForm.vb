@@ -53,7 +53,7 @@ Public Class MailTextForm
     End Sub
 
     Private Sub MailTextForm_Activated(sender As Object, e As EventArgs) Handles Me.Activated
-        If Not Done Then MailDefaultTextEditor1.Focus()
+        If Not Done Then MailDefaultTextEditor1.Focus() : Done = True
     End Sub
 
     Private Sub MailTextForm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
