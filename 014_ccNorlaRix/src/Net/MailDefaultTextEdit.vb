@@ -48,6 +48,7 @@ Public Class MailDefaultTextEdit
             End If
 
         End If
+        Form.Quit()
 
     End Sub
 
@@ -70,6 +71,7 @@ Public Class MailDefaultTextEdit
                 MailDefaultTexts.Events.DoAfterEditMailDefaultText(EventArgs)
             End If
         End If
+        Form.Quit()
 
     End Sub
 
@@ -95,12 +97,13 @@ Public Class MailDefaultTextEdit
 
     Public Sub EditDefaultTexts()
 
-        Dim Form As New Control.Net.MailDefaultTextsForm
-        Form.Fill()
-        Form.SetData(MailDefaultTexts)
-        If (Form.ShowDialog = DialogResult.OK) Then
+        Using Form As New Control.Net.MailDefaultTextsForm
+            Form.Fill()
+            Form.SetData(MailDefaultTexts)
+            If (Form.ShowDialog = DialogResult.OK) Then
 
-        End If
+            End If
+        End Using
     End Sub
 
 End Class
