@@ -180,10 +180,15 @@ Public Class AutoCopy
     If UpdateDir.Exists AndAlso Not Cancel Then
       If TargetDir.Exists Then
         Dim UpdateTargetDir As cc.NorlaRix.Data.Dir = TargetDir.Parent.Dir("SystemFiles").Dir("Update")
-        ' Called only to update the labels. It also subtracts WinCo.Exe's length, matching the row
-        ' FillListView added for it.
-        ActivateOnForm(UpdateDir.File("WinCo.Exe"), UpdateTargetDir.File("WinCo.Exe"))
-        UpdateDir.SyncDir(UpdateTargetDir)
+        ' Updates the labels and returns the row for WinCo.Exe. It also subtracts WinCo.Exe's length,
+        ' matching the row FillListView added for it.
+        Dim LVI As ListViewItem = ActivateOnForm(UpdateDir.File("WinCo.Exe"), UpdateTargetDir.File("WinCo.Exe"))
+        If UpdateDir.SyncDir(UpdateTargetDir) AndAlso LVI IsNot Nothing Then
+          Form1.Label7.Text = BytesText(MoreBytes) & " / " & BytesText(Bytes)
+          LVI.ImageIndex = 0
+          LVI.Font = New Font(LVI.Font, FontStyle.Regular)
+          Form1.Refresh()
+        End If
 
       Else
 
