@@ -164,6 +164,8 @@ Public Class FoldingPanelItem
             Dim r As New Rectangle(20, 2, 4, 4)
             Dim b As New SolidBrush(HasEditorDataColor)
             e.Graphics.FillEllipse(b, r)
+            p.Dispose()
+            b.Dispose()
         End If
     End Sub
 
