@@ -247,10 +247,13 @@ Public Class ServiceEditor
                     Service.Start()
                     Service.WaitForStatus(ServiceProcess.ServiceControllerStatus.Running, New TimeSpan(0, 0, 12))
                     SetServiceStatus()
+                Else
+                    SetServiceStatus()
                 End If
             End If
         Catch Ex As Exception
-            Me.RadioButton2.Checked = True
+            MsgBox(Ex.Message)
+            SetServiceStatus()
         End Try
         Return LastState
     End Function
@@ -266,6 +269,8 @@ Public Class ServiceEditor
                 If Args.Cancel = False Then
                     MyService.Stop()
                     MyService.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, New TimeSpan(0, 0, 12))
+                    SetServiceStatus()
+                Else
                     SetServiceStatus()
                 End If
             End If
