@@ -229,12 +229,13 @@ Public Class ApplicationClient
     End Function
     Public Function ShowUsers() As TcpResult
         If IsConnected Then
-            Dim Form As New Tcp.IdentitiesForm
-            With Form
-                .Fill()
-                .SetData(Me)
-                .ShowDialog()
-            End With
+            Using Form As New Tcp.IdentitiesForm
+                With Form
+                    .Fill()
+                    .SetData(Me)
+                    .ShowDialog()
+                End With
+            End Using
             Return New TcpResult
         End If
         Return NotConnectedResult("ShowUsers")
@@ -242,12 +243,13 @@ Public Class ApplicationClient
     End Function
     Public Function ShowUsersDialog() As TcpResult
         If IsConnected Then
-            Dim Form As New Tcp.IdentitiesUserForm
-            With Form
-                .Fill()
-                .SetData(Me)
-                .ShowDialog()
-            End With
+            Using Form As New Tcp.IdentitiesUserForm
+                With Form
+                    .Fill()
+                    .SetData(Me)
+                    .ShowDialog()
+                End With
+            End Using
             Return New TcpResult
         End If
         Return NotConnectedResult("ShowUsersDialog")
@@ -255,12 +257,13 @@ Public Class ApplicationClient
     End Function
     Public Function ShowAdminDialog() As TcpResult
         If IsConnected() Then
-            Dim Form As New Tcp.IdentitiesAdminForm
-            With Form
-                .Fill()
-                .SetData(Me)
-                .ShowDialog()
-            End With
+            Using Form As New Tcp.IdentitiesAdminForm
+                With Form
+                    .Fill()
+                    .SetData(Me)
+                    .ShowDialog()
+                End With
+            End Using
             Return New TcpResult
         End If
         Return NotConnectedResult("ShowAdminDialog")
