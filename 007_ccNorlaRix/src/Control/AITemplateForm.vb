@@ -86,6 +86,7 @@ Public Class AITemplateForm
         Dim newTemplate As AI.AITemplate = New AI.AITemplate(AITemplate.Parent)
         If newTemplate.Edit Then
             AITemplate.Parent.Add(newTemplate)
+            cloneTemplates.Add(newTemplate)
             DialogResult = DialogResult.OK
         End If
     End Sub
@@ -95,6 +96,7 @@ Public Class AITemplateForm
         Dim m As String = [To].Language($"Soll die {dt} gelöscht werden?", $"Cancellare il {dt}?", $"Do you want to delete the {dt}")
         If [Do].Msg(m, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             AITemplate.Parent.Remove(AITemplate)
+            cloneTemplates.Remove(AITemplate)
             DialogResult = DialogResult.OK
             Close()
         End If
