@@ -73,6 +73,8 @@ Public Class ProgressStepBar
         End If
     End Sub
     Private Sub mProgressStepBarList_ProgressStepEnded(ByVal sender As Object, ByVal e As ProgressStepBarListEventArgs) Handles mProgressStepBarList.ProgressStepEnded
+        ProgressStepBar1.Maximum = e.StepMax
+        ProgressStepBar1.Value = e.StepValue
         If AutoHide Then Hide()
     End Sub
     Protected Overrides Sub OnSizeChanged(e As EventArgs)
@@ -136,9 +138,8 @@ Public Class ProgressStepBarListEventArgs
     ReadOnly Property StepPercent As Single
         Get
             If StepMax > 0 Then
-                ' Example: step 3 of 8 gives 300 / 8 = 37.5. A StepValue above 21,474,836
-                ' overflows the Integer product.
-                Return CInt(StepValue * 100) / StepMax
+                ' Example: step 3 of 8 gives 300 / 8 = 37.5.
+                Return CLng(StepValue) * 100 / StepMax
             Else
                 ' A StepMax of zero or less counts as complete.
                 Return 100
