@@ -239,8 +239,15 @@ Public Class TextFile
           Exit For
         End Try
       Next
+      Dim Written As Long = Seek(f) - 1
       FileClose(f)
       f = 0
+      ' Records left behind from a longer earlier save are cut off.
+      If Save OrElse allRows.Count = 0 Then
+        Using Stream As New IO.FileStream(LongName, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.ReadWrite)
+          Stream.SetLength(Written)
+        End Using
+      End If
     End If
   End Function
   Public Function Save(ByVal RandomRowIndex As Int32) As Boolean
@@ -382,7 +389,7 @@ Public Class TextFile
         End If
       End Get
       Set(ByVal Value As Date)
-        Field(FieldIndex) = Value.ToOADate.ToString
+        Field(FieldIndex) = Value.ToOADate.ToString(System.Globalization.CultureInfo.InvariantCulture)
       End Set
     End Property
     Public Property DayField(ByVal FieldIndex As Short) As TIME.Day
@@ -436,7 +443,8 @@ Public Class TextFile
       If S <> "" Then
         ' A field ending in a quote loses its outer quotes; with a leading "=" two leading chars
         ' go, so ="123" reads as 123.
-        If S.EndsWith("""") Then
+        If S.Length >= 2 AndAlso S.EndsWith("""") AndAlso
+           (S.StartsWith("""") OrElse (S.StartsWith("=""") AndAlso S.Length >= 3)) Then
           If S.StartsWith("=") Then
             S = S.Substring(2)
             S = Microsoft.VisualBasic.Left(S, S.Length - 1)
