@@ -44,6 +44,7 @@ Public Class LogFile
     End Sub
     Public Sub CreateLogFile()
         Delete()
+        lTime = Nothing : LastHundredths = 0
         Init()
     End Sub
     Public Sub CloseLogFile()
