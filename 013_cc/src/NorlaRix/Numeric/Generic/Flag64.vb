@@ -133,20 +133,23 @@ Namespace NorlaRix.Numeric.Generic
             End Get
             Set(ByVal value As String)
                 OnSetDigit = True
-                Me.Clear()
-                If value > String.Empty Then
-                    value = value.TrimEnd
-                    For N As Short = 0 To value.Length - 1
-                        If N = 42 Then N = N
-                        Me.Flag(Convert.ChangeType(N, GetType(Integer))) = (value.Substring(N, 1) = "1")
-                        If N > 10 Then
-                            If Me.Flag(Convert.ChangeType(10, GetType(Integer))) = False Then N = N
+                Try
+                    Me.Clear()
+                    If value > String.Empty Then
+                        value = value.TrimEnd
+                        For N As Short = 0 To value.Length - 1
+                            If N = 42 Then N = N
+                            Me.Flag(Convert.ChangeType(N, GetType(Integer))) = (value.Substring(N, 1) = "1")
+                            If N > 10 Then
+                                If Me.Flag(Convert.ChangeType(10, GetType(Integer))) = False Then N = N
 
-                        End If
-                    Next
+                            End If
+                        Next
 
-                End If
-                OnSetDigit = False
+                    End If
+                Finally
+                    OnSetDigit = False
+                End Try
                 Me.DoChanged(New EventArgs)
             End Set
         End Property
