@@ -232,4 +232,14 @@ Public Class Compression004Tests
         Assert.Equal(Original, Text21.Compression.Decompress(Packed))
     End Sub
 
+
+    <Fact>
+    Sub ProgressivPacksCountOnPastTheirWidth()
+        Dim Logs = Sources("wide").Parent("logs")
+        Logs.Create()
+        IOFile.WriteAllText(Disk(Logs) & "/Log999.zip", "")
+        IOFile.WriteAllText(Disk(Logs) & "/Log1000.zip", "")
+        Assert.Equal(1000, ProgressivPack.GetLastProgressivNumber(Logs, "Log", 3, ".zip"))
+        Assert.Equal(Logs.FileDir & "Log1001.zip", ProgressivPack.GetNextProgressivName(Logs, "Log", 3, ".zip"))
+    End Sub
 End Class

@@ -92,4 +92,13 @@ Public Class Core013NumberTests
         Back.Clear()
         Assert.Equal("", Back.ShortField)
     End Sub
+
+    <Fact>
+    Sub Flag64ValueIsTheBitPatternOfItsFlags()
+        Dim One As New Flag64(1)
+        Assert.True(One(0))
+        Assert.False(One(32))
+        Assert.Equal(1L, One.Value)
+        Assert.Equal(3000000000L, New Flag64(3000000000L).Value)
+    End Sub
 End Class

@@ -142,4 +142,31 @@ Public Class Core013TextFileTests
         Assert.Equal("Bianchi-", Back.Rows.Item(1).Value("Name"))
         Assert.Equal(-7, Back.Rows.Item(1).Fields("amount").IntegerValue)
     End Sub
+
+    <Fact>
+    Sub RandomRecordFileSavedShorterLosesItsOldRecords()
+        Dim Name = NewDir("randomshorter").File("records.dat").LongName
+        Dim R As New TextFile(Name, TextFile.TextFileFormat.Random)
+        R.FieldLenghts.Add(8)
+        For Each Item In {"A", "B", "C"}
+            Dim Row = R.AddRow("")
+            Row(0) = Item
+        Next
+        Assert.True(R.Save)
+        Dim Back As New TextFile(Name, TextFile.TextFileFormat.Random)
+        Back.FieldLenghts.Add(8)
+        Back.Rows.RemoveAt(2)
+        Assert.True(Back.Save)
+        Assert.Equal(2 * 8, System.IO.File.ReadAllBytes(Back.FileInfo.FullName).Length)
+    End Sub
+
+    <Fact>
+    Sub CsvTableSavedUnreadKeepsItsLines()
+        Dim D = NewDir("csvunread")
+        Dim Lines = {"Code;Name", "1;Rossi"}
+        System.IO.File.WriteAllLines(Path.Combine(D.DirectoryInfo.FullName, "t.csv"), Lines)
+        Dim T As New cc.NorlaRix.Files.Csv.Table(D.File("t.csv")) With {.HasHeaderRow = True, .Encoding = System.Text.Encoding.UTF8}
+        Assert.True(T.Save)
+        Assert.Equal(Lines, System.IO.File.ReadAllLines(Path.Combine(D.DirectoryInfo.FullName, "t.csv")))
+    End Sub
 End Class

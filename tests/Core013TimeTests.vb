@@ -65,4 +65,11 @@ Public Class Core013TimeTests
         Assert.Equal(2, New DateSpan(New Date(2024, 3, 1), New Date(2024, 3, 3)).Days)
         Assert.True(New DateSpan(New Date(2024, 3, 1), New Date(2024, 3, 3)) = New DateSpan(New Date(2024, 3, 1), New Date(2024, 3, 3)))
     End Sub
+
+    <Fact>
+    Sub ABoundedDayTakesATimeOfItsLastDay()
+        Dim Last As New Day(New Date(2024, 3, 1), Date.MinValue, New Date(2024, 3, 1))
+        Last.Value = New Date(2024, 3, 1, 15, 30, 0)
+        Assert.Equal(New Date(2024, 3, 1), Last.Value.Date)
+    End Sub
 End Class

@@ -155,6 +155,7 @@ Public Class Remoting012TcpTests
         Assert.Equal(Date.Today, Ben.GetIdentities()(Anna.UserName).LoginTime.Date)
 
         Assert.Equal(TcpResultTypes.Ok, Anna.Logout().Type)
+        Assert.False(Anna.IsLoggedIn)
         Assert.False(Ben.GetIdentities().Contains(Anna.UserName))
         Dim Dora = NewClient("Dora")
         Dora.Quit()

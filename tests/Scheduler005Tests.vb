@@ -149,6 +149,25 @@ Public Class Scheduler005Tests
     End Sub
 
     <Fact>
+    Sub Weekly_WithoutAnIntervalIsNotDueAgain()
+        Dim Box = TaskBox("Weekly", #2024-03-04 18:00#)
+        Box.Box("Weekly").Value("Days") = "1"
+        Box.Box("Weekly").DateValue("LastExecutionTime") = #2024-03-04 18:00#
+        Assert.False(Due(Box, #2024-03-11 18:00#))
+    End Sub
+
+    <Fact>
+    Sub Monthly_MonthsWithoutSeparatorsMatchOnlyWholeMonths()
+        Dim Box = TaskBox("Monthly", #2024-01-15 06:00#)
+        ' January and December hold "11" across the two
+        Box.Box("Monthly").Value("Months") = "0112"
+        Box.Box("Monthly").IntegerValue("On") = 1
+        Box.Box("Monthly").IntegerValue("Every") = 15
+        Assert.True(Due(Box, #2024-12-15 06:00#))
+        Assert.False(Due(Box, #2024-11-15 06:00#))
+    End Sub
+
+    <Fact>
     Sub ServiceEditor_ShowsTheStateAndStartsAndStopsTheServiceThroughTheStandIn()
         ' Installed as the service's installer names it (a suffix keeps concurrent test runs apart):
         ' its image in the registry that the service-control stand-in reads
