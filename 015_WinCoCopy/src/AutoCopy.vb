@@ -183,9 +183,12 @@ Public Class AutoCopy
         ' Updates the labels and returns the row for WinCo.Exe. It also subtracts WinCo.Exe's length,
         ' matching the row FillListView added for it.
         Dim LVI As ListViewItem = ActivateOnForm(UpdateDir.File("WinCo.Exe"), UpdateTargetDir.File("WinCo.Exe"))
-        If UpdateDir.SyncDir(UpdateTargetDir) AndAlso LVI IsNot Nothing Then
-          Form1.Label7.Text = BytesText(MoreBytes) & " / " & BytesText(Bytes)
-          LVI.ImageIndex = 0
+        Dim Synced As Boolean = UpdateDir.SyncDir(UpdateTargetDir)
+        If LVI IsNot Nothing Then
+          If Synced Then
+            Form1.Label7.Text = BytesText(MoreBytes) & " / " & BytesText(Bytes)
+            LVI.ImageIndex = 0
+          End If
           LVI.Font = New Font(LVI.Font, FontStyle.Regular)
           Form1.Refresh()
         End If
