@@ -65,8 +65,12 @@ Public Class Core013DbTests
     <Fact>
     Sub SortCopyAndSqlText()
         Dim T = Orders()
+        T.Rows(2)("Name") = "Verdi"
         [Do].Sort(T, New ByAmount)
         Assert.Equal({2, 3, 1}, T.Rows.Cast(Of DataRow).Select(Function(x) CInt(x("Id"))))
+        ' The moved rows keep their states and original values.
+        Assert.Equal({DataRowState.Unchanged, DataRowState.Modified, DataRowState.Unchanged}, T.Rows.Cast(Of DataRow).Select(Function(x) x.RowState).ToArray)
+        Assert.Equal(DBNull.Value, T.Rows(1)("Name", DataRowVersion.Original))
         Assert.Equal("Rossi", T.Rows(2)("Name"))
 
         Dim Copy = T.Clone

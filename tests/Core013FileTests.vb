@@ -84,6 +84,9 @@ Public Class Core013FileTests
         Assert.False(Source.Exists)
         Assert.False(D("empty").Exists)
         Assert.False(D("empty").SyncDir(Target))
+        ' A target that can't be made (a file of that name stands there) is a failed sync.
+        D.File("blocked").Content = "a file"
+        Assert.False(Target.SyncDir(D("blocked")))
     End Sub
 
     <Fact>

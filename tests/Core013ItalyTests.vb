@@ -49,6 +49,9 @@ Public Class Core013ItalyTests
         Assert.False(New IBAN("IT61X0542811101000000123456").Validate)
         Assert.False(New IBAN("IT60Y0542811101000000123456").Validate)
         Assert.False(New IBAN("IT60X0542811101000000123457").Validate)
+        Dim Bban As New IBAN With {.BBAN = "X0542811101000000123456"}
+        Assert.Equal(("X", "05428", "11101", "000000123456"), (Bban.CIN, Bban.ABI, Bban.CAB, Bban.CC))
+        Assert.Equal("X0542811101000000123456", Bban.BBAN)
         Dim Any As New cc.Country.IBAN("DE89 3704 0044 0532 0130 00")
         Assert.True(Any.Validate)
         Assert.False(New cc.Country.IBAN("DE88370400440532013000").Validate)

@@ -25,6 +25,7 @@ Public Class Core013NumberTests
             Assert.Equal("0,50", cc.NorlaRix.Formats.Numbers.NumericFormat(0.5D))
             Assert.Equal(",", Number.DecimalSeparator)
             Assert.Equal(2, Number.GetNumOfDecsOf(1.25D))
+            Assert.Equal({3, 42}, {Number.GetIntegerOf(3.75D), Number.GetIntegerOf(42D)})
             Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
             Assert.Equal(1234.56D, Number.FromText("1234.56"))
             Assert.Equal("1,234.50", cc.[To].Text(1234.5D, 2))

@@ -101,6 +101,10 @@ Public Class Core013TextFileTests
         Again.FieldLenghts.AddRange({8, 4, 2, 8, 4})
         Assert.Equal(7, Again.Rows(1).Convert.IntegerField(1))
         Assert.Equal(&H9D8F8E80, Again.Rows(2).Convert.IntegerField(1))
+        ' A row added before the rows are read comes after the file's records.
+        Dim More As New TextFile(Name, TextFile.TextFileFormat.Random)
+        More.FieldLenghts.AddRange({8, 4, 2, 8, 4})
+        Assert.Equal(3, More.AddRow("").Index)
         Assert.Equal(New Date(2020, 1, 2), TextFile.Converter.CVDate(TextFile.Converter.MKDate(New Date(2020, 1, 2).ToOADate)))
     End Sub
 
@@ -141,6 +145,11 @@ Public Class Core013TextFileTests
         Assert.Equal(2, Back.Rows.Count)
         Assert.Equal("Bianchi-", Back.Rows.Item(1).Value("Name"))
         Assert.Equal(-7, Back.Rows.Item(1).Fields("amount").IntegerValue)
+        ' Saved before its rows are read, a table keeps its records.
+        Dim Unread As New cc.NorlaRix.Files.Random.Table(D.File("r.dat"))
+        Unread.Columns("").NewCol("Record", 18)
+        Assert.True(Unread.Save)
+        Assert.Equal("A1  Rossi   000042B2  Bianchi--00007", D.File("r.dat").Content)
     End Sub
 
     <Fact>

@@ -68,9 +68,10 @@ Namespace Country.Italy
 
 
         ''' <summary>
-        ''' Only a 27-character value starting with IT is split into parts; anything else is kept
-        ''' whole in CC. Each part goes through its setter, so one call writes back and raises
-        ''' Changed several times. The earlier of these happen with only some parts filled.
+        ''' Only a 27-character value starting with IT, or with the four spaces the BBAN setter puts
+        ''' before a BBAN, is split into parts; anything else is kept whole in CC. Each part goes
+        ''' through its setter, so one call writes back and raises Changed several times. The
+        ''' earlier of these happen with only some parts filled.
         ''' </summary>
         Public Sub FromString(ByVal Value As String)
 
@@ -84,7 +85,7 @@ Namespace Country.Italy
             End If
             Dim app As String = Value.ToUpper
 
-            If app.Length = 27 AndAlso app.StartsWith("IT") Then
+            If app.Length = 27 AndAlso (app.StartsWith("IT") OrElse app.StartsWith("    ")) Then
 
                 ' The parts are cut from the right: 12 for CC, 5 for CAB, 5 for ABI, 1 for CIN and
                 ' 2 for the check digits, leaving the 2-letter country code (2+2+1+5+5+12 = 27).
@@ -179,8 +180,9 @@ Namespace Country.Italy
                 End If
             End Get
             Set(ByVal Value As String)
-                ' The leading spaces stop the space removal and the IT match in FromString. The
-                ' whole value therefore ends up, trimmed, in CC, with every other part empty.
+                ' The four leading spaces stand for the country code and check digits and stop the
+                ' space removal in FromString, so a 23-character BBAN is split into CIN, ABI, CAB and
+                ' CC, with the country code and check digits left empty.
                 FromString("    " & Value)
             End Set
         End Property

@@ -737,11 +737,18 @@ Public Class [Do]
                 Dim cmp As Integer = Comparer.Compare(rows.Item(i - 1), rows.Item(i))
                 If cmp = 1 Then
                     Dim newrow As DataRow = rows.Item(i)
-                    ' Removing a row drops its values, so they are put back before it is inserted.
+                    ' Removing a row drops its values and its state, so both are put back: an
+                    ' unchanged row is accepted again, and a modified one gets its original values
+                    ' accepted before its current values are set anew.
+                    Dim State As DataRowState = newrow.RowState
                     Dim Values As Object() = newrow.ItemArray
+                    Dim Originals As Object() = Nothing
+                    If State = DataRowState.Modified Then Originals = dt.Columns.Cast(Of DataColumn).Select(Function(c) newrow(c, DataRowVersion.Original)).ToArray
                     rows.RemoveAt(i)
-                    newrow.ItemArray = Values
+                    newrow.ItemArray = If(Originals, Values)
                     rows.InsertAt(newrow, i - 1)
+                    If State <> DataRowState.Added Then newrow.AcceptChanges()
+                    If Originals IsNot Nothing Then newrow.ItemArray = Values
                     swapped = True
                 End If
             Next

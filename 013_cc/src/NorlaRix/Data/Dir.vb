@@ -589,6 +589,9 @@ Namespace NorlaRix.Data
                             End If
                         End With
                     Next
+                Else
+                    ' A target folder that cannot be created is a failed sync.
+                    Return False
                 End If
 
             Else

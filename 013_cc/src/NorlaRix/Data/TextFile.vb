@@ -123,6 +123,8 @@ Public Class TextFile
 
 #Region " Rows() "
   Public Function AddRow(ByVal Data As String) As TextFileRow
+    ' The rows are loaded first, as loading counts mRecords anew.
+    Me.Rows()
     mRecords += 1
     AddRow = New TextFileRow(Me, Data, mRecords - 1)
     Me.Rows.Add(AddRow)

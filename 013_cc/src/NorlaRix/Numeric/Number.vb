@@ -153,7 +153,7 @@ Namespace NorlaRix.Numeric
             Dim ValueText As String = Value.ToString
             Dim I As Integer = ValueText.IndexOf(DecimalSeparator)
             Dim Result As Integer
-            If I > 0 Then Result = Val(ValueText.Substring(0, I))
+            If I > 0 Then Result = Val(ValueText.Substring(0, I)) Else Result = Val(ValueText)
             Return Result
         End Function
 
@@ -510,6 +510,14 @@ Namespace NorlaRix.Numeric
         End Function
 
         Public Function Compile(ByVal Code As String, ByVal RaiseException As Boolean) As Boolean
+
+            ' The text is compiled and run, so only an arithmetic expression is taken: numbers,
+            ' names such as Sqrt, operators and parentheses on one line. Without quotes, line
+            ' breaks, colons or a dot outside a number nothing but the Math functions can be reached.
+            If Not System.Text.RegularExpressions.Regex.IsMatch(Code & "", "^([A-Za-z0-9_ \t+\-*/\\^(),<>=&]|\.(?=[0-9]))*$") Then
+                If RaiseException Then Throw New Exception("Error Compiling Expression: not an arithmetic expression")
+                Return False
+            End If
 
             comp = Nothing
 

@@ -178,13 +178,13 @@ Namespace NorlaRix.Files.Random
             End If
             Dim Buffer As String
             Buffer = String.Empty
-            ' The file is deleted before Me.Rows is enumerated, so the rows must already be
-            ' loaded. The progress setup above loads them only when a progression exists.
+            ' The rows are read from the file, so they are loaded before it is deleted.
+            Dim AllRows As IRows = Me.Rows
             File.Delete()
             ' Reset so the result reports only errors from this save.
             File.LastErr = ""
             Dim Row As IRow
-            For Each Row In Me.Rows
+            For Each Row In AllRows
                 ' On cancel, the buffered rows are still written, leaving a shorter file, and the
                 ' result can still be True.
                 If Not mProgression Is Nothing AndAlso Not mProgression.DoState Then Exit For
