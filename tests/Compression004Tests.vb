@@ -150,6 +150,19 @@ Public Class Compression004Tests
         Assert.Equal("bravo", Whole.File("b.log", Root("out")).Content)
     End Sub
 
+    ''' <summary>An entry takes a new name; an empty file is stored as it is with EncryptContent, and kept.</summary>
+    <Fact>
+    Sub ZipFileAddsUnderANewNameAndKeepsAnEmptySource()
+        Dim Src = Sources("zipname")
+        IOFile.WriteAllText(Disk(Src) & "/empty.txt", "")
+        Dim Z As New ZipFile(Src.Parent.FileDir & "a.zip")
+        Assert.True(Z.Add(Src.File("a.txt"), "renamed.txt"))
+        Z.CryptKey = "key" : Z.EncryptContent = True
+        Assert.True(Z.Add(Src.File("empty.txt")))
+        Assert.True(IOFile.Exists(Disk(Src) & "/empty.txt"))
+        Assert.Equal({"empty.txt", "renamed.txt"}, Z.FileNames.OrderBy(Function(n) n))
+    End Sub
+
     ''' <summary>The date goes into the name as the German program writes it, and is read back.</summary>
     <Fact>
     Sub ZipFileNameCarriesTheDate()

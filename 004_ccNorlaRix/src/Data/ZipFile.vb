@@ -25,13 +25,15 @@ Namespace Data
                 If IsNothing(File) Then Return False
                 If Not File.Exists Then Return False
                 ' The archive receives an encrypted ".Cry" copy made beside the source. The copy
-                ' is deleted once it is stored.
+                ' is deleted once it is stored. An empty file is stored as it is and kept.
+                Dim Source As File = File
                 If IsCrypted AndAlso EncryptContent Then File = EncryptFile(File)
 
                 Dim LongName As String = File.LongName
                 Dim DiskFile As New Xceed.FileSystem.DiskFile(LongName)
+                Dim Zipped As AbstractFile
                 If Not IncludePath Then
-                    DiskFile.CopyTo(ZipEvents, "Compressing", ZipArchiv(True), True)
+                    Zipped = DiskFile.CopyTo(ZipEvents, "Compressing", ZipArchiv(True), True)
                 Else
                     Dim RootPath As String = System.IO.Path.GetPathRoot(LongName)
                     Dim DirPath As String = System.IO.Path.GetDirectoryName(LongName)
@@ -43,12 +45,12 @@ Namespace Data
                     If DirPath = String.Empty Then DirPath = "\"
 
                     Dim Folder As ZippedFolder = ZipArchiv(False).GetFolder(DirPath)
-                    DiskFile.CopyTo(ZipEvents, "Compressing", Folder, True)
+                    Zipped = DiskFile.CopyTo(ZipEvents, "Compressing", Folder, True)
                 End If
                 ' Cleared after success so the next Add may retry again.
                 OnSecondTurn = False
-                If NewName > "" Then ZipArchiv(False).GetFile(File.LongName).Name = NewName
-                If IsCrypted AndAlso EncryptContent Then File.Delete()
+                If NewName > "" Then Zipped.Name = NewName
+                If File IsNot Source Then File.Delete()
                 Return True
             Catch ex As Exception
                 ' Retry once with a copy, so a file another process holds open can still be added.
