@@ -103,6 +103,8 @@ Public Class Backup008Tests
     <Fact>
     Sub DirectBackup_CopiesTheFilteredFilesOnce_IntoTheDatedFolder()
         Dim Box = TaskBox(Path.Combine(Root, "dest", "[date]"), False)
+        ' An exclude list as a text box leaves it, ending with a line break
+        Box.Box("BackupDirs").Box("Dir1").Value("ExcludeDirs") = "unused" & vbCrLf
         Dim Copied As New List(Of String)
         AddHandler Master.BackupMaster.FileAdded, Sub(s, e) Copied.Add(CType(e.File, DataPath).Name)
 

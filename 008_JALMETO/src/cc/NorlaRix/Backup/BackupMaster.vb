@@ -1021,7 +1021,8 @@ Work:
 					Dim Name1 As String
 					Dim Name2 As String
 					' Entries containing a backslash are prefixes of the full path; others are
-					' prefixes of the folder name, so "tmp" also excludes "tmpfiles".
+					' prefixes of the folder name, so "tmp" also excludes "tmpfiles". An empty entry
+					' excludes nothing.
 					If ExcludeDir > "" AndAlso ExcludeDir.IndexOf("\") >= 0 Then
 						Name1 = Dir.LongName
 						Name2 = ExcludeDir
@@ -1029,7 +1030,7 @@ Work:
 						Name1 = Dir.Name
 						Name2 = ExcludeDir
 					End If
-					If Name1.StartsWith(Name2, StringComparison.OrdinalIgnoreCase) Then
+					If Name2 > "" AndAlso Name1.StartsWith(Name2, StringComparison.OrdinalIgnoreCase) Then
 						Return False
 					End If
 				Next
