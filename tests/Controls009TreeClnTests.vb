@@ -161,6 +161,7 @@ Public Class Controls009TreeClnTests
         Assert.Equal("Anna", Name.Text)
         Assert.False(Master.CanUnDo)
         Master.ReDo()
+        Assert.Equal("Berta", Name.Text)
         Assert.True(Master.CanUnDo)
 
         Name.Visit("Carla")

@@ -99,6 +99,7 @@ Namespace UnDo
                 If Owners.ContainsKey(Owner) Then
                     Dim OldInfo As IUnDoInfo = Owners(Owner)
                     If OldInfo.IsChanged(Value.Value) Then
+                        AfterInfos(OldInfo) = Value
                         AddUnDo(OldInfo)
                     End If
                     Owners.Remove(Owner)
@@ -157,6 +158,7 @@ Namespace UnDo
             UnDoList.Clear()
             ReDoList.Clear()
             Owners.Clear()
+            AfterInfos.Clear()
             If HasUnDo Then RaiseEvent UnDoChanged(Me, New UnDoEventArgs(Me))
         End Sub
 
@@ -181,9 +183,9 @@ Namespace UnDo
             Dim Item As IUnDoInfo = ReDoList.Item(0)
             ReDoList.Remove(Item)
             Insert(UnDoList, Item)
-            ' ReDo calls the same Owner.UnDo method as UnDo, passing the item that was just moved
-            ' back onto the undo list.
-            Item.Owner.UnDo(Item)
+            ' ReDo calls the same Owner.UnDo method as UnDo, passing the value the edit left, which
+            ' SetAfter recorded. An entry added by AddUnDo alone has none and passes its own value.
+            Item.Owner.UnDo(If(AfterInfos.ContainsKey(Item), AfterInfos(Item), Item))
             RaiseEvent UnDoChanged(Me, New UnDoEventArgs(Me))
             OnUnDo = False
         End Sub
@@ -242,6 +244,10 @@ Namespace UnDo
         Private UnDoList As UnDoInfoList
         Private ReDoList As UnDoInfoList
         Private Owners As OwnerList
+        ''' <summary>
+        ''' The after-info of each edit recorded through SetAfter, keyed by its before-info.
+        ''' </summary>
+        Private AfterInfos As New Dictionary(Of IUnDoInfo, IUnDoInfo)
         Public Event UnDoChanged(sender As Object, e As UnDoEventArgs)
 
     End Class
