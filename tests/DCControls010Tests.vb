@@ -620,10 +620,21 @@ Public Class DCControls010Tests
         Assert.True(Two.Top > One.ManagedControl.Bottom)
         Two.Expand()
         Assert.False(One.IsExpanded)
+        ' A change that a handler cancels leaves the item as it is shown; a later one goes ahead.
+        Dim Refuse = True
+        AddHandler One.BeforeExpandChange, Sub(s, e) e.Cancel = Refuse
+        One.bExpand.Checked = True
+        Assert.False(One.IsExpanded OrElse One.bExpand.Checked OrElse One.ManagedControl.Visible)
+        Refuse = False
+        One.Expand()
+        Assert.True(One.ManagedControl.Visible)
         Assert.Same(Two, Panel.FoldingPanelItems("txTwo"))
         Assert.True(Panel.FoldingPanelItems.RemovePanel(One))
         Assert.Single(Panel.FoldingPanelItems)
         Assert.Equal(0, Two.Top)
+        ' A list on another host also takes panels with an editor.
+        Dim Items As New FoldingPanelItems(Panel.Context, New System.Windows.Forms.Panel)
+        Assert.Same(Items.AddPanel("Three", New TextBox With {.Name = "txThree"}), Items("txThree"))
         Host.Close()
     End Sub
 
@@ -644,6 +655,7 @@ Public Class DCControls010Tests
         Editor.DoItemClick(Tiles().First(Function(t) t.TreeItem.Text = "alpha"))
         Assert.Equal(1, Editor.SelectedLevel)
         Assert.Equal({"deep"}, Tiles().Select(Function(t) t.TreeItem.Text).ToArray)
+        Assert.Equal("alpha", Editor.PathNavigator.Items.OfType(Of Metro.MetroStepItem).Last.TreeItem.Text)
         Threading.Thread.Sleep(550)
         Editor.DoItemClick(Tiles().Single)
         Assert.Equal("deep", Editor.SelectedItem.TreeItem.Text)

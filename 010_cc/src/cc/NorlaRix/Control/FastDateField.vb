@@ -467,11 +467,10 @@ Namespace cc.NorlaRix.Control
                     If IsDate(DateStr) Then 'ignore NAN values
                         Dim DateVal As Date = DateValue(DateStr)
                         ' Both MinDate/MaxDate and MinAllowedDate/MaxAllowedDate apply, compared
-                        ' by date only. MaxAllowedDate has no unset case here, so it must hold a
-                        ' real upper date for any entry to pass. Out-of-range text stays in the
-                        ' box and Enter is swallowed.
+                        ' by date only. A MaxAllowedDate left at Date.MinValue counts as unset, as
+                        ' in FormatValue. Out-of-range text stays in the box and Enter is swallowed.
                         If Parts.Length = 3 AndAlso Not (DateVal >= MinDate.Date AndAlso DateVal <= MaxDate.Date _
-                         AndAlso DateVal >= MinAllowedDate.Date AndAlso DateVal <= MaxAllowedDate.Date) Then
+                         AndAlso DateVal >= MinAllowedDate.Date AndAlso (MaxAllowedDate.Equals(Date.MinValue) OrElse DateVal <= MaxAllowedDate.Date)) Then
                             ' Do not allow enter press when dates are out of bounds else NULL value gets assigned to Field.Value
                             e.Handled = True
                             If args.IsEnterPressed Then TextBox1.SelectionStart = TextBox1.Text.Length

@@ -187,13 +187,14 @@ Public Class FoldingPanelItem
         ' ManagedControl can all call this without repeating the work.
         If mShownExpanded = IsExpanded Then Return
         If onExpand Then Return
-        mShownExpanded = IsExpanded
         Dim CurrentValue As Boolean = mShownExpanded
+        mShownExpanded = IsExpanded
         Dim E As New FoldingPanelItemBeforeEventArgs(Me)
-        ' Raised before any visual change, so a handler setting Cancel leaves the image, toggle
-        ' and editor untouched. A handler that throws is only reported and does not cancel.
+        ' Raised before any visual change, so a handler setting Cancel leaves the image and editor
+        ' untouched, and IsExpanded and the toggle go back to the shown state. A handler that
+        ' throws is only reported and does not cancel.
         DoBeforeExpandChange(E)
-        If E.Cancel Then Me.mShownExpanded = CurrentValue : Return
+        If E.Cancel Then Me.mShownExpanded = CurrentValue : mIsExpanded = CurrentValue : bExpand.Checked = CurrentValue : Return
         ' While set, the bExpand.Checked change below re-enters bExpand_CheckedChanged, and that
         ' call returns here at once.
         onExpand = True

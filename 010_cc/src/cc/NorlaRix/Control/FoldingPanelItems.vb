@@ -172,7 +172,7 @@ Public Class FoldingPanelItems
             AddPanel(_panelItem, DisplayIndex)
             DoAfterAddPanelItem(_beforeArgs)
             ' Only reached when the add was not cancelled.
-            Me.FoldingPanel.AddChangeControl(Control)
+            Context.FoldingPanel.AddChangeControl(Control)
         End If
         Return _panelItem
     End Function
@@ -222,7 +222,7 @@ Public Class FoldingPanelItems
         End If
         SetNewLocations(Panel)
         If Panel.HasManagedControl Then
-            Me.FoldingPanel.AddChangeControl(Panel.ManagedControl)
+            Context.FoldingPanel.AddChangeControl(Panel.ManagedControl)
         End If
     End Sub
 

@@ -143,6 +143,7 @@ Public Class MetroStepItem
 
 	Public Sub New(Editor As MetroPathNavigator, TreeItem As Build.ITreeItem, Level As Integer)
 		Me.Editor = Editor
+		mTreeItem = TreeItem
 		If TreeItem IsNot Nothing Then
 			Text = TreeItem.Text
 		Else
