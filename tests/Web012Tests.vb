@@ -187,6 +187,16 @@ Public Class Web012Tests
         C.IsDeleteOnServerWhenSync = True
         Assert.True(C.SyncDir(Area, New cc.NorlaRix.Data.Dir(Up), False))
         Assert.Equal({"c.txt"}, Names(C.GetContent(Area, "*.*")))
+
+        ' Fetching with cleaning: a file fetched in parts that can't be put in place (a folder of its
+        ' name stands there) keeps the server's files.
+        NewFile(Up, "d.txt", 3000)
+        Assert.True(C.SyncDir(Area, New cc.NorlaRix.Data.Dir(Up), False))
+        C.PartialFileKBLen = 1
+        Dim Blocked = NewTempDir("web012blocked")
+        Directory.CreateDirectory(Path.Combine(Blocked, "d.txt"))
+        C.SyncDir(Area, New cc.NorlaRix.Data.Dir(Blocked), True, False, True, False)
+        Assert.Equal({"c.txt", "d.txt"}, Names(C.GetContent(Area, "*.*")))
     End Sub
 
     ''' <summary>Puts files of the given lengths into the service's update folder (BinService).</summary>

@@ -329,6 +329,7 @@ Public Class TcpClient
         Me.IsQuitting = True
         Me.IsQuit = True
         WatchTimer = Nothing
+        If StartTimer IsNot Nothing Then StartTimer.Stop()
         Log("TcpClient stopped")
         If Me.BGWork IsNot Nothing Then
             Me.BGWork.Quit()

@@ -883,6 +883,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                             RaiseEvent AfterFileTransfer(Me, Args)
                         Else
                             Args.Ex = New System.Exception("Error getting file from server")
+                            GetSyncDir.HasBreak = True
                         End If
                     End If
                 End If
@@ -893,6 +894,9 @@ Public Class WebClient(Of WebFileId, WebFile)
                 GetSyncDir.HasBreak = True
                 Return GetSyncDir
             End If
+        Else
+            ' No listing or no client folder: nothing was fetched, so the server folder is kept.
+            GetSyncDir.HasBreak = True
         End If
 
         Log("HasUpdate", GetSyncDir.HasUpdate.ToString)
@@ -1049,6 +1053,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 Dim FilCount As Integer
                 For Each DC0File As Object In WebFileIds
                     Dim WebFileExists As Boolean = False
+                    If Not IsInsideDir(DCUpdateDir.FileDir, DC0File.Id.ToString) Then Continue For
                     Dim UpFile As Data.File = DCUpdateDir.File(DC0File.Id.ToString)
                     If Not UpFile.Exists Then
                         Dim BinFile = BinaryDCDir.File(DC0File.Id.ToString)
@@ -1118,6 +1123,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 Dim FilCount As Integer
                 For Each DesignFile As Object In WebFileIds
                     Step1 = 6
+                    If Not IsInsideDir(DesignUpdateDir.FileDir, DesignFile.Id.ToString) Then Continue For
                     Dim UpFile As Data.File = DesignUpdateDir.File(DesignFile.Id.ToString)
                     Step1 = 7
                     If Not UpFile.Exists AndAlso Not DesignMainDir Is Nothing Then
@@ -1183,6 +1189,7 @@ Public Class WebClient(Of WebFileId, WebFile)
                 Dim TotalBytes As Integer
                 Dim FilCount As Integer
                 For Each DesignFile As Object In WebFileIds
+                    If Not IsInsideDir(DCDesignUpdateDir.FileDir, DesignFile.Id.ToString) Then Continue For
                     Dim UpFile As Data.File = DCDesignUpdateDir.File(DesignFile.Id.ToString)
                     If Not UpFile.Exists Then
                         Dim MainFile = DCDesignMainDir.File(DesignFile.Id.ToString)
