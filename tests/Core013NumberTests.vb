@@ -23,6 +23,7 @@ Public Class Core013NumberTests
             Assert.Equal("", cc.[To].Text(0D, 2))
             Assert.Equal("2.000,20", cc.NorlaRix.Formats.Numbers.NumericFormat(2000.2D))
             Assert.Equal("0,50", cc.NorlaRix.Formats.Numbers.NumericFormat(0.5D))
+            Assert.Equal("2000", cc.NorlaRix.Formats.Numbers.NumericFormat(2000D, 0, True, False))
             Assert.Equal(",", Number.DecimalSeparator)
             Assert.Equal(2, Number.GetNumOfDecsOf(1.25D))
             Assert.Equal({3, 42}, {Number.GetIntegerOf(3.75D), Number.GetIntegerOf(42D)})

@@ -144,7 +144,7 @@ Public Class Core013ScreensTests
         Dim Name = "NrxScreens" & Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim TextFile = Path.Combine(BinDir, Name & ".Texts")
         Try
-            Dim Writer As New TextConsumer(Name)
+            Dim Writer As New TextConsumer(Name) With {.DefaultLanguage = "DE"}
             Writer.Provider.Language(Name, "Main", "DE").Add(TextUsages.Label, "Title", "Titel")
             Writer.Provider.Language(Name, "Main", "EN").Add(TextUsages.Label, "Title", "Title")
             Writer.Provider.Save()
@@ -194,6 +194,7 @@ Public Class Core013ScreensTests
                            End Sub)
             End Using
             WithLanguage(World.LanguageIds.German, Sub() Assert.Equal("Titel", ReadTitle(Name)))
+            Assert.Equal("DE", New TextConsumer(Name).Provider.DefaultLanguage)
         Finally
             System.IO.File.Delete(TextFile)
         End Try

@@ -67,6 +67,10 @@ Public Class Core013TextFileTests
         Back.FieldLenghts.AddRange({6, 10, 5})
         Assert.Equal({"A1    ", "Bolzano-Bo", "42   "}, Back.Rows(0).Fields)
         Assert.Equal(42, Back.Rows(0).IntegerField(2))
+        ' An empty CSV field reads as no number and no flag.
+        Dim Csv As New TextFile(D.File("fields.csv").LongName, TextFile.TextFileFormat.CSV) With {.FieldSeparator = ";"}
+        Dim CsvRow = Csv.AddRow("x;")
+        Assert.Equal((0.0, False), (CsvRow.DecimalField(1), CsvRow.BooleanField(2)))
     End Sub
 
     <Fact>
@@ -105,6 +109,10 @@ Public Class Core013TextFileTests
         Dim More As New TextFile(Name, TextFile.TextFileFormat.Random)
         More.FieldLenghts.AddRange({8, 4, 2, 8, 4})
         Assert.Equal(3, More.AddRow("").Index)
+        ' A record saved before the rows are read goes back in its place.
+        Dim Unread As New TextFile(Name, TextFile.TextFileFormat.Random)
+        Unread.FieldLenghts.AddRange({8, 4, 2, 8, 4})
+        Assert.True(Unread.Save(0))
         Assert.Equal(New Date(2020, 1, 2), TextFile.Converter.CVDate(TextFile.Converter.MKDate(New Date(2020, 1, 2).ToOADate)))
     End Sub
 
@@ -150,6 +158,16 @@ Public Class Core013TextFileTests
         Unread.Columns("").NewCol("Record", 18)
         Assert.True(Unread.Save)
         Assert.Equal("A1  Rossi   000042B2  Bianchi--00007", D.File("r.dat").Content)
+        ' A save that the user breaks off reports it.
+        AddHandler Back.Progression.ProgressState, Sub(s, e) e.IsBreak = True
+        Assert.False(Back.Save)
+        ' A record length error is reported on every read.
+        D.File("bad.dat").Add("A1  Rossi   000042XYZ")
+        Dim Bad As New cc.NorlaRix.Files.Random.Table(D.File("bad.dat"))
+        Bad.Columns("").NewCol("Record", 18)
+        For i = 1 To 2
+            Assert.Equal("Random file record length error on row 1", Assert.Throws(Of Exception)(Function() Bad.Rows).Message)
+        Next
     End Sub
 
     <Fact>

@@ -31,6 +31,7 @@ Public Class Core013TimeTests
         Dim Last As New Week(New Date(2024, 12, 31))
         Assert.Equal((2024, 53), (Last.YearNum, Last.Value))
         Assert.Equal(New Date(2024, 12, 30), Last.FirstDate)
+        Assert.Equal((53, 52), (New TimeYear(2020).LastWeek.Value, New TimeYear(2021).LastWeek.Value))
         Assert.Equal(7, W.Days.Count)
     End Sub
 
@@ -64,6 +65,9 @@ Public Class Core013TimeTests
         Assert.False(S.Contains(New Quarter(New Date(2024, 1, 1))))
         Assert.Equal(2, New DateSpan(New Date(2024, 3, 1), New Date(2024, 3, 3)).Days)
         Assert.True(New DateSpan(New Date(2024, 3, 1), New Date(2024, 3, 3)) = New DateSpan(New Date(2024, 3, 1), New Date(2024, 3, 3)))
+        S.FirstYear = 2022
+        S.LastYear = 2025
+        Assert.Equal((New Date(2022, 1, 1), New Date(2025, 12, 31)), (S.FirstDate, S.LastDate))
     End Sub
 
     <Fact>

@@ -43,9 +43,10 @@ Namespace NorlaRix.Data
         Sub DeleteTempFiles()
             Dim TempDir As Dir
 
-            ' Covers both "x.tmp" and names with ".tmp." inside, such as "x.tmp.1".
+            ' Covers both "x.tmp" and names with ".tmp." inside, such as "x.tmp.1". Windows' "*.tmp"
+            ' also matches longer extensions such as ".tmpl", so the name's end is checked.
             For Each File As File In Files("*.tmp")
-                File.Delete()
+                If File.LongName.EndsWith(".tmp", StringComparison.OrdinalIgnoreCase) Then File.Delete()
             Next
 
             For Each File As File In Files("*.tmp.*")

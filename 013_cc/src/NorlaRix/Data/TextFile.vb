@@ -254,6 +254,8 @@ Public Class TextFile
   End Function
   Public Function Save(ByVal RandomRowIndex As Int32) As Boolean
     Dim s As String
+    ' The rows are loaded first, as loading opens and closes the file itself.
+    Me.Rows()
     If Me.Open(OpenMode.Append, OpenAccess.Write, OpenShare.Shared) Then
       s = Rows.Item(RandomRowIndex).Data
       s = s.PadRight(Me.RecordLen).Substring(0, Me.RecordLen)
@@ -415,7 +417,7 @@ Public Class TextFile
       Get
         ' Val only accepts "." as decimal point, so the current culture's separator is swapped
         ' first: "3,5" in a comma culture reads as 3.5.
-        Return Val(Field(FieldIndex).Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
+        Return Val(Field(FieldIndex, String.Empty).Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, "."))
       End Get
       Set(ByVal Value As Double)
         Field(FieldIndex) = Value.ToString.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
@@ -423,7 +425,7 @@ Public Class TextFile
     End Property
     Public Property BooleanField(ByVal FieldIndex As Short) As Boolean
       Get
-        Dim s As String = Field(FieldIndex)
+        Dim s As String = Field(FieldIndex, String.Empty)
         If Val(s) <> 0 Then
           Return True
         ElseIf s.ToLower = "true" OrElse s.ToLower = "yes" OrElse s.ToLower = "ja" OrElse s.ToLower = "wahr" OrElse s.ToLower = "vero" Then

@@ -44,14 +44,12 @@ Public Class Numbers
             Else
                 Pattern &= DecimalsPattern
             End If
-            ' Grouping is dropped only inside this branch, so with Decimals 0 the Separator flag
-            ' has no effect.
-            If Separator = False Then Pattern = Pattern.Replace(",", "")
             If Value < 1 Then
                 ' Makes 0.5 show as 0.50 instead of .50. Negative values also take this path.
                 Pattern = Pattern.Replace("#.", "0.")
             End If
         End If
+        If Separator = False Then Pattern = Pattern.Replace(",", "")
 
         Return Format(Value, Pattern)
     End Function

@@ -46,7 +46,7 @@ Namespace NorlaRix.Time
                 End If
             End Get
             Set(ByVal Value As Integer)
-                FirstTimeYear.Value = Value
+                FirstDay = New TimeYear(Value).FirstDay
             End Set
         End Property
         Public Property LastYear() As Integer
@@ -56,7 +56,7 @@ Namespace NorlaRix.Time
                 End If
             End Get
             Set(ByVal Value As Integer)
-                LastTimeYear.Value = Value
+                LastDay = New TimeYear(Value).LastDay
             End Set
         End Property
 
@@ -1058,7 +1058,7 @@ Namespace NorlaRix.Time
                 Dim D = Dates.FirstFourDayWeekMonday(Value + 1).AddDays(-7)
                 If mLastWeek Is Nothing Then mLastWeek = New Week
                 mLastWeek.Year = Me
-                mLastWeek.Value = 1
+                mLastWeek.Value = Week.Of(D)
                 LastWeek = mLastWeek
             End Get
         End Property

@@ -111,9 +111,11 @@ Namespace NorlaRix.Files.Random
                                     End Try
                                 Next
                             Catch ex As Exception
-                                ' mRows is already assigned, so a later call returns the rows read
-                                ' before the error.
-                                Throw New Exception("Random file record length error on row " & CStr(mRows.Count))
+                                ' The rows read before the error are dropped, so a later call reads
+                                ' the file again.
+                                Dim RowCount As Integer = mRows.Count
+                                mRows = Nothing
+                                Throw New Exception("Random file record length error on row " & CStr(RowCount))
                             End Try
                             If Not mProgression Is Nothing Then
                                 mProgression.Quit()
@@ -186,8 +188,8 @@ Namespace NorlaRix.Files.Random
             Dim Row As IRow
             For Each Row In AllRows
                 ' On cancel, the buffered rows are still written, leaving a shorter file, and the
-                ' result can still be True.
-                If Not mProgression Is Nothing AndAlso Not mProgression.DoState Then Exit For
+                ' result is False.
+                If Not mProgression Is Nothing AndAlso Not mProgression.DoState Then File.LastErr = "Cancelled" : Exit For
                 Buffer = Buffer & Row.Data
                 I += 1
                 ' Appends in batches of 100 rows so the concatenated buffer stays small.

@@ -48,8 +48,8 @@ Public Class TextConsumer
                     mAssemblyName = System.Reflection.Assembly.GetCallingAssembly.GetName.Name
                 End If
                 ' DefaultLanguage is read only here. Changing the field after the provider exists
-                ' has no effect on it.
-                mProvider = New TextProvider(mAssemblyName, True, DefaultLanguage)
+                ' has no effect on it; left empty, the file's default language stays.
+                mProvider = If(DefaultLanguage > "", New TextProvider(mAssemblyName, True, DefaultLanguage), New TextProvider(mAssemblyName, True))
                 mProvider.AccessComponentFile = True
             End If
             Return mProvider
