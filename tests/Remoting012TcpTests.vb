@@ -298,6 +298,8 @@ Public Class Remoting012TcpTests
             Bar.Fill()
             Bar.SetData(Anna)
             Assert.Equal(TcpClientStates.BCConnected, Bar.State)
+            Anna.IsStopped = False
+            Assert.Equal(TcpClientStates.BCConnected, Bar.State)
             Anna.Stop()
             Assert.Equal(TcpClientStates.Stop, Bar.State)
             Assert.Equal(TcpClient.TcpStateText(TcpClientStates.Stop), Bar.lbText.Text)

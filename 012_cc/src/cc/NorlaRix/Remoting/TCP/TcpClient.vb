@@ -200,11 +200,11 @@ Public Class TcpClient
             Return Me.mIsStopped
         End Get
         Set(ByVal Value As Boolean)
-            ' The assigned value is not read: a stopped client calls ReStart, otherwise Stop is
-            ' called.
-            If Me.mIsStopped Then
+            ' False restarts a stopped client, True stops a running one; the state it already has
+            ' changes nothing.
+            If Me.mIsStopped AndAlso Not Value Then
                 Me.ReStart()
-            Else
+            ElseIf Not Me.mIsStopped AndAlso Value Then
                 Me.Stop()
             End If
         End Set
