@@ -68,6 +68,12 @@ Public Class DCControls010Tests
         F.txDate.TextBox.Text = ""
         Assert.True(F.OK_Button.Enabled)
         Assert.Equal(Date.MinValue, F.GetData())
+        ' An hour and Enter in a long time field complete to hour, minutes and seconds.
+        Dim Hour = (Now.Hour + 1) Mod 24
+        F.txDate.Format = DevComponents.Editors.eDateTimePickerFormat.LongTime
+        F.txDate.TextBox.Text = CStr(Hour)
+        GetType(System.Windows.Forms.Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.txDate.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
+        Assert.Equal(Hour.ToString("00") & ":00:00", F.txDate.TextBox.Text)
         F.Close()
     End Sub
 
@@ -635,6 +641,19 @@ Public Class DCControls010Tests
         ' A list on another host also takes panels with an editor.
         Dim Items As New FoldingPanelItems(Panel.Context, New System.Windows.Forms.Panel)
         Assert.Same(Items.AddPanel("Three", New TextBox With {.Name = "txThree"}), Items("txThree"))
+        ' New panels go below the one before and keep a preferred width; one without an editor
+        ' can be expanded and moved; an item filled with its editor takes the panels' colour.
+        Items.PreferedWidht = 150
+        Dim Four = Items.AddPanel("Four", "Four")
+        Dim Five = Items.AddPanel("Five", "Five")
+        Assert.Equal(Four.GetBottom + Items.HostedControlDistance, Five.Top)
+        Five.Expand()
+        Five.Top += 5
+        Assert.Equal(150, Five.Width)
+        Panel.PanelBackColor = Drawing.Color.Khaki
+        Dim Six As New FoldingPanelItem
+        Six.Fill(Panel.Context, "Six", New TextBox)
+        Assert.Equal(Drawing.Color.Khaki, Six.lbText.BackColor)
         Host.Close()
     End Sub
 
@@ -676,6 +695,8 @@ Public Class DCControls010Tests
         Host.Show()
         Editor.Fill()
         Editor.SetData(Table)
+        Editor.MetroGrid1.SelectedDataRow = Table.Rows(0)
+        Assert.Equal(("Rome", "MetroGrid1"), (Editor.MetroGrid1.SelectedDataRow("City").ToString, Editor.MetroGrid1.Name))
         Editor.SelectedValue = "b"
         Assert.Equal("Milan", Editor.MetroGrid1.SelectedDataRow("City"))
         Dim Deleted As DataRow = Nothing, NewAsked As Boolean

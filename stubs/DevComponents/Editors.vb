@@ -408,14 +408,14 @@ Namespace DevComponents.Editors.DateTimeAdv
             End Set
         End Property
 
-        ''' <summary>The date; Date.MinValue is the empty value.</summary>
+        ''' <summary>The date; Date.MinValue is the empty value. A time alone keeps its time on MinDate.</summary>
         Public Property Value As Date
             Get
                 Return mValue
             End Get
             Set(ByVal value As Date)
                 If value <> Date.MinValue Then
-                    If value < MinDate Then value = MinDate
+                    If value < MinDate Then value = MinDate.Date.Add(value.TimeOfDay)
                     If value > MaxDate Then value = MaxDate
                 End If
                 Dim Changed As Boolean = value <> mValue

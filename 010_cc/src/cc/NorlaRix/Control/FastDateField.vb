@@ -357,7 +357,7 @@ Namespace cc.NorlaRix.Control
                             ' hour.
                             If Val(Parts(0)) = Now.Hour Then DateStr = DateStr & Now.ToString("mm") Else DateStr = DateStr & "00"
                             If Format = DevComponents.Editors.eDateTimePickerFormat.LongTime Then DateStr = DateStr _
-                             & mTimeSeparator & NowDate.Year
+                             & mTimeSeparator & "00"
                         Case 2
                             ' An hour with a trailing separator, such as "9:", is padded to "09:"
                             ' before minutes are added; "9:5" becomes "09:05".
@@ -370,7 +370,7 @@ Namespace cc.NorlaRix.Control
                             Else : DateStr = Parts(0).PadLeft(2, "0") & mTimeSeparator & Parts(1).PadLeft(2, "0")
                             End If
                             If Format = DevComponents.Editors.eDateTimePickerFormat.LongTime Then DateStr = DateStr _
-                             & mTimeSeparator & NowDate.Year
+                             & mTimeSeparator & "00"
                         Case 3
                             DateStr = Parts(0) & mTimeSeparator & Parts(1) & mTimeSeparator & Parts(2)
                     End Select

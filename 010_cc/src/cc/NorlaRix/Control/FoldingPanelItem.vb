@@ -32,7 +32,7 @@ Public Class FoldingPanelItem
         Me.Context = Context
         Me.LabelText = LabelText
         Me.ManagedControl = ManagedControl
-        If Not PanelBackColor.IsEmpty Then lbText.BackColor = mPanelBackColor
+        If Not PanelBackColor.IsEmpty Then lbText.BackColor = PanelBackColor
         IsFilled = True
     End Sub
     Public Sub Quit()
@@ -374,7 +374,7 @@ Public Class FoldingPanelItem
         ' When expanded, GetBottom returns the editor's own bottom, so this test holds for any
         ' editor of non-negative height and the editor is always pushed to the header bottom plus
         ' PanelDistance.
-        If IsExpanded AndAlso mManagedControl.Top < GetBottom() + Context.FoldingPanelItems.PanelDistance Then
+        If IsExpanded AndAlso HasManagedControl AndAlso mManagedControl.Top < GetBottom() + Context.FoldingPanelItems.PanelDistance Then
             mManagedControl.Top = Me.Bottom + Context.FoldingPanelItems.PanelDistance
         End If
         OnLocation = False

@@ -506,7 +506,7 @@ Public Class FoldingPanelItems
                     ' minus 20. With a width of 300 and Left 10, that gives 280.
                     _panelItem.ManagedControl.Width = Context.FoldingPanel.Width - _panelItem.ManagedControl.Left - 20
                 End If
-                _panelItem.Width = Context.FoldingPanel.Width - _panelItem.Left
+                If _panelItem.IsAnchored Then _panelItem.Width = Context.FoldingPanel.Width - _panelItem.Left
             End If
         Next
 
@@ -536,8 +536,8 @@ Public Class FoldingPanelItems
         OnLocation = True
         Dim _setFollower As Boolean
         Dim _bottomIsMyBottom As Integer
-        ' The first panel is placed at Top 0. Any other panel is placed relative to its own
-        ' GetBottom.
+        ' The first panel is placed at Top 0. Any other panel is placed below the visible panel
+        ' before it.
         If Count > 0 AndAlso FoldingPanelItem Is Me.Item(0) Then
             _bottomIsMyBottom = 0
         Else
@@ -558,11 +558,13 @@ Public Class FoldingPanelItems
                     Exit For
                 Else
                     _bottomIsMyBottom = _panelItem.GetBottom
+                    Exit For
                 End If
+            ElseIf _panelItem.Visible Then
+                _bottomIsMyBottom = _panelItem.GetBottom
             End If
         Next
-        ' When the given panel is hidden, the loop never exits early, and the height is taken from
-        ' that panel's GetBottom.
+        ' When the given panel is hidden, the height is taken from that panel's GetBottom.
         ParentControl.Height = Context.FoldingPanel.Top + _bottomIsMyBottom + 20
         ParentControl.ResumeLayout()
         If Not LayoutKey Is Nothing Then cc.My.LayoutMaster.BooleanValue(LayoutKey.IdOf(FoldingPanelItem.Name)) = FoldingPanelItem.IsExpanded

@@ -239,7 +239,7 @@ Public Class MetroGrid
         Set(DataRow As DataRow)
             If DataRow IsNot Nothing Then
                 If DataTable.Columns.Contains("Name") Then
-                    Name = DataRow("Name")
+                    Dim Name As String = DataRow("Name").ToString
                     Dim Count As Integer = DataTable.Rows.Count - 1
                     For Index = 0 To Count
                         Dim xDataRow As DataRow = Me.DataRow(Index)
