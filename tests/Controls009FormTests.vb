@@ -23,6 +23,8 @@ Public Class Controls009FormTests
         Assert.Equal(New Drawing.Rectangle(40, 50, 320, 210), Again.Bounds)
         Assert.Equal(FormWindowState.Normal, Again.WindowState)
         Again.Close()
+        ' A place left of and above the screens comes back at their edge.
+        Assert.Equal(Drawing.Point.Empty, cc.NorlaRix.Control.My.ControlMaster.Screens.GetFormLocationOf(New Drawing.Rectangle(-40, -50, 320, 210)))
     End Sub
 
     ''' <summary>A form without a layout name of its own saves nothing; a BeforeClose handler can keep it open.</summary>

@@ -46,6 +46,10 @@ Public Class Controls009StandardTests
         Assert.Equal(ColumnDataTypes.DateTime, Restored.SortedDataType)
         Assert.False(Restored.SortedAscending)
         Assert.Equal("Anna,Cecil,Bert", Names(Restored))
+        ' A data type that a BeforeSort handler sets is the one kept.
+        AddHandler Restored.BeforeSort, Sub(s, e) e.DataType = ColumnDataTypes.DateTime
+        Restored.Sort(1)
+        Assert.Equal(("Bert,Cecil,Anna", ColumnDataTypes.DateTime), (Names(Restored), Restored.SortedDataType))
         Again.Close()
     End Sub
 

@@ -378,7 +378,6 @@ Public Module ControlMaster
         ''' rectangle.
         ''' </summary>
         Public Shared Function GetFormLocationOf(ByVal Bounds As Drawing.Rectangle) As Drawing.Point
-            Dim Location As Drawing.Point = Bounds.Location
             Dim Screens As Drawing.Rectangle = ControlMaster.Screens.WorkingBounds
             If Bounds.Left < 0 Then
                 Bounds.X = 0
@@ -386,6 +385,7 @@ Public Module ControlMaster
             If Bounds.Top < 0 Then
                 Bounds.Y = 0
             End If
+            Dim Location As Drawing.Point = Bounds.Location
             If Bounds.Right > Screens.Right Then
                 Location = New Drawing.Point(Screens.Right - Bounds.Width, Bounds.Top)
             End If

@@ -370,7 +370,7 @@ Namespace Standard
 
             mSortedColumn = Args.ColumnIndex
             mSortedAscending = BeforeArgs.IsAscending
-            mSortedDataType = Args.DataType
+            mSortedDataType = BeforeArgs.DataType
             RaiseEvent AfterSort(Me, Args)
 
         End Sub
