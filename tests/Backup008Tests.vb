@@ -76,6 +76,8 @@ Public Class Backup008Tests
         Dim Log = IO.File.ReadAllText(cc.NorlaRix.Application.Directories.ExecutingDirectory.FileDir & "NorlaRix.Backup.Log")
         Assert.Contains("Job1  Source Directory", Log)
         Assert.Contains("Excluded FileSize", Log)
+        ' A folder whose destination can't be made fails without sending the archive before it again.
+        Assert.False(Master.BackupMaster.Fill(Master.LicensingMaster.Licenser, TaskBox(Path.Combine(Source, "a.txt", "dest"), True), "Job1"))
     End Sub
 
     <Fact>

@@ -481,8 +481,9 @@ Work:
 		If IsZipFiles Then 'Zip or not Zip
 			Dim ZipResult As AddResults = FillZip()
 			Select Case ZipResult
-				' FillZip returns Excluded when the target cannot be created or an exception
-				' occurs, so FillCopy still runs; HasError copies as well but reports False.
+				' FillZip returns Unchanged when the target cannot be created or fails before this
+				' box's archive is made, so nothing is copied; once the archive is made, an exception
+				' gives Excluded and FillCopy still runs; HasError copies as well but reports False.
 				Case AddResults.Added, AddResults.Excluded, AddResults.HasError
 					FillCopy()
 					If ZipResult = AddResults.HasError Then
@@ -542,7 +543,7 @@ Work:
 #End Region 'Dir
 
 	Private Function FillZip() As AddResults
-		Dim Result As AddResults
+		Dim Result As AddResults = AddResults.Unchanged
 		Dim NoSourceDir As Boolean
 		Dim Stage As Int16
 		Try
@@ -570,6 +571,7 @@ Work:
 					If File.LastTime.AddDays(1) < Now Then File.Delete()
 				Next
 				ZipFile = New ZipFile(Temp.FileDir & FileName)
+				Result = AddResults.Excluded
 				ZipFile.IncludePath = Box.BooleanValue("IncludeZipDirs")
 
 				Stage = 68
