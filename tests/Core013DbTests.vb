@@ -39,6 +39,7 @@ Public Class Core013DbTests
         Assert.Equal("", [Get].GetText(R, "Name"))
         Assert.False([Get].GetBoolean(R, "Paid"))
         Assert.True([Get].IsStrNull(R("Name")))
+        Assert.Equal(("3", False), ([Get].GetText(R, "Id"), [Get].IsStrNull(R("Id"))))
         Assert.True([Get].IsNumNull(0))
         Assert.Equal(30.5D, [Get].GetDecimal(T.Rows(0), "Amount"))
         Assert.Equal(12.5D, [Get].GetDecimal("12.5"))

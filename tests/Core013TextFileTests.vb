@@ -71,6 +71,12 @@ Public Class Core013TextFileTests
         Dim Csv As New TextFile(D.File("fields.csv").LongName, TextFile.TextFileFormat.CSV) With {.FieldSeparator = ";"}
         Dim CsvRow = Csv.AddRow("x;")
         Assert.Equal((0.0, False), (CsvRow.DecimalField(1), CsvRow.BooleanField(2)))
+        ' A new CSV file without a separator takes ";".
+        Dim NewCsv As New TextFile(D.File("new.csv").LongName, TextFile.TextFileFormat.CSV)
+        Dim NewRow = NewCsv.AddRow("")
+        NewRow(0) = "a"
+        NewRow(1) = "b"
+        Assert.Equal("a;b", NewRow.Data)
     End Sub
 
     <Fact>

@@ -68,6 +68,16 @@ Public Class Core013TimeTests
         S.FirstYear = 2022
         S.LastYear = 2025
         Assert.Equal((New Date(2022, 1, 1), New Date(2025, 12, 31)), (S.FirstDate, S.LastDate))
+        ' Dates given latest first still close the span.
+        Dim Given As New DateSpan
+        Given.SetDate(New Date(2024, 3, 10))
+        Given.SetDate(New Date(2024, 3, 5))
+        Assert.Equal((New Date(2024, 3, 5), New Date(2024, 3, 10)), (Given.FirstDate, Given.LastDate))
+        ' A year set on a year span follows its later changes.
+        Dim Years As New YearSpan(2019, 2021)
+        Years.FirstYear = 2018
+        Years.FirstTimeYear.Value = 2020
+        Assert.False(Years.Contains(New Date(2019, 6, 1)))
     End Sub
 
     <Fact>

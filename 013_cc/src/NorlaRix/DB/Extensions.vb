@@ -821,7 +821,7 @@ Public Class [Get]
     Public Shared Function IsStrNull(ByVal Value As Object) As Boolean
 
         ' True for DBNull, Nothing and "".
-        Return Not (Not IsDBNull(Value) AndAlso Not Value = "")
+        Return Not (Not IsDBNull(Value) AndAlso Not CStr(Value) = "")
 
     End Function
 
@@ -843,7 +843,7 @@ Public Class [Get]
 
     Public Shared Function GetText(ByVal Value As Object) As String
 
-        If Not IsDBNull(Value) AndAlso Not Value = "" Then
+        If Not IsDBNull(Value) AndAlso Not CStr(Value) = "" Then
             Return Value
         Else
             Return ""

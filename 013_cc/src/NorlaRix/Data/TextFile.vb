@@ -110,9 +110,9 @@ Public Class TextFile
             FileOpen(f, Me.LongName, OpenMode.Binary, Access, Share, Me.RecordLen)
           End If
         Case Else
-          FileOpen(f, Me.LongName, Mode, Access, Share)
-          ' CSV falls back to ";" only after the file opened, and only when no separator was set.
+          ' CSV falls back to ";" when no separator was set, also for a file that does not exist yet.
           If FileFormat = TextFileFormat.CSV AndAlso FieldSeparator = "" Then FieldSeparator = ";"
+          FileOpen(f, Me.LongName, Mode, Access, Share)
       End Select
       Return True
     Catch e As Exception

@@ -218,12 +218,13 @@ Namespace NorlaRix.Time
         ''' <summary>
         ''' Date.MinValue and OADate 0 (midnight 30 Dec 1899) are ignored as unset. The first
         ''' accepted value sets only FirstDate, and later values extend whichever end they fall
-        ''' outside. For example, 5 Mar then 10 Mar gives 5 Mar..10 Mar; 7 Mar afterwards changes
-        ''' nothing.
+        ''' outside. For example, 5 Mar then 10 Mar, or 10 Mar then 5 Mar, gives 5 Mar..10 Mar;
+        ''' 7 Mar afterwards changes nothing.
         ''' </summary>
         Public Sub SetDate(ByVal Value As Date)
             If Value.Equals(Date.MinValue) OrElse Value.ToOADate = 0 Then Exit Sub
             If FirstDate.Ticks = 0 OrElse Value < FirstDate Then
+                If LastDate.Ticks = 0 Then LastDate = FirstDate
                 FirstDate = Value
             ElseIf Value > LastDate Then
                 LastDate = Value
@@ -864,7 +865,8 @@ Namespace NorlaRix.Time
         Private mFirstYear As TimeYear
         ''' <summary>
         ''' Setting an end year also writes the base date through FirstDay, which DateSpan members
-        ''' read. The value must not be Nothing.
+        ''' read, and binds the year, so a later change of its Value reaches the span. The value must
+        ''' not be Nothing.
         ''' </summary>
         Public Property FirstTimeYear() As TimeYear
             Get
@@ -872,6 +874,7 @@ Namespace NorlaRix.Time
             End Get
             Set(ByVal Value As TimeYear)
                 mFirstYear = Value
+                Value.BoundSpan = Me
                 FirstDay = Value.FirstDay
             End Set
         End Property
@@ -882,6 +885,7 @@ Namespace NorlaRix.Time
             End Get
             Set(ByVal Value As TimeYear)
                 mLastYear = Value
+                Value.BoundSpan = Me
                 LastDay = Value.LastDay
             End Set
         End Property
