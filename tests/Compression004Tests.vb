@@ -54,10 +54,14 @@ Public Class Compression004Tests
         Assert.Equal(3, Z.ExtractAll(Root("all")).Count)
         Assert.Equal({"a.txt", "b.log", "c.txt"}, Directory.GetFiles(Disk(Root("all"))).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
         Assert.Contains("Extracting a.txt 100", Seen)
+        ' A name without an extension is extracted as well.
+        IOFile.WriteAllText(Disk(Src) & "/NOTES", "delta")
+        Assert.True(Z.Add(Src.File("NOTES")))
+        Assert.Equal(4, Z.ExtractAll(Root("all2")).Count)
 
         Z.Delete("c.txt")
         Z.Delete("missing.txt")
-        Assert.Equal(2, New ZipFile(Z.LongName).Count)
+        Assert.Equal(3, New ZipFile(Z.LongName).Count)
         Assert.Equal({"Delete Zip File missing.txt"}, Errors)
     End Sub
 
@@ -77,6 +81,9 @@ Public Class Compression004Tests
         Assert.Equal("charlie", F.Content)
         Assert.Equal(3, Z.ExtractAll(Root("all")).Count)
         Assert.Equal("charlie", IOFile.ReadAllText(Disk(Root("all")) & C.Replace("\", "/")))
+        ' An entry in a folder is deleted by its relative name.
+        Z.Delete(C.Substring(1))
+        Assert.DoesNotContain(C, Z.FileLongNames)
 
         Using A As New System.IO.Compression.ZipArchive(IOFile.Create(Disk(Root) & "/evil.zip"), System.IO.Compression.ZipArchiveMode.Create)
             Using W As New StreamWriter(A.CreateEntry("docs/../../evil.txt").Open) : W.Write("evil") : End Using
@@ -116,6 +123,11 @@ Public Class Compression004Tests
         Dim Wrong As New ZipFile(Name) With {.Password = "other"}
         Assert.Null(Wrong.File("a.txt", Src.Parent("wrong")))
         Assert.False(IOFile.Exists(Disk(Src.Parent("wrong")) & "/a.txt"))
+        ' A failed extraction is not held against the calls after it.
+        Assert.True(Wrong.Add({Src.File("b.log")}))
+        Assert.Null(Wrong.File("a.txt", Src.Parent("wrong")))
+        Wrong.Password = "secret"
+        Assert.Equal("alpha", Wrong.File("a.txt", Src.Parent("again")).Content)
         Dim Right As New ZipFile(Name) With {.Password = "secret"}
         Assert.Equal("alpha", Right.File("a.txt", Src.Parent("right")).Content)
     End Sub
@@ -179,6 +191,13 @@ Public Class Compression004Tests
             Assert.Equal(Stamp, Z.GetDateInName())
             Z.SetDateInName(0, Stamp.AddDays(1), "yyyy/MM/dd HH/mm/ss", "-"c)
             Assert.Equal("2024-03-16 14-30-05_2024-03-15 14-30-05_Backup.zip", Z.Name)
+            Assert.Equal(Stamp.AddDays(1), Z.GetDateInName(0, "-"c))
+            ' The archive is read under its new name; a date put at a later part moves only the parts from there on.
+            Assert.Equal({"a.txt"}, Z.FileNames)
+            Z.SetDateInName(2, Stamp.AddDays(2), "yyyy/MM/dd HH/mm/ss", "-"c)
+            Assert.Equal("2024-03-16 14-30-05_2024-03-15 14-30-05_2024-03-17 14-30-05_Backup.zip", Z.Name)
+            ' A month-first culture reads the same date.
+            System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
             Assert.Equal(Stamp.AddDays(1), Z.GetDateInName(0, "-"c))
         Finally
             System.Threading.Thread.CurrentThread.CurrentCulture = Before

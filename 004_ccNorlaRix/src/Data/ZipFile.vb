@@ -89,6 +89,7 @@ Namespace Data
             ' zip on disk when it is missing.
             ZipArchiv(True).BeginUpdate()
             Dim HasErrors As Boolean
+            mHasErr = False
             For Each File As File In Files
                 If Not Add(File) Then HasErrors = True
             Next
@@ -173,10 +174,11 @@ Namespace Data
                 Dim EFH As File = EncryptFile(Me)
                 If Not EFH Is Nothing Then
                     Encrypt = New ZipFile(EFH)
-                    ' The plain zip is deleted and this object is pointed at the ".Cry" file. The
-                    ' same instance is always returned.
+                    ' The plain zip is deleted and this object is pointed at the ".Cry" file, and the
+                    ' archive object is opened anew from there. The same instance is always returned.
                     Me.Delete()
                     Me.LongName = Encrypt.LongName
+                    mZipArchive = Nothing
                 End If
             End If
             Encrypt = Me
@@ -192,6 +194,7 @@ Namespace Data
                         Decrypt = New ZipFile(DFH)
                         Me.Delete()
                         Me.LongName = Decrypt.LongName
+                        mZipArchive = Nothing
                     End If
                 Else
                     DecryptContent()
@@ -330,7 +333,7 @@ Namespace Data
         End Function
 
         Public Shadows Function ExtractAll(ByVal DestinationDir As String) As Files
-            Return Files("*.*", DestinationDir)
+            Return Files(String.Empty, DestinationDir)
         End Function
 
         Public Shadows Function File(ByVal Index As Integer) As File
@@ -393,11 +396,11 @@ Namespace Data
                 Dim DestDir As New DiskFolder(DestinationDir)
 
                 CopiedFile = Nothing
+                mHasErr = False
                 ' Copies non-recursively from the entry's folder, overwriting existing files, with
                 ' the entry's name as the only filter.
                 Folder.CopyFilesTo(ZipEvents, "Extracting", DestDir, False, True, FileItem.Name)
-                ' mHasErr is only reset by Add with a Dir. An error recorded by an earlier call
-                ' also makes this return Nothing.
+                ' mHasErr is reset above, so only an error of this extraction returns Nothing.
                 If mHasErr Then Return Nothing
                 ' A Cry extension on the extracted file means the entry was added with
                 ' EncryptContent on. It is decrypted beside itself, and the encrypted copy is
@@ -445,6 +448,7 @@ Namespace Data
                 End If
 
                 CopiedFile = Nothing
+                mHasErr = False
                 ZipArchiv(False).CopyFilesTo(ZipEvents, "Extracting", DestDir, True, True, Name)
                 If mHasErr Then Return Nothing
 
@@ -566,8 +570,8 @@ Namespace Data
             Files = New Files
             For Each FileId As FileId In FileIds()
                 Dim CanAdd As Boolean = True
-                ' VB Like pattern, compared case-insensitively against the name only. The "*.*"
-                ' from ExtractAll matches only names that contain a dot.
+                ' VB Like pattern, compared case-insensitively against the name only. "*.*"
+                ' matches only names that contain a dot; ExtractAll passes no pattern.
                 If OnPattern Then CanAdd = FileId.Name.ToLower Like Pattern.ToLower
                 If CanAdd Then Files.Add(File(FileId.LongName, DestinationDir))
             Next
@@ -670,7 +674,7 @@ Namespace Data
             If IsNothing(Name) Then Return Nothing
 
             Try
-                ZippedFile = FolderOf(Name).GetFile(Name)
+                ZippedFile = FolderOf(Name).GetFile(New FileId(Name).Name)
 
             Catch ex As Exception
                 Dim Ev As New ZipFileEventArgs
@@ -744,9 +748,9 @@ Namespace Data
                     TimeOnly = TimeOnly.Replace(DateSeparator, Time.Dates.TimeSeparator)
                 End If
                 NameDate = NameDate.Substring(0, 10)
-                ' Reordered to day/month/year, "2024/03/15" to "15/03/2024". IsDate and DateValue
-                ' read this under the current culture.
-                NameDate = String.Concat(NameDate.Substring(8, 2), "/", NameDate.Substring(5, 2), "/", NameDate.Substring(0, 4))
+                ' Rewritten as year-month-day, "2024/03/15" to "2024-03-15", which IsDate and
+                ' DateValue read the same way under every culture.
+                NameDate = String.Concat(NameDate.Substring(0, 4), "-", NameDate.Substring(5, 2), "-", NameDate.Substring(8, 2))
                 ' An unreadable date returns the default Date value.
                 If IsDate(NameDate) Then
                     If IsDate(TimeOnly) Then
@@ -782,12 +786,12 @@ Namespace Data
         Public Shadows Sub SetDateInName(ByVal NamePartIndex As Short, ByVal DateAndTime As Date, ByVal vbDateFormat As String, ByVal DateSeparator As Char)
             Dim AddDate As String = Format(DateAndTime, vbDateFormat)
             Dim FileId As New FileId(Name)
-            ' When the slot is taken, every part from index 0 up is copied one place to the right
+            ' When the slot is taken, every part from the index up is copied one place to the right
             ' before the date is written. "Report_A" with index 0 becomes "<date>_Report_A".
             Dim InsertToIndex As Boolean = FileId.NamePart(NamePartIndex, "_"c) > ""
             If InsertToIndex Then
                 Dim FileIdWithEmptyIndex As New FileId(FileId.Name)
-                Dim i As Short = 0
+                Dim i As Short = NamePartIndex
                 While FileId.NamePart(i, "_"c) > ""
                     FileIdWithEmptyIndex.NamePart(i + 1, "_"c) = FileId.NamePart(i, "_"c)
                     i += 1
@@ -800,8 +804,9 @@ Namespace Data
             ' Replaces the date separator throughout the short name, including in parts other than
             ' the date.
             FileId.ShortName = FileId.ShortName.Replace(Time.Dates.DateSeparator, Separator)
-            ' Renames the zip on disk.
+            ' Renames the zip on disk; the archive object is opened anew under the new name.
             Rename(FileId.Name)
+            mZipArchive = Nothing
         End Sub
 
 
