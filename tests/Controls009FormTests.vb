@@ -27,6 +27,21 @@ Public Class Controls009FormTests
         Assert.Equal(Drawing.Point.Empty, cc.NorlaRix.Control.My.ControlMaster.Screens.GetFormLocationOf(New Drawing.Rectangle(-40, -50, 320, 210)))
     End Sub
 
+    ''' <summary>Focus passes over a hidden control to its parent each time; hidden controls add no content height.</summary>
+    <Fact>
+    Sub FocusPassesOverAHiddenControlAndItsHeightIsLeftOut()
+        Using F As New System.Windows.Forms.Form
+            Dim Box As New Panel With {.Height = 100}
+            Dim Hidden As New TextBox With {.Name = "Hidden", .Top = 150, .Visible = False}
+            Box.Controls.AddRange({Hidden, New Label With {.Name = "Shown", .Top = 10, .Height = 20}})
+            F.Controls.Add(Box)
+            F.Show()
+            Assert.Same(Box, cc.NorlaRix.Control.My.ControlMaster.SetNextFocusField(Hidden))
+            Assert.Same(Box, cc.NorlaRix.Control.My.ControlMaster.SetNextFocusField(Hidden))
+            Assert.Equal(30, cc.NorlaRix.Control.My.ControlMaster.GetHeightOfContent(Box))
+        End Using
+    End Sub
+
     ''' <summary>A form without a layout name of its own saves nothing; a BeforeClose handler can keep it open.</summary>
     <Fact>
     Sub FormSavesOnlyANamedLayoutAndCanBeKeptOpen()

@@ -558,7 +558,7 @@ Public Module ControlMaster
     Public Function GetHeightOfContent(ByVal OfControl As System.Windows.Forms.Control) As Integer
         Dim Height As Integer
         For Each Control As System.Windows.Forms.Control In OfControl.Controls
-            If Control.Name > String.Empty OrElse Control.ToString.IndexOf("ScrollBar", StringComparison.CurrentCultureIgnoreCase) < 0 AndAlso Control.Visible Then
+            If (Control.Name > String.Empty OrElse Control.ToString.IndexOf("ScrollBar", StringComparison.CurrentCultureIgnoreCase) < 0) AndAlso Control.Visible Then
                 If Height < Control.Bottom Then
                     Height = Control.Bottom
                 End If
@@ -624,7 +624,8 @@ Public Module ControlMaster
 
     ''' <summary>
     ''' InFocusControls records controls skipped on the way; meeting one again means the chain
-    ''' loops, so the list is cleared and no control gets focus.
+    ''' loops, so the list is cleared and no control gets focus. It is cleared as well when a
+    ''' control gets focus.
     ''' </summary>
     Public Function SetNextFocusField(ByVal NextFocusField As System.Windows.Forms.Control) As System.Windows.Forms.Control
         If NextFocusField IsNot Nothing Then
@@ -650,6 +651,7 @@ Public Module ControlMaster
                     End If
                 Catch ex As Exception
                 End Try
+                InFocusControls.Clear()
                 NextFocusField.Focus()
                 Return NextFocusField
             Else
