@@ -74,6 +74,14 @@ Public Class DCControls010Tests
         F.txDate.TextBox.Text = CStr(Hour)
         GetType(System.Windows.Forms.Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.txDate.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
         Assert.Equal(Hour.ToString("00") & ":00:00", F.txDate.TextBox.Text)
+        ' A custom format that starts with the hour takes the time separator.
+        F.txDate.Format = DevComponents.Editors.eDateTimePickerFormat.Custom
+        F.txDate.CustomFormat = "HH:mm"
+        F.txDate.TextBox.Text = "10"
+        F.txDate.TextBox.SelectionStart = 2
+        Dim Colon As New KeyPressEventArgs(":"c)
+        GetType(System.Windows.Forms.Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.txDate.TextBox, {Colon})
+        Assert.False(Colon.Handled)
         F.Close()
     End Sub
 
@@ -706,6 +714,13 @@ Public Class DCControls010Tests
         Assert.Equal("b", Deleted("Name"))
         Editor.DoNew()
         Assert.True(NewAsked)
+        ' A row without a name gives an empty name.
+        Table.Rows.Add(DBNull.Value, "Turin")
+        Editor.MetroGrid1.SelectedRowIndex = Table.Rows.Count - 1
+        Dim Named As String = Nothing
+        AddHandler Editor.AfterEditItem, Sub(s, e) Named = e.Name
+        Editor.DoEdit()
+        Assert.Equal(("", ""), (Editor.SelectedValue, Named))
         Host.Close()
     End Sub
 

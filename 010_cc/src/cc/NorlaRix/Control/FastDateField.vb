@@ -382,9 +382,9 @@ Namespace cc.NorlaRix.Control
             End Select
             LastChar = e.KeyChar
         ElseIf Not (Format = DevComponents.Editors.eDateTimePickerFormat.Custom AndAlso CustomFormat > "" _
-         AndAlso CustomFormat.IndexOf("HH", System.StringComparison.CurrentCultureIgnoreCase) > 0) Then
-            ' Every format except the two time ones ends here, unless it is Custom with "HH" after
-            ' its first character, which gets no key filtering.
+         AndAlso CustomFormat.IndexOf("HH", System.StringComparison.CurrentCultureIgnoreCase) >= 0) Then
+            ' Every format except the two time ones ends here, unless it is Custom with "HH"
+            ' anywhere in it, which gets no key filtering.
             Select Case e.KeyChar
                 Case "0" To "9"
                     If DateStr.Length > 1 Then

@@ -192,7 +192,7 @@ Public Class MetroGrid
         Get
             If HasSelectedRow Then
                 If DataTable.Columns.Contains("Name") AndAlso SelectedDataRow IsNot Nothing Then
-                    Return SelectedDataRow("Name")
+                    Return SelectedDataRow("Name").ToString
                 Else
                     Return SelectedRowIndex.ToString
                 End If
@@ -453,7 +453,7 @@ Public Class MetroGridRowEventArgs
             ' Without a Name column the index text is used. A negative index with no row gives an
             ' empty string.
             If dataRow IsNot Nothing AndAlso dataRow.Table.Columns.Contains("Name") Then
-                Return dataRow("Name")
+                Return dataRow("Name").ToString
             ElseIf RowIndex >= 0 Then
                 Return RowIndex.ToString
             Else
