@@ -232,6 +232,8 @@ Public Class Remoting012TcpTests
         Dim Admin = NewClient("Admin")
         Dim Ben = NewClient("Ben")
         Dim BenBox = Inbox(Ben)
+        If cc.NorlaRix.Application.Name = "" Then cc.NorlaRix.Application.Name = "NorlaRixTests"
+        cc.My.LayoutMaster.TextValue("ShutDownTexts") = ""
         Using F As New Form
             Dim Editor As New IdentitiesAdminEditor With {.Dock = DockStyle.Fill}
             F.Controls.Add(Editor)
@@ -259,6 +261,28 @@ Public Class Remoting012TcpTests
             Editor.bRemote.PerformClick()
             Ben.GetDatas()
             Assert.Contains(BenBox, Function(M) M.Type = MessageTypes.RemoteAssistance AndAlso M.OwnerText = "Admin")
+
+            ' Texts saved under a name are listed at once and come back in the next editor; one deleted there stays deleted.
+            For Each Saved In {"Pause", "Wartung"}
+                Editor.IdentitiesUserEditor1.TextMessage.Text = Saved
+                WorkDialogs(Of Form)(Sub() Editor.bSaveMsg.PerformClick(),
+                                     Sub(D)
+                                         D.Controls.OfType(Of TextBox).Single.Text = "Name " & Saved
+                                         D.AcceptButton.PerformClick()
+                                     End Sub)
+            Next
+            Assert.Equal(2, Editor.Listbox.Items.Count)
+            Dim Again As New IdentitiesAdminEditor With {.Dock = DockStyle.Fill}
+            F.Controls.Add(Again)
+            Again.SetData(Admin)
+            Assert.Equal({"Pause", "Wartung"}, Again.Listbox.Items.Cast(Of IdentitiesAdminEditor.Item).Select(Function(I) I.ListText))
+            Again.Listbox.SelectedIndex = 1
+            Again.bDeleteMsg.PerformClick()
+            Assert.Equal(1, Again.Listbox.Items.Count)
+            Dim Third As New IdentitiesAdminEditor With {.Dock = DockStyle.Fill}
+            F.Controls.Add(Third)
+            Third.SetData(Admin)
+            Assert.Equal({"Pause"}, Third.Listbox.Items.Cast(Of IdentitiesAdminEditor.Item).Select(Function(I) I.ListText))
         End Using
     End Sub
 

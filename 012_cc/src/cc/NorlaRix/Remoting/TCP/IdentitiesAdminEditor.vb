@@ -5,7 +5,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 		Private Owner As Identity
 		Private ApplicationClient As ApplicationClient
 		Private mBox As cc.NorlaRix.Data.DataBox
-		Dim MsgList As ArrayList = New ArrayList
+		Dim MsgList As New System.ComponentModel.BindingList(Of Item)
 #End Region
 #Region " Methoden "
 		Public Sub Fill()
@@ -77,7 +77,7 @@ Namespace cc.NorlaRix.Remoting.TCP
 			If Msg.Text > "" Then
 				Dim name As String = InputBox("Enter a name", "Shutdown Texts")
 				If name > "" Then
-					Dim bx As cc.NorlaRix.Data.DataBox = MessagesBox()
+					Dim bx As cc.NorlaRix.Data.DataBox = MessagesBox.NewBox("Message")
 					bx.TextValue("Name") = name
 					bx.TextValue("Text") = Msg.Text
 					' The whole tree is serialized, so the stored value always holds every saved
@@ -92,8 +92,9 @@ Namespace cc.NorlaRix.Remoting.TCP
 			For Each m As cc.NorlaRix.Data.DataBox In MessagesBox.Boxes
 				' Returning right after the first removal keeps the For Each from advancing over
 				' the changed Boxes collection.
-				If m.TextValue("Name") = Listbox.Text Then
+				If m.TextValue("Text") = Listbox.Text Then
 					MessagesBox.Boxes.Remove(m)
+					My.LayoutMaster.TextValue("ShutDownTexts") = Box.ToXml
 					MsgList.RemoveAt(Listbox.SelectedIndex)
 					Return
 				End If

@@ -279,6 +279,8 @@ Public Class TcpClient
     Friend Sub ReStartBW()
         ' Guards against re-entry while a restart is already running.
         If Me.OnRestart Then Return
+        ' A worker that CheckBGWorkAlive replaces and connects is already the restart.
+        Dim Worker As BWTcpClient = Me.BGWork
         CheckBGWorkAlive()
         OnRestart = True
         mIsStopped = False
@@ -289,10 +291,11 @@ Public Class TcpClient
                 Me.BGWork = New BWTcpClient(Me)
                 Me.Connect()
 
-            Else
+            ElseIf Me.BGWork Is Worker Then
                 Log("Restarting new BG")
-                ' Clears the queued jobs before a fresh worker is queued, so the old worker is not
-                ' run again.
+                ' Quits the old worker and clears the queued jobs before a fresh worker is queued,
+                ' so the old worker neither keeps running nor is run again.
+                Me.BGWork.Quit()
                 Me.BGMaster.Clear()
                 Me.BGWork = New BWTcpClient(Me)
                 Me.Connect()
