@@ -617,8 +617,9 @@ Namespace Data
 
         Private mZipArchive As Xceed.Zip.ZipArchive
         ''' <summary>
-        ''' The archive object is built once and cached. CreateIt only matters on the first call,
-        ''' where True creates an empty file on disk if none exists.
+        ''' The archive object is built once and cached, and built anew after the zip is renamed.
+        ''' CreateIt only matters when it is built, where True creates an empty file on disk if none
+        ''' exists.
         ''' </summary>
         Private Function ZipArchiv(Optional ByVal CreateIt As Boolean = False) As Xceed.Zip.ZipArchive
             If IsNothing(mZipArchive) Then
