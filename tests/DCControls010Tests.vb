@@ -72,7 +72,8 @@ Public Class DCControls010Tests
         Dim Hour = (Now.Hour + 1) Mod 24
         F.txDate.Format = DevComponents.Editors.eDateTimePickerFormat.LongTime
         F.txDate.TextBox.Text = CStr(Hour)
-        GetType(System.Windows.Forms.Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.txDate.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
+        Dim OnKeyPress = GetType(System.Windows.Forms.Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        OnKeyPress.Invoke(F.txDate.TextBox, {New KeyPressEventArgs(ControlChars.Cr)})
         Assert.Equal(Hour.ToString("00") & ":00:00", F.txDate.TextBox.Text)
         ' A custom format that starts with the hour takes the time separator.
         F.txDate.Format = DevComponents.Editors.eDateTimePickerFormat.Custom
@@ -80,7 +81,7 @@ Public Class DCControls010Tests
         F.txDate.TextBox.Text = "10"
         F.txDate.TextBox.SelectionStart = 2
         Dim Colon As New KeyPressEventArgs(":"c)
-        GetType(System.Windows.Forms.Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F.txDate.TextBox, {Colon})
+        OnKeyPress.Invoke(F.txDate.TextBox, {Colon})
         Assert.False(Colon.Handled)
         F.Close()
     End Sub
